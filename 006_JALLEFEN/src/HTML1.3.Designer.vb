@@ -1,0 +1,55 @@
+Partial Class HTML1
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents InsColumn11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents InsCell11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents DelRows11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Delcolumn11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Delcells11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Merge11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Split11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Format11 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents Normal11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Formatted11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Address11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Heading1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Heading2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Heading3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Heading4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Heading5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Heading6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Numbered11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Bulleted11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Directory11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuList11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Property11 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents Background11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BGImage11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BGColor11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Details11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ScreenFont11 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents FG11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BG11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
+    Public WithEvents CommonDialog1Open As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents CommonDialog1Save As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents Command3 As System.Windows.Forms.Button
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents lblinfo As System.Windows.Forms.Label
+    Friend WithEvents Button5 As System.Windows.Forms.Button
+    Friend WithEvents RightClick1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ContextCut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextCopy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextPaste As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextSelectAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ContextViewSource As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Undo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Redo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextPasteFromWord As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ContextInsertImage As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,36 @@
+Public Module WebControlConsts
+    ''' <summary>
+    ''' Each value is a separate bit, so combinations stay distinct. For example, Navigated plus
+    ''' DocumentCompleted is 1024 + 2048 = 3072.
+    ''' </summary>
+    Public Enum eEVENT_PROCESSING
+        eEVENT_NAVIGATED = 1024
+        eEVENT_DOCUMENTCOMPLETED = 2048
+        eEVENT_DOCUMENTTITLECHANGED = 4096
+        eEVENT_DRAGENTER = 8192
+    End Enum
+
+    ''' <summary>
+    ''' Codes step by 10. A with_Return variant is its base code plus 1, for example 10 and 11.
+    ''' </summary>
+    Public Enum eFRAMES_PROCESSING
+        eDocument_Navigate_Frame = 1
+        eDocument_DomDocument_InvokeScript_arg1 = 10
+        eDocument_DomDocument_InvokeScript_arg1_with_Return = 11
+        eDocument_Window_DomWindow_execScript_arg1 = 20
+        eDocument_Window_DomWindow_execScript_arg1_with_Return = 21
+        eDocument_Write_arg1 = 30
+        eDocument_DomDocument_frames_arg1_document_body_innerHtml_arg2 = 40
+        eDocument_DomDocument_frames_arg1_document_location_href_get = 50
+        eDocument_DomDocument_frames_arg1_document_location_href_set_arg2 = 60
+        eDocument_DomDocument_GetElementById_arg1_innerHtml_arg2 = 70
+        eDocument_DomDocument_GetElementById_arg1_style_display_arg2 = 80
+        eDocument_DomDocument_GetElementById_arg1_src_arg2 = 90
+
+        eDocument_Title_get = 100
+        eDocument_Title_set_arg1 = 110
+        eBody_GetAttribute_arg1 = 120
+        eBody_SetAttribute_arg1_arg2 = 130
+
+    End Enum
+End Module
