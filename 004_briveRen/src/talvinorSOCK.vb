@@ -131,9 +131,9 @@ Public Class talvinorSOCK
 			End If
 
 		Catch ex As Exception
-			Me.lastError = ex
 			Me.closeConnection()
-			' Set after closeConnection, because that resets the state to 0.
+			' Set after closeConnection, because that resets the state to 0 and the last error.
+			Me.lastError = ex
 			Me.m_state = 9
 		End Try
 	End Sub

@@ -200,7 +200,7 @@ Public Module modShared
 
     Public Function DecompressString(ByVal TheString As String, Optional ByVal gzip As Boolean = False) As String
         Dim ts() As Byte
-        ts = System.Text.Encoding.Default.GetBytes(TheString)
+        ts = StringToBytes(TheString)
         DecompressString = BytesToString(DecompressBytes(ts, gzip))
     End Function
 
@@ -209,9 +209,9 @@ Public Module modShared
 
         If gzip Then
             ' Decompression is .NET GZipStream
-            Dim newZipStream As GZipStream = New GZipStream(newStream, CompressionMode.Decompress)
+            Dim newZipStream As GZipStream = New GZipStream(New System.IO.MemoryStream(TheString), CompressionMode.Decompress)
 
-            newZipStream.Write(TheString, 0, TheString.Length)
+            newZipStream.CopyTo(newStream)
             newZipStream.Close()
 
         Else

@@ -850,6 +850,19 @@ ErrorHandler:
         retvar = curfmt & "." & timefmt
         Return retvar
     End Function
+    ''' <summary>
+    ''' Keeps the digits and the decimal point of a rate, so "$45.50/hr" gives "45.50". Text
+    ''' that is not a number then gives "0".
+    ''' </summary>
+    Public Function FormatNo(ByVal Pstr As String) As String
+        Dim numstring As String = ""
+        For i As Integer = 1 To Len(Pstr)
+            If IsNumeric(Mid(Pstr, i, 1)) Or Mid(Pstr, i, 1) = "." Then numstring = numstring & Mid(Pstr, i, 1)
+        Next
+        If IsNumeric(numstring) Then Return numstring
+        Return "0"
+    End Function
+
     'Exports date format to Quickbooks format
     Public Function SetQBTimeFormat(ByRef timestr As String) As String
         'uses quickbooks date format

@@ -224,7 +224,7 @@ Module modShared
         End Try
     End Function
     Public Function DecompressString(ByVal TheString As String, Optional ByVal gzip As Boolean = False) As String
-        Dim x As Byte() = System.Text.Encoding.Default.GetBytes(TheString)
+        Dim x As Byte() = StringToBytes(TheString)
         Return BytesToString(DecompressBytes(x, gzip))
     End Function
     ''' <summary>
