@@ -8,7 +8,7 @@ Option Explicit On
     Public Function Timer_Ticks() As Object
         On Error Resume Next
         ' Val reads only the leading number, so text that is not numeric gives 0.
-        Timer_Ticks = Val(Start_Timer())
+        Timer_Ticks = Val(modShared.Timer_Ticks())
     End Function
 
     Private Declare Function RTFToText_ll Lib "pcrrtxtc.dll" Alias "RTFToText" (ByVal src As String, ByVal dst As Integer, ByRef bytes As Integer) As Integer
@@ -189,12 +189,12 @@ Ok:
         ' GetLocaleInfo fills this 50-character null buffer. Val stops at the first null, so only
         ' the returned digits count.
         s = New String(vbNullChar, 50)
-        GetLocaleInfo(GetThreadLocale(), LOCALE_IDEFAULTANSICODEPAGE, s, Len(s))
+        GetLocaleInfo(modShared.GetThreadLocale(), LOCALE_IDEFAULTANSICODEPAGE, s, Len(s))
         currentcodepage = Val(s)
         If currentcodepage = 0 Then currentcodepage = 28591
         currentcodepage = 50220
         s = New String(vbNullChar, 50)
-        GetLocaleInfo(GetThreadLocale(), LOCALE_ILANGUAGE, s, Len(s))
+        GetLocaleInfo(modShared.GetThreadLocale(), LOCALE_ILANGUAGE, s, Len(s))
         ' LOCALE_ILANGUAGE is returned as hex digits, so the "&h" prefix makes the conversion read
         ' them as hex.
         currentlangid = "&h" & s

@@ -31,6 +31,8 @@ Public Module WebControlConsts
         eDocument_Title_set_arg1 = 110
         eBody_GetAttribute_arg1 = 120
         eBody_SetAttribute_arg1_arg2 = 130
+        FireListingFilter = 140
+        NavigateParentFrame = 150
 
     End Enum
 End Module

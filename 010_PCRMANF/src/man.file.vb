@@ -83,7 +83,7 @@ Partial Public Class FILEM
         End If
         downloading = True
         uurl = baseurl & "pcrbin/scripts.exe?i1=&i2=&i3=OPEN&i4=&i5=&i6=" & Killspace(scriptid) & "&i7=&i8=&i9=&i10=&talvinor-id=" & Killspace(sessionid)
-        Shell(Chr(34) & My.Application.Info.DirectoryPath & "\PCRCTLSVR_64.exe" & Chr(34) & " SHELLEXECUTE|" & Me.Handle & "|" & savename & "|" & uurl, AppWinStyle.Hide, False)
+        Shell(Chr(34) & My.Application.Info.DirectoryPath & "\PCRCTLSVR_64.exe" & Chr(34) & " SHELLEXECUTE|" & Me.Handle.ToInt32 & "|" & savename & "|" & uurl, AppWinStyle.Hide, False)
 
         CMDedit.Text = helper.XLate("Edit")
         UStatus = ""
@@ -230,7 +230,7 @@ Partial Public Class FILEM
         downloading = True
         uurl = baseurl & "pcrbin/scripts.exe?i1=&i2=&i3=OPEN&i4=&i5=&i6=" & Killspace(scriptid) & "&i7=&i8=&i9=&i10=&talvinor-id=" & Killspace(sessionid)
 
-        Shell(Chr(34) & My.Application.Info.DirectoryPath & "\PCRCTLSVR_64.exe" & Chr(34) & " SAVEEXECUTE|" & Me.Handle & "|" & fname & "|" & uurl, AppWinStyle.Hide, True)
+        Shell(Chr(34) & My.Application.Info.DirectoryPath & "\PCRCTLSVR_64.exe" & Chr(34) & " SAVEEXECUTE|" & Me.Handle.ToInt32 & "|" & fname & "|" & uurl, AppWinStyle.Hide, True)
         CMDedit.Text = helper.XLate("Edit")
         UStatus = ""
         Cursor.Current = Cursors.Default
