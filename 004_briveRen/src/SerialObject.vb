@@ -47,7 +47,20 @@ Namespace Global
                 End If
                 root.AppendChild(el)
             Next
-            Return root.OuterXml
+            ' Characters past ASCII go as character references, so the text has one byte a
+            ' character in any code page and its length is its size.
+            Dim xml As String = root.OuterXml, sb As New Text.StringBuilder
+            For i As Integer = 0 To xml.Length - 1
+                If AscW(xml(i)) < 128 Then
+                    sb.Append(xml(i))
+                ElseIf Char.IsHighSurrogate(xml(i)) AndAlso i + 1 < xml.Length Then
+                    sb.Append("&#" & Char.ConvertToUtf32(xml(i), xml(i + 1)) & ";")
+                    i += 1
+                Else
+                    sb.Append("&#" & AscW(xml(i)) & ";")
+                End If
+            Next
+            Return sb.ToString()
         End Function
 
         Public Sub Deserialize_Data_XML(ByVal xml As String)

@@ -22,7 +22,7 @@ Partial Class frmRTF
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.RtF41 = New PCRRTF4.RTF4()
+        Me.RtF41 = New RTF4()
         Me.SuspendLayout()
         '
         'RtF41
@@ -55,5 +55,5 @@ Partial Class frmRTF
 
     End Sub
 
-    Friend WithEvents RtF41 As PCRRTF4.RTF4
+    Friend WithEvents RtF41 As RTF4
 End Class

@@ -65,7 +65,7 @@ Module Mod_SelfRegister
         "Classes\CLSID\{ff7c22b5-efc1-4763-8878-799038584a8f}\Implemented Categories\{7DD95801-9882-11CF-9FA9-00AA006C42C4}")
 
         Try
-            Dim QBXMLRPKey = Registry.LocalMachine.OpenSubKey("SOFTWARE2\Intuit\QBOEQBXMLRP\PCRecruiter")
+            Dim QBXMLRPKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Intuit\QBOEQBXMLRP\PCRecruiter")
             ' The integration values are written only when the lookup above returns Nothing.
             ' Errors in this block are ignored.
             If QBXMLRPKey Is Nothing Then

@@ -218,15 +218,15 @@ Public Class TALVINORController
 
             exefile = System.Reflection.Assembly.GetExecutingAssembly().CodeBase
 
-            exefile = Replace(Replace(exefile, "file:///", "", 1, -1, CompareMethod.Text), "/", "\", 1, -1, CompareMethod.Binary)
+            exefile = New Uri(exefile).LocalPath
             exefile = Path.GetDirectoryName(exefile)
 
             ' QBXML and DIALER always use the 32-bit helper whatever Force_32bit says. Every other
             ' name uses the 64-bit helper unless Force_32bit is set.
             If m_force32 OrElse Controlname = "QBXML" OrElse Controlname = "DIALER" Then
-                psi.FileName = exefile & "\PCRCTLSVR_32.exe"
+                psi.FileName = Path.Combine(exefile, "PCRCTLSVR_32.exe")
             Else
-                psi.FileName = exefile & "\PCRCTLSVR_64.exe"
+                psi.FileName = Path.Combine(exefile, "PCRCTLSVR_64.exe")
             End If
 
             ' The helper receives "API|<decimal window handle>|<control name>", for example

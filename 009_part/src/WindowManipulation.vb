@@ -13,13 +13,17 @@ Module WindowManipulation
     Public Declare Function GetParent Lib "user32" (ByVal hwnd As IntPtr) As IntPtr
     Public Declare Function SetForegroundWindow_ll Lib "user32" Alias "SetForegroundWindow" (ByVal hwnd As IntPtr) As Integer
     Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
-    Public Declare Function SetParent Lib "user32" (ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As IntPtr
     ' x,y specify window upper left corner, cx, cy dimensions
     Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal x As Integer, ByVal y As Integer,
                 ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
+    Public Function SetParent(ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As IntPtr
+        Return User32.SetParent(hWndChild, hWndNewParent)
+    End Function
+    Public Function PostMessage(ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
+        Return If(User32.PostMessage(hwnd, wMsg, wParam, lParam), 1, 0)
+    End Function
     Public Declare Function ShowWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal nCmdShow As Integer) As Integer
     Public Declare Function ChangeWindowMessageFilter Lib "user32.dll" (ByVal message As Integer, ByVal dwFlag As Integer) As Integer
-    Public Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
     Public Declare Function GetLastError Lib "kernel32" () As Integer
     Public Const WM_SIZE As Integer = &H5
     Public Const WM_KEYDOWN As Integer = &H100

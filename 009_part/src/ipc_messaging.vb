@@ -16,11 +16,9 @@ Public Class ipc_messaging
 
     Public Declare Auto Function SendMessage Lib "user32" Alias "SendMessage" (ByVal hWnd As IntPtr, ByVal Msg As Integer, ByVal wParam As IntPtr,
     ByRef lParam As CopyData) As IntPtr
-    Public Declare Function SendMessageTimeout Lib "user32" Alias "SendMessageTimeoutA" (ByVal hwnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByRef lParam As CopyData, ByVal fuFlags As Integer, ByVal uTimeout As Integer, ByRef lpdwResult As IntPtr) As IntPtr
     Public Declare Auto Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Boolean
     Public Declare Auto Function PostThreadMessage Lib "user32" Alias "PostThreadMessageA" (ByVal threadid As Integer, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
     Public Declare Function ChangeWindowMessageFilter Lib "user32.dll" (ByVal message As Integer, ByVal dwFlag As Integer) As Integer
-    Public Declare Function IsWindow Lib "user32" (ByVal hwnd As IntPtr) As Integer
     Public Const MSGFLT_ADD = 1
     ' Type of message filtering to perform.
     Public Const SMTO_ABORTIFHUNG = 2
@@ -55,8 +53,6 @@ Public Class ipc_messaging
     ByVal hwnd As IntPtr, _
     ByVal wMsgFilterMin As UInt32, _
     ByVal wMsgFilterMax As UInt32) As Integer
-    <SuppressUnmanagedCodeSecurity()>
-    Declare Function PeekMessage Lib "user32" Alias "PeekMessageA" (ByRef lpMsg As MSG, ByVal hwnd As IntPtr, ByVal wMsgFilterMin As UInt32, ByVal wMsgFilterMax As UInt32, ByVal wRemoveMsg As UInt32) As Integer
 
     <SuppressUnmanagedCodeSecurity()>
     Declare Function TranslateMessage Lib "user32" (ByRef lpMsg As MSG) As Integer
@@ -65,7 +61,7 @@ Public Class ipc_messaging
     Declare Function DispatchMessage Lib "user32" Alias "DispatchMessageA" (ByRef lpMsg As MSG) As Integer
 
     Public Delegate Sub _ipc_process_request()
-    Public main_thread_dispatch As Dispatcher
+    Public main_thread_dispatch As Control
     Public main_thread_id As Integer
     Public mt As Thread
     Public terminated As Integer
@@ -83,7 +79,8 @@ Public Class ipc_messaging
 
         Try
             Me.IsServer = IsServer
-            main_thread_dispatch = Dispatcher.CurrentDispatcher
+            main_thread_dispatch = New Control
+            main_thread_dispatch.CreateControl()
             main_thread_id = Thread.CurrentThread.ManagedThreadId
 
 

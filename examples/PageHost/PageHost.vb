@@ -1,0 +1,55 @@
+Imports System.Threading
+
+''' <summary>
+''' The web page's part: holds the controller in a form as a page does, sets Controlname from the
+''' command line, then calls the controller's public method named on each line of standard input
+''' ("Method|arg1|arg2"; "Name=value" sets a property) and prints each result.
+''' </summary>
+Module PageHost
+    Private page As Form
+    Private controller As TALVINORController
+
+    <STAThread>
+    Sub Main(ByVal args() As String)
+        page = New Form With {.Text = "Page", .Width = 800, .Height = 600}
+        AddHandler page.Shown, Sub() Start(args)
+        Application.Run(page)
+    End Sub
+
+    Private Sub Start(ByVal args() As String)
+        ' The form is already shown, so the controller is visible as it is added.
+        controller = New TALVINORController
+        page.Controls.Add(controller)
+        If args.Length > 0 Then controller.Controlname = args(0)
+        Dim reader As New Thread(AddressOf ReadCommands)
+        reader.IsBackground = True
+        reader.Start()
+    End Sub
+
+    Private Sub ReadCommands()
+        Dim line As String = Console.ReadLine()
+        While line IsNot Nothing
+            Dim command As String = line
+            Console.WriteLine(CStr(page.Invoke(Function() Run(command))))
+            line = Console.ReadLine()
+        End While
+        page.Invoke(Sub() page.Close())
+    End Sub
+
+    Private Function Run(ByVal line As String) As String
+        Try
+            Dim eq As Integer = InStr(line, "=")
+            If eq > 0 AndAlso (InStr(line, "|") = 0 OrElse eq < InStr(line, "|")) Then
+                CallByName(controller, Left(line, eq - 1), CallType.Let, Mid(line, eq + 1))
+                Return "OK"
+            End If
+            Dim parts() As String = Split(line, "|")
+            Dim args(parts.Length - 2) As Object
+            Array.Copy(parts, 1, args, 0, args.Length)
+            Dim result As Object = CallByName(controller, parts(0), CallType.Method, args)
+            Return If(result Is Nothing, "OK", CStr(result))
+        Catch ex As Exception
+            Return "ERROR: " & If(ex.InnerException, ex).Message
+        End Try
+    End Function
+End Module
