@@ -469,10 +469,9 @@ namespace TALVINORGoogle
             // update the contacts.
             if (TALVINORUpdateContacts.Count > 0)
             {
-                bool updated = false;
-
                 foreach (Dictionary<string, string> pcrc in TALVINORUpdateContacts)
                 {
+                    bool updated = false;
                     bool has_home = false, has_mobile = false, has_fax = false, has_work_phone = false;
                     bool contactUpdated = false;
 
@@ -488,17 +487,14 @@ namespace TALVINORGoogle
                     // if this sync is happening on a contact update, ignore sync if its the first one 
                     foreach (ExtendedProperty exp in ContactToUpdate.ExtendedProperties)
                     {
-                        // updated is declared outside the loop and is never reset. Once one
-                        // contact carries this rollup, it stays true for every later contact in
-                        // the list.
+                        // updated is set for this contact only, when it carries this rollup.
                         if (exp.Name == "rollup" && exp.Value == rollupCode)
                         {
                             updated = true;
                         }
                     }
 
-                    // TimeSpan.Seconds is only the 0–59 seconds component. A gap of 1 minute 5
-                    // seconds yields 5 and does not pass the test, while a gap of 15 seconds does.
+                    // The whole gap counts: copies more than 10 seconds apart are compared.
                     TimeSpan ts = ContactToUpdate.Updated - talvinorContact.Updated;
 
                     ExtensionCollection<PhoneNumber> new_phone_numbers = new ExtensionCollection<PhoneNumber>();
@@ -506,7 +502,7 @@ namespace TALVINORGoogle
                     // The existing numbers are only compared when the times differ and the rollup
                     // matches. Otherwise every has_* flag stays false, and any non-empty server
                     // number is added below.
-                    if (Math.Abs(ts.Seconds) > 10 & updated)
+                    if (Math.Abs(ts.TotalSeconds) > 10 & updated)
                     {
                         // update the google contact with contact information (phone numbers, email, etc)
                         foreach (PhoneNumber num in ContactToUpdate.Phonenumbers)
@@ -516,8 +512,8 @@ namespace TALVINORGoogle
                             {
                                 has_home = true;
 
-                                // A changed value adds a new PhoneNumber instead of editing the
-                                // existing one. The original entry stays in Phonenumbers.
+                                // A changed value adds a new PhoneNumber in place of the existing
+                                // one.
                                 if (pcrc["phone"] == num.Value)
                                 {
                                     new_phone_numbers.Add(num);
@@ -629,8 +625,8 @@ namespace TALVINORGoogle
                         }
                     }
 
-                    // The numbers are appended to the contact's existing list. Unchanged numbers
-                    // that were kept in new_phone_numbers are therefore added a second time.
+                    // new_phone_numbers replaces the contact's list: kept, changed and added numbers.
+                    ContactToUpdate.Phonenumbers.Clear();
                     foreach (PhoneNumber num in new_phone_numbers)
                     {
                         ContactToUpdate.Phonenumbers.Add(num);
@@ -742,7 +738,7 @@ namespace TALVINORGoogle
 
             // An empty group id means this run just created the group, so the id comes from
             // _talvinorGroup. That object is set only by CreateTALVINORContactGroup.
-            if (_talvinorGroupId == "")
+            if (string.IsNullOrEmpty(_talvinorGroupId))
             {
                 talvinorGroup.HRef = _talvinorGroup.Id;
             }
