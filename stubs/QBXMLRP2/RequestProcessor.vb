@@ -39,8 +39,7 @@ Public Class RequestProcessor
         connected = False
     End Sub
 
-    ' Answers each request of the message set in turn; with onError="stopOnError" the first error
-    ' ends the set.
+    ' Answers each request of the message set in turn.
     Public Function ProcessRequest(ByVal ticket As String, ByVal inputRequest As String) As String
         If ticket Is Nothing OrElse ticket <> Me.ticket Then Throw New COMException("The ticket is not that of an open session")
         Dim rq As New XmlDocument
@@ -51,7 +50,6 @@ Public Class RequestProcessor
         For Each request As XmlElement In msgs.SelectNodes("*")
             Dim kind As String = request.Name.Substring(0, request.Name.Length - 2)
             Dim answer As XmlElement = rsMsgs.AppendChild(rs.CreateElement(kind & "Rs"))
-            If request.HasAttribute("requestID") Then answer.SetAttribute("requestID", request.GetAttribute("requestID"))
             Try
                 For Each ret As XmlElement In Run(kind, request)
                     answer.AppendChild(rs.ImportNode(ret, True))
@@ -63,7 +61,6 @@ Public Class RequestProcessor
                 End If
             Catch ex As QBError
                 Status(answer, ex.Code, "Error", ex.Message)
-                If msgs.GetAttribute("onError") = "stopOnError" Then Exit For
             End Try
         Next
         Return "<?xml version=""1.0"" ?>" & rs.OuterXml
