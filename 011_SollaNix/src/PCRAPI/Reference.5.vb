@@ -640,6 +640,9 @@ Namespace PCRAPI
         
         '''<remarks/>
         PDF
+        
+        '''<remarks/>
+        Original
     End Enum
     
     '''<remarks/>
