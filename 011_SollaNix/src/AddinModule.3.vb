@@ -84,7 +84,7 @@ Partial Public Class AddinModule
                 ' later ticks.
                 If Not processed_ui_events Then
                     Try
-                        olProxy.ProcessInvoke()
+                        Outlook_Proxy.olProxy.ProcessInvoke()
                     Catch
                         Call Log_Error("")
                     End Try

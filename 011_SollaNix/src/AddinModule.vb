@@ -98,17 +98,11 @@ Partial Public Class AddinModule
 
     'Callback delegates that are used to handle keyboard and window messages
     <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.FunctionPtr)>
-    Dim _KeyboardCallback As KeyboardCallbackDelegate
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.FunctionPtr)>
     Dim _WndProcCallback As WndProcCallbackDelegate
     <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.FunctionPtr)>
     Dim _WndProcCallbackRet As WndProcCallbackRetDelegate
     <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.FunctionPtr)>
     Dim _GetMsgCallback As GetMsgCallbackDelegate
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.FunctionPtr)>
-    Dim _OldWndProc As WndProcDelegate
-    <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.FunctionPtr)>
-    Dim _WndProc As WndProcDelegate
 
     Private explorer_locked As Boolean
     Private inspector_locked As Boolean

@@ -1383,7 +1383,7 @@ Module BGThread
 
                         ' Only the rejected sets are released here. On Exit Do the last restricted
                         ' set stays open for the walk below.
-                        ReleaseComWrapper(items)
+                        Extensions.ReleaseComWrapper(items)
                         Sleep(1000)
                     Loop
 
@@ -1452,7 +1452,7 @@ Module BGThread
                         End Try
 
                         'Release com wrapper
-                        ReleaseComWrapper(item)
+                        Extensions.ReleaseComWrapper(item)
 
                         'Another, and check for termination
                         f += 1
@@ -1464,8 +1464,8 @@ Module BGThread
                     Loop
 
                     'Release com wrappers
-                    ReleaseComWrapper(items)
-                    ReleaseComWrapper(folder)
+                    Extensions.ReleaseComWrapper(items)
+                    Extensions.ReleaseComWrapper(folder)
                 Catch
                     Log_Error()
                 End Try
@@ -1542,7 +1542,7 @@ Module BGThread
                                 sync_End = sync_Start.AddSeconds(period_seconds / 2)
                             End If
                         End If
-                        ReleaseComWrapper(items)
+                        Extensions.ReleaseComWrapper(items)
                         Sleep(1000)
                     Loop
 
@@ -1666,7 +1666,7 @@ Module BGThread
 ' Skipped items jump here, so their wrapper is still released and the walk goes on.
 continue_loop_block:
                         'Release com wrapper
-                        ReleaseComWrapper(item)
+                        Extensions.ReleaseComWrapper(item)
 
                         'Check for termination
                         f += 1
@@ -1676,8 +1676,8 @@ continue_loop_block:
                     Loop
 
                     'Release com wrappers
-                    ReleaseComWrapper(items)
-                    ReleaseComWrapper(folder)
+                    Extensions.ReleaseComWrapper(items)
+                    Extensions.ReleaseComWrapper(folder)
                 Catch
                     Log_Error()
                 End Try
@@ -1766,7 +1766,7 @@ continue_loop_block:
                                         Log_Error()
                                     End Try
 
-                                    ReleaseComWrapper(item)
+                                    Extensions.ReleaseComWrapper(item)
                                 End If
 
                                 deletes += 1
@@ -1780,7 +1780,7 @@ continue_loop_block:
                     Loop
 
                     'Release com wrapper
-                    ReleaseComWrapper(folder)
+                    Extensions.ReleaseComWrapper(folder)
 
                 Catch
                     Log_Error()
@@ -1894,7 +1894,7 @@ continue_loop_block:
                                     End If
                                 End If
                                 ' The wrapper is released whether or not an item was found.
-                                ReleaseComWrapper(item)
+                                Extensions.ReleaseComWrapper(item)
 
                                 tally += 1
                                 Sleep(SLEEP_THROTTLE_PER_ITEM)
@@ -1907,7 +1907,7 @@ continue_loop_block:
                     Loop
 
                     'Release com wrapper
-                    ReleaseComWrapper(folder)
+                    Extensions.ReleaseComWrapper(folder)
 
                 Catch
                     Log_Error()
@@ -2139,14 +2139,14 @@ continue_loop_block:
                                         End Using
                                     End If
 
-                                    ReleaseComWrapper(osEx)
+                                    Extensions.ReleaseComWrapper(osEx)
                                     DoEvents(True, 0)
                                 Next
                                 RET.Append("</EXCEPTIONS>")
                             End If
-                            ReleaseComWrapper(ex)
+                            Extensions.ReleaseComWrapper(ex)
 
-                            ReleaseComWrapper(rp)
+                            Extensions.ReleaseComWrapper(rp)
                             RET.Append("</RECURRING>")
                         End If
 
@@ -2209,7 +2209,7 @@ continue_loop_block:
                     End If
                 End If
 
-                Dim itm As AppointmentItem = Item.Item
+                Dim itm As Microsoft.Office.Interop.Outlook.AppointmentItem = Item.Item
                 Using comp As New AppointmentComposer(itm, False)
                     Update_Outlook_Items_From_XML2(comp, XMLData, connection_offset)
                 End Using
@@ -2360,7 +2360,7 @@ continue_loop_block:
                             target_date = target_date.AddHours(itm.Start.Hour).AddMinutes(itm.Start.Minute).AddSeconds(itm.Start.Second)
 
                             Dim field_diff_detected As Boolean = False
-                            Dim exItem As AppointmentItem = Nothing
+                            Dim exItem As Microsoft.Office.Interop.Outlook.AppointmentItem = Nothing
 
                             'find existing if it exists
                             Dim exs As Exceptions = rp.Exceptions
@@ -2377,13 +2377,13 @@ continue_loop_block:
                                     'assume for now that if the modified time is the exact same from TALVINOR, then it must have been saved during an initial save to TALVINOR
                                     field_diff_detected = CompareTALVINORAndOutlookLastModified(CVDate(SimpleXML.ParseXMLEx("Modified", XMLData)), exItem.LastModificationTime, connection_offset)
 
-                                    ReleaseComWrapper(e)
+                                    Extensions.ReleaseComWrapper(e)
                                     Exit For
                                 End If
-                                ReleaseComWrapper(e)
+                                Extensions.ReleaseComWrapper(e)
                                 DoEvents(True, 0)
                             Next
-                            ReleaseComWrapper(exs)
+                            Extensions.ReleaseComWrapper(exs)
 
                             'if a new exception must be added...
                             If exItem Is Nothing Then
@@ -2413,7 +2413,7 @@ continue_loop_block:
                                     End If
                                 End If
 
-                                ReleaseComWrapper(exItem)
+                                Extensions.ReleaseComWrapper(exItem)
                             End If
 
                             n += 1
@@ -2421,7 +2421,7 @@ continue_loop_block:
                             If n > 100 Then Exit Do
                         Loop
                     End If
-                    ReleaseComWrapper(rp)
+                    Extensions.ReleaseComWrapper(rp)
                 End If
 
 

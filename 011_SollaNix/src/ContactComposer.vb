@@ -271,7 +271,7 @@ Class ContactComposer
         Dim new_candidate_id As String = ""
         ' Data_Transfer level 2 permits this direction only. Level 3 permits only the
         ' Outlook-to-database direction. Administrator level 1 permits both.
-        If get_User_Security(UserSecurityList.Data_Transfer) = 1 Or get_User_Security(UserSecurityList.Data_Transfer) = 2 Or get_User_Security(UserSecurityList.Administrator) = 1 Then
+        If User_Security(UserSecurityList.Data_Transfer) = 1 Or User_Security(UserSecurityList.Data_Transfer) = 2 Or User_Security(UserSecurityList.Administrator) = 1 Then
             Try
                 new_candidate_id = Candidate_Id
                 If Len(new_candidate_id) = 0 Then new_candidate_id = LookupTALVINORCandidateByEmail()
@@ -309,7 +309,7 @@ Class ContactComposer
         Dim new_company_id As String = ""
         ' Requires Data_Transfer 1 or 3, or Administrator 1. Level 2 users cannot push to the
         ' database.
-        If get_User_Security(UserSecurityList.Data_Transfer) = 1 Or get_User_Security(UserSecurityList.Data_Transfer) = 3 Or get_User_Security(UserSecurityList.Administrator) = 1 Then
+        If User_Security(UserSecurityList.Data_Transfer) = 1 Or User_Security(UserSecurityList.Data_Transfer) = 3 Or User_Security(UserSecurityList.Administrator) = 1 Then
             Try
                 If Len(UID) = 0 Then UID = connection_config(current_connection_offset).UID
                 Dim idx As Integer = Get_Connection_Offset(UID)
@@ -332,7 +332,7 @@ Class ContactComposer
     End Function
     Public Function Copy_ContactToTALVINORCandidate(Optional first_time_synced As Boolean = False) As String
         Dim new_candidate_id As String = ""
-        If get_User_Security(UserSecurityList.Data_Transfer) = 1 Or get_User_Security(UserSecurityList.Data_Transfer) = 3 Or get_User_Security(UserSecurityList.Administrator) = 1 Then
+        If User_Security(UserSecurityList.Data_Transfer) = 1 Or User_Security(UserSecurityList.Data_Transfer) = 3 Or User_Security(UserSecurityList.Administrator) = 1 Then
             Try
                 Dim idx As Integer = Get_Connection_Offset(UID)
                 ' The user is told when the contact's database is not among the configured
@@ -819,7 +819,7 @@ Class ContactComposer
             If disposing Then
             End If
 
-            Try : ReleaseComWrapper(oContact) : Catch ex As Exception : Error_Logging.Log_Error("") : End Try
+            Try : Extensions.ReleaseComWrapper(oContact) : Catch ex As Exception : Error_Logging.Log_Error("") : End Try
         End If
         Me.disposedValue = True
     End Sub

@@ -494,7 +494,7 @@ Public Class DragDropForm
                         End If
                     End If
                     ' Every selected item is released here, including items that are not mail.
-                    ReleaseComWrapper(itm)
+                    Extensions.ReleaseComWrapper(itm)
                 Next
             End Using
         Catch ex As Exception

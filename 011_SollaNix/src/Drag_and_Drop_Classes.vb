@@ -106,7 +106,7 @@ Public Class DragDropData
     Public Sub ClearOutlookSelection()
         Try
             If _outlookExplorer IsNot Nothing Then
-                If Globals.OutlookVersion >= eOolVERSION.v2010 Then
+                If Globals.OutlookVersion >= OUTLOOK_VERSION.OUTLOOK2010 Then
                     _outlookExplorer.ClearSelection()
                 Else
                     'well this seems redundant but for versions of outlook < 2010 selection clearing doesn't seem to happen until you do this next line.

@@ -14,7 +14,7 @@ Module Error_Logging
             End If
             '/******** Adding in override to handle Exchange Server Offline *******/  
             If Err.Number = -2147221227 Then
-                MsgBox("Error " & Err.Number & ": " & Err.Description, vbSetForeground, "Your Exchange Server May Be Offline.")
+                MsgBox("Error " & Err.Number & ": " & Err.Description, MsgBoxStyle.MsgBoxSetForeground, "Your Exchange Server May Be Offline.")
             ElseIf LOGGING_ENABLED Then
                 Dim err_string As String
                 If ex IsNot Nothing Then
@@ -27,7 +27,7 @@ Module Error_Logging
                            If(log_text = "", "", "MESSAGE: " & vbNewLine & log_text & vbNewLine)
                 End If
                 If LOGGING_MSGBOX Then
-                    MsgBox(err_string, vbSetForeground, "Error Trace")
+                    MsgBox(err_string, MsgBoxStyle.MsgBoxSetForeground, "Error Trace")
                 Else
                     System.IO.File.AppendAllText(apppath & "\SollaNix.log", this_app_version & " - " & Now & vbNewLine &
                                                  err_string & "-----------------------------" & vbNewLine)

@@ -23,6 +23,7 @@ Module Extensions
     ''' Off the main thread the release is handed to COMRelease_Dispatch instead of being done here.
     ''' Every failure is swallowed.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Sub ReleaseComWrapper(ByRef obj As Object)
         If obj Is Nothing Then Exit Sub
         If Not AssertMainThread() Then
@@ -69,13 +70,13 @@ Module Extensions
     ''' The ANSI entry points are bound explicitly; ExactSpelling stops the runtime from looking for
     ''' other name variants.
     ''' </summary>
-    <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="PeekMessageA", ExactSpelling:=True, SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi), Security.SuppressUnmanagedCodeSecurity> Public Function PeekMessage(ByRef lpMsg As MSG, ByVal hwnd As IntPtr, ByVal wMsgFilterMin As UInt32, ByVal wMsgFilterMax As UInt32, ByVal wRemoveMsg As UInt32) As Int32
+    <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="PeekMessageA", ExactSpelling:=True, SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi), System.Security.SuppressUnmanagedCodeSecurity> Public Function PeekMessage(ByRef lpMsg As MSG, ByVal hwnd As IntPtr, ByVal wMsgFilterMin As UInt32, ByVal wMsgFilterMax As UInt32, ByVal wRemoveMsg As UInt32) As Int32
     End Function
 
-    <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="TranslateMessage", ExactSpelling:=True, SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi), Security.SuppressUnmanagedCodeSecurity> Public Function TranslateMessage(ByRef lpMsg As MSG) As Int32
+    <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="TranslateMessage", ExactSpelling:=True, SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi), System.Security.SuppressUnmanagedCodeSecurity> Public Function TranslateMessage(ByRef lpMsg As MSG) As Int32
     End Function
 
-    <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="DispatchMessageA", ExactSpelling:=True, SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi), Security.SuppressUnmanagedCodeSecurity> Public Function DispatchMessage(ByRef lpMsg As MSG) As Int32
+    <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="DispatchMessageA", ExactSpelling:=True, SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi), System.Security.SuppressUnmanagedCodeSecurity> Public Function DispatchMessage(ByRef lpMsg As MSG) As Int32
     End Function
 
     ''' <summary>
@@ -100,6 +101,7 @@ Module Extensions
     ''' Appends only when no equal element exists, using Array.IndexOf equality. The source must not
     ''' be Nothing, since Array.IndexOf throws on it.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Sub AddUnique(Of T)(ByRef source() As T, value As T)
 
         'IF ITEM ALREADY EXISTS IN THE ARRAY DO NOT DO ANYTHING
@@ -117,6 +119,7 @@ Module Extensions
     ''' Removes the element at offset and shrinks the array by one, e.g. {a,b,c} at 1 gives {a,c}.
     ''' An offset past the end leaves the array unchanged. A negative offset makes Array.Copy throw.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Sub Remove(Of T)(ByRef source() As T, offset As Integer)
         If offset > UBound(source) Then Exit Sub
         Dim tgt(UBound(source) - 1) As T
@@ -128,6 +131,7 @@ Module Extensions
     ''' <summary>
     ''' Removes only the first element equal to value; later duplicates stay.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Sub Remove(Of T)(ByRef source() As T, value As T)
         Dim offset = Array.IndexOf(source, value)
         If offset = -1 Then Exit Sub
@@ -177,6 +181,7 @@ Module Extensions
     ''' Returns the value of the first matching field, or "" when there is no match or source is
     ''' Nothing.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Function Field(source() As PCRAPI.CompanyField, FieldName As PCRAPI.CompanyFieldList) As String
         Field = ""
         For cnt = 0 To UBound(source)
@@ -191,6 +196,7 @@ Module Extensions
     ''' Overwrites the first matching field, otherwise appends a new one. ReDim Preserve also
     ''' creates the array when source is Nothing.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Sub Field(ByRef source() As PCRAPI.CompanyField, FieldName As PCRAPI.CompanyFieldList, FieldValue As String)
         For cnt = 0 To UBound(source)
             If source(cnt).FieldName = FieldName Then
@@ -216,6 +222,7 @@ Module Extensions
             End If
         Next
     End Sub
+    <System.Runtime.CompilerServices.Extension>
     Public Function Field(source() As PCRAPI.CandidateField, FieldName As PCRAPI.CandidateFieldList) As String
         Field = ""
         For cnt = 0 To UBound(source)
@@ -225,6 +232,7 @@ Module Extensions
             End If
         Next
     End Function
+    <System.Runtime.CompilerServices.Extension>
     Public Sub Field(ByRef source() As PCRAPI.CandidateField, FieldName As PCRAPI.CandidateFieldList, FieldValue As String)
         For cnt = 0 To UBound(source)
             If source(cnt).FieldName = FieldName Then
@@ -273,6 +281,7 @@ Module Extensions
 
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Public Function Left(ByVal str As String, ByVal length As Integer) As String
         Return Microsoft.VisualBasic.Strings.Left(str, length)
     End Function
@@ -284,6 +293,7 @@ Module Extensions
     ''' <summary>
     ''' Any failure in the join, such as a non-string element, yields "".
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Function Join(SourceArray As Object(), Optional Delimiter As String = " ") As String
         Try
             Return Strings.Join(SourceArray, Delimiter)
@@ -314,10 +324,12 @@ Module Extensions
     '''   converts a date well formed date string to a date 
     ''' </summary>
     ''' <returns>date data type fixed</returns>
+    <System.Runtime.CompilerServices.Extension>
     Public Function CVDate(dte As String) As Date
         ' CDate parses with the current culture and throws on text it cannot read.
         Return CDate(dte)
     End Function
+    <System.Runtime.CompilerServices.Extension>
     Public Function CVDate(dte As Date) As Date
         Return dte
     End Function
@@ -325,6 +337,7 @@ Module Extensions
     ''' OLE Automation date: the whole part counts days and the fraction is the time of day, so .5
     ''' is noon.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Function CVDate(dte As Double) As Date
         Return Date.FromOADate(dte)
     End Function
@@ -372,6 +385,7 @@ Module Extensions
     ''' Code page 1252 cannot hold every character; unmappable ones are replaced, so a round trip
     ''' through GetString can change the text. A Nothing input gives an empty array.
     ''' </summary>
+    <System.Runtime.CompilerServices.Extension>
     Public Function GetBytes(str As String) As Byte()
         Try
             Return System.Text.Encoding.GetEncoding(1252).GetBytes(str)
@@ -380,6 +394,7 @@ Module Extensions
         End Try
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Public Function GetString(bytes As Byte()) As String
         Try
             Return System.Text.Encoding.GetEncoding(1252).GetString(bytes)
@@ -407,6 +422,7 @@ Module Extensions
 
     'YES THIS LOOKS DUMB BUT AT SOME STAGE YOU MAY HAVE TO EXPAND THIS TO DO MORE
     'FOR EXAMPLE ARE THERE ANY CHARACTERS WHICH ARE CAUSING SQL CONSTRAINT ERRORS
+    <System.Runtime.CompilerServices.Extension>
     Public Function FixWord(ByVal sqlstr As String) As String
         ' Doubles single quotes for use inside a quoted SQL literal, e.g. O'Brien becomes
         ' O''Brien. No other character is changed.
@@ -671,6 +687,7 @@ Module Extensions
         Return retval
     End Function
 
+    <System.Runtime.CompilerServices.Extension>
     Public Function CleanFilename(Filename As String) As String
         If Filename Is Nothing Then Return Nothing
         ' Drops characters Windows forbids in file names and any leading dots, e.g. "..a:b?.txt"

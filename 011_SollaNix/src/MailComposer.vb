@@ -778,6 +778,14 @@ Imports System.Runtime.Serialization
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Opens the mail in its own window. From then on it counts as displayed, so its To, CC and
+    ''' BCC are synchronized (SynchronizeTOCCBCC).
+    ''' </summary>
+    Sub Display()
+        oMail.Display()
+        displayed = True
+    End Sub
     Function ResolveAll() As Boolean
         Dim ret As Boolean = False
 

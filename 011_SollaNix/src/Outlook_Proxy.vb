@@ -845,7 +845,7 @@ Friend Class Outlook_Proxy
 
                 ' The item is released once. Later calls skip this because disposedValue is
                 ' already True.
-                ReleaseComWrapper(Me.i)
+                Extensions.ReleaseComWrapper(Me.i)
             End If
             Me.disposedValue = True
         End Sub

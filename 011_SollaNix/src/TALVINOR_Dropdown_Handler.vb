@@ -575,10 +575,10 @@ Class TALVINOR_Dropdown_Handler
                         ' URL-encoded. Every tag below follows the same split.
                         replacement = If(Navigation_type = NAVTYPE.POST, HttpUtility.HtmlEncode(Record_Id), HttpUtility.UrlEncode(Record_Id))
                     Case "PREF11"
-                        Dim x As Integer = get_User_Preferences(PCRAPI.UserPreferenceList.Use_Titles_Table_instead_of_On_The_Fly_Titles_Dropdown_Box)
+                        Dim x As Integer = User_Preferences(PCRAPI.UserPreferenceList.Use_Titles_Table_instead_of_On_The_Fly_Titles_Dropdown_Box)
                         replacement = If(Navigation_type = NAVTYPE.POST, HttpUtility.HtmlEncode(x), HttpUtility.UrlEncode(x))
                     Case "SEC2"
-                        Dim x As Integer = get_User_Security(PCRAPI.UserSecurityList.Companies)
+                        Dim x As Integer = User_Security(PCRAPI.UserSecurityList.Companies)
                         replacement = If(Navigation_type = NAVTYPE.POST, HttpUtility.HtmlEncode(x), HttpUtility.UrlEncode(x))
                     Case "CONTROLSVERSION"
                         Dim x = connection_config(connection_offset).cred_web.ControlsVersion

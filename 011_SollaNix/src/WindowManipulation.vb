@@ -25,13 +25,14 @@ Module WindowManipulation
     End Function
 
     <SuppressUnmanagedCodeSecurity()> Private Declare Function IsWindowVisible Lib "user32" (ByVal hwnd As IntPtr) As Integer
-    <SuppressUnmanagedCodeSecurity()> Private Declare Function GetParent Lib "user32" (ByVal hwnd As IntPtr) As Integer
+    <SuppressUnmanagedCodeSecurity()> Public Declare Function GetParent Lib "user32" (ByVal hwnd As IntPtr) As Integer
+    <SuppressUnmanagedCodeSecurity()> Public Declare Function SetParent Lib "user32" (ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As IntPtr
     ''' <summary>
     ''' -1 marks "no window found" throughout this module.
     ''' </summary>
     Public INVALID_HANDLE_VALUE As IntPtr = -1
     Public App_HWND As IntPtr = INVALID_HANDLE_VALUE
-    <SuppressUnmanagedCodeSecurity()> Private Declare Function SetWindowPos Lib "user32" (ByVal hwnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As UInteger) As Integer
+    <SuppressUnmanagedCodeSecurity()> Public Declare Function SetWindowPos Lib "user32" (ByVal hwnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As UInteger) As Integer
     Private Const SWP_NOSIZE As Integer = &H1
     Private Const SWP_NOMOVE As Integer = &H2
     Private Const SWP_NOACTIVATE As Integer = &H10

@@ -160,7 +160,7 @@ Partial Class frmConfiguration
         Dim m_objNS As Microsoft.Office.Interop.Outlook.NameSpace = OlApp.Session
         Dim objStore As Microsoft.Office.Interop.Outlook.Store = m_objNS.DefaultStore
         Dim store_name As String = objStore.DisplayName
-        ReleaseComWrapper(objStore)
+        Extensions.ReleaseComWrapper(objStore)
         Try
             cb.Items.Add(store_name)
         Catch
@@ -177,14 +177,14 @@ Partial Class frmConfiguration
                         cb.Items.Add(objStore.DisplayName)
                     End If
                 End If
-                ReleaseComWrapper(objStore)
+                Extensions.ReleaseComWrapper(objStore)
             Catch
                 ' an object in this collection can be nothing under some
                 ' circumstances.  Just ignore it.
                 Log_Error("")
             End Try
         Next
-        ReleaseComWrapper(m_objNS)
+        Extensions.ReleaseComWrapper(m_objNS)
     End Sub
     Private Sub Init_MailTaggingCategory()
 
@@ -243,7 +243,7 @@ Partial Class frmConfiguration
             Next
 
             'Release COM references - this must be done during cleanup, because every call to the Outlook object model adds a reference to the RCW, regardless of how the object was implemented.  Calling Marshal.ReleaseComObject() is the way to clean up the COM references in order to shut down the underlying COM object.
-            ReleaseComWrapper(Session)
+            Extensions.ReleaseComWrapper(Session)
 
 
             For i = 0 To cs.Count - 1
@@ -282,7 +282,7 @@ Partial Class frmConfiguration
                 If Len(config.setCategory) > 0 AndAlso exchangeCategory.Name = config.setCategory Then default_category = exchangeCategory.Name
             Next
             'Release COM references - this must be done during cleanup, because every call to the Outlook object model adds a reference to the RCW, regardless of how the object was implemented.  Calling Marshal.ReleaseComObject() is the way to clean up the COM references in order to shut down the underlying COM object.
-            ReleaseComWrapper(Session)
+            Extensions.ReleaseComWrapper(Session)
 
             If Len(default_category) > 0 Then
                 cb.SelectedItem = default_category
@@ -371,7 +371,7 @@ Partial Class frmConfiguration
             Using omail As New MailComposer(eMAIL_USAGE.NONE)
                 omail.Subject = "SollaNix Log"
                 omail.Add_Attachment(apppath & "\SollaNix.log", "", "")
-                omail.Add_Recipient(MailComposer.eRECIPIENT_TYPE.TO, "", tbEmailSupport.Text, "", False, False, False)
+                omail.Add_Recipient(MailComposer.eRECIPIENT_TYPE.RECIPIENT_TO, "", tbEmailSupport.Text, "", False, False, False)
                 omail.HtmlBody = "Attached is the PCRecruiter Outlook log"
                 omail.Post_Action = ePOST_PROCESSING.NONE
                 omail.oMail.Send()
@@ -763,7 +763,7 @@ Partial Class frmConfiguration
         Dim oMail = DirectCast(OlApp.CreateItem(OlItemType.olMailItem), MailItem)
         oMail.ShowCategoriesDialog()
         oMail.Close(OlInspectorClose.olSave)
-        ReleaseComWrapper(oMail)
+        Extensions.ReleaseComWrapper(oMail)
     End Sub
 
     Private Sub TabControl1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl1.SelectedIndexChanged

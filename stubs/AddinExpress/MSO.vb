@@ -215,6 +215,12 @@ Namespace AddinExpress.MSO
             MyBase.New(container)
         End Sub
         Public Property InsertBeforeIdMso As String
+        ''' <summary>Whether the tab was last brought to the front.</summary>
+        Public ReadOnly Property Active As Boolean
+
+        Public Sub Activate()
+            _Active = True
+        End Sub
     End Class
 
     Public Class ADXRibbonGroup
