@@ -1,0 +1,64 @@
+Imports System.IO
+Imports System.ServiceModel.Channels
+Imports Xunit
+
+' 011's helpers: address splitting, the XML scanner, phone numbers, the disk queue and the gzip
+' encoding of the SOAP binding.
+Public Class AddinTests
+
+    <Fact>
+    Public Sub SeperateEmailKeepsAddressesOrNames()
+        Const list As String = "John Smith <john@x.com>; jane@y.org"
+        Assert.Equal("john@x.com,jane@y.org", SollaNix.Email_Addresses.Seperate_Email(list, ","))
+        Assert.Equal("""John Smith"" <john@x.com>,jane@y.org", SollaNix.Email_Addresses.Seperate_Email(list, ",", True))
+        Assert.Equal("a@b.com", SollaNix.Email_Addresses.Seperate_Email("a@b.com, c@d.com", ",", False, True))
+        Assert.Equal("", SollaNix.Email_Addresses.Seperate_Email("no address here", ","))
+    End Sub
+
+    <Fact>
+    Public Sub ParseXMLExReadsElementsAndAttributes()
+        Const packet As String = "<form_letter company_id=""7"">FL1</form_letter><b>1</b><b>2</b>"
+        Assert.Equal("FL1", SollaNix.SimpleXML.ParseXMLEx("form_letter", packet))
+        Assert.Equal("7", SollaNix.SimpleXML.ParseXMLEx("form_letter", packet, "", "company_id"))
+        Assert.Equal("1", SollaNix.SimpleXML.ParseXMLEx("b", packet))
+        Assert.Equal("dflt", SollaNix.SimpleXML.ParseXMLEx("missing", packet, "dflt"))
+    End Sub
+
+    <Fact>
+    Public Sub PhoneNumbersCompareDigitsOnly()
+        Assert.True(SollaNix.PhoneNumbers.Compare("+1 (555) 010", "1555010"))
+        Assert.False(SollaNix.PhoneNumbers.Compare("555-0101", "555-0102"))
+    End Sub
+
+    <Fact>
+    Public Sub PQueueSurvivesARestartInOrder()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Try
+            Dim q As New SollaNix.PQueue(Of String)("test", folder)
+            q.Push("first")
+            Threading.Thread.Sleep(20)
+            q.Push("second")
+            Dim reopened As New SollaNix.PQueue(Of String)("test", folder)
+            Assert.Equal(2, reopened.Count)
+            Assert.Equal("first", reopened.Pop())
+            Assert.Equal(1, Directory.GetFiles(folder, "*.test.que").Length)
+        Finally
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GZipEncodingPacksTheEnvelopeAndReadsItBack()
+        Dim text As New TextMessageEncodingBindingElement With {.MessageVersion = MessageVersion.Soap11}
+        Dim encoder As MessageEncoder = New SollaNix.GZipMessageEncodingBindingElement(text).CreateMessageEncoderFactory().Encoder
+        Dim packed As New MemoryStream
+        encoder.WriteMessage(Message.CreateMessage(MessageVersion.Soap11, "urn:Logon", "hello"), packed)
+        Dim bytes() As Byte = packed.ToArray()
+        Assert.Equal(&H1F, CInt(bytes(0)))
+        Assert.Equal(&H8B, CInt(bytes(1)))
+        Assert.Equal("application/x-gzip", encoder.ContentType)
+        Dim back As Message = encoder.ReadMessage(New MemoryStream(bytes), Integer.MaxValue, encoder.ContentType)
+        Assert.Equal("urn:Logon", back.Headers.Action)
+        Assert.Equal("hello", back.GetBody(Of String)())
+    End Sub
+End Class
