@@ -19,6 +19,32 @@ Namespace Global
             End Set
         End Property
 
+        ''' <summary>Sets the time of day from a time (or date and time) text, keeping the date.</summary>
+        Public WriteOnly Property SetTimePart As Object
+            Set(ByVal value As Object)
+                If IsDate(value) Then m_date = m_date.Date + CDate(value).TimeOfDay
+            End Set
+        End Property
+
+        ' hh, nn and ss set the hour, minute and second, keeping the rest.
+        Public WriteOnly Property hh As Integer
+            Set(ByVal value As Integer)
+                m_date = New Date(m_date.Year, m_date.Month, m_date.Day, value, m_date.Minute, m_date.Second)
+            End Set
+        End Property
+
+        Public WriteOnly Property nn As Integer
+            Set(ByVal value As Integer)
+                m_date = New Date(m_date.Year, m_date.Month, m_date.Day, m_date.Hour, value, m_date.Second)
+            End Set
+        End Property
+
+        Public WriteOnly Property ss As Integer
+            Set(ByVal value As Integer)
+                m_date = New Date(m_date.Year, m_date.Month, m_date.Day, m_date.Hour, m_date.Minute, value)
+            End Set
+        End Property
+
         Public Function ToDouble() As Double
             If m_date = Nothing Then Return 0
             Return m_date.ToOADate()

@@ -396,4 +396,19 @@ skip_date_process:
         End If
     End Function
 
+    ''' <summary>
+    ''' Formats dte with the VB6 codes in fmt as US English writes it, whatever the visitor's locale:
+    ''' the parts stay in the order fmt gives, with "/" and ":" separators and English AM/PM, so
+    ''' Outlook filters and the server read it back the same way.
+    ''' </summary>
+    Function Format_Date_English(ByVal dte As Object, ByVal fmt As String) As String
+        Dim current As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Return Compatibility.VB6.Format(dte, fmt)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = current
+        End Try
+    End Function
+
 End Module

@@ -394,7 +394,7 @@ Err_Save_Doc:
 
         strErrorLog_Loc = CheckPath(GetTempDir()) & "\TALVINOROut_ErrLog.txt"
         Dim tmpdate As String
-        tmpdate = GetSetting("PCRecruiter", "Thin", "lastSync", "")
+        tmpdate = GetSetting("PCRecruiter", "Thin", "LastSync", "")
         If IsDate(tmpdate) Then
             oText1.Text = OutlookUtils.Format_Date(CDate(tmpdate), "m/d/yyyy h:nn:ss AM/PM")
         End If

@@ -5,7 +5,7 @@ Partial Public Class OUTLOOK
     Dim DeletedItems() As String
 
     Dim NewItems() As Object
-    Dim NewSync As Date2
+    Dim NewSync As New Date2
 
     Dim NewItemIndex As Integer
 
@@ -404,7 +404,7 @@ L0:
 
     End Function
 
-    Private Sub OUTLOOK_Load(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub OUTLOOK_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         On Error Resume Next
         CheckForIllegalCrossThreadCalls = False
         lblCopyright.Text = CopyrightNotice("Outlook Control")

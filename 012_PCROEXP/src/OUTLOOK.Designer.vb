@@ -3,6 +3,11 @@ Partial Class OUTLOOK
 
     Private components As System.ComponentModel.IContainer
 
+    Public Sub New()
+        InitializeComponent()
+        UserControl_Initialize()
+    End Sub
+
     Public ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents RichTextBox1 As System.Windows.Forms.RichTextBox
     Friend WithEvents Text4 As System.Windows.Forms.TextBox

@@ -1,15 +1,13 @@
 Imports Microsoft.VisualBasic
 Imports Microsoft.Win32
 Imports System
-Imports System.Web.UI
-Imports System.Web.UI.WebControls
 Imports System.Runtime.InteropServices
 Imports PCROEXP.ASYNCLIB
 Imports UfsCommFunc
 Imports System.Web
 Partial Public Class OUTLOOK
     Inherits System.Windows.Forms.UserControl
-    Dim fname() As String
+    Dim fname(26) As String
 
     Public Function Fetch_Record(ByRef GUID As String) As String
         Text4.Text = outlookurl & "/outlook1.exe?uid=" & Killspace(outlookdatabase) & _

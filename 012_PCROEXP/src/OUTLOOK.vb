@@ -156,18 +156,18 @@ Partial Public Class OUTLOOK
         Dim msg As String = ""
         ' Any error from parsing or from Outlook is passed over and the next statement runs.
         On Error Resume Next
-        alarm = ParseXML("ALARMS", helper.apstring, "", "")
+        alarm = ParseXML("ALARMS", apstring, "", "")
         ' Tasks flagged "H" are never written to the calendar.
         If (alarm = "H") Then Exit Sub
-        id = ParseXML("TASKID", helper.apstring, "", "")
-        ParseXML("USERID", helper.apstring, "", "")
-        dt.ToDate = ParseXML("DATE", helper.apstring, "", "")
+        id = ParseXML("TASKID", apstring, "", "")
+        ParseXML("USERID", apstring, "", "")
+        dt.ToDate = ParseXML("DATE", apstring, "", "")
 
-        st = ParseXML("TIME", helper.apstring, "", "")
-        ParseXML("TIME2", helper.apstring, "", "")
-        dur = ParseXML("DURATION", helper.apstring, "", "")
-        notes = ParseXML("NOTES", helper.apstring, "", "")
-        stext = ParseXML("SUBJECT", helper.apstring, "", "")
+        st = ParseXML("TIME", apstring, "", "")
+        ParseXML("TIME2", apstring, "", "")
+        dur = ParseXML("DURATION", apstring, "", "")
+        notes = ParseXML("NOTES", apstring, "", "")
+        stext = ParseXML("SUBJECT", apstring, "", "")
 
         MyItem = Nothing
         ' Looking up the PCRID user property makes a rerun update the existing appointment instead

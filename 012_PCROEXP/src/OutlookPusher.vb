@@ -158,13 +158,13 @@ Public Class OutlookPusher
             Dim str_homemobile As String = ParseXML("HOMEMOBILE", XMLData, "", "")
             Dim str_businessaddress1 As String = ParseXML("BUSINESSADDRESS1", XMLData, "", "")
             Dim str_businessaddress2 As String = ParseXML("BUSINESSADDRESS2", XMLData, "", "")
-            Dim str_businesscity As String = ParseXML("BUSINESSADDRESS2", XMLData, "", "")
+            Dim str_businesscity As String = ParseXML("BUSINESSCITY", XMLData, "", "")
             Dim str_businessstate As String = ParseXML("BUSINESSSTATE", XMLData, "", "")
             Dim str_businesszip As String = ParseXML("BUSINESSZIP", XMLData, "", "")
             Dim str_businessphone As String = ParseXML("BUSINESSPHONE", XMLData, "", "")
             Dim str_businessfax As String = ParseXML("BUSINESSFAX", XMLData, "", "")
             Dim str_notes As String = ParseXML("NOTES", XMLData, "", "")
-            Dim str_company As String = ParseXML("COMPANY", XMLData, "", "")
+            Dim str_company As String = ParseXML("COMPANYNAME", XMLData, "", "")
             outlook = CreateOutlookObject()
             myFolder = outlook.GetNamespace("MAPI").GetDefaultFolder(10)
             Try
@@ -312,12 +312,12 @@ Public Class OutlookPusher
                     dt.hh = Hour(CDate(str_taskstart))
                     dt.nn = Minute(CDate(str_taskstart))
                     dt.ss = Second(CDate(str_taskstart))
-                    appitem.Start = dt
+                    appitem.Start = dt.ToDate
                 Else
                     dt.hh = Hour(CDate(str_tasktime))
                     dt.nn = Minute(CDate(str_tasktime))
                     dt.ss = Second(CDate(str_tasktime))
-                    appitem.Start = dt
+                    appitem.Start = dt.ToDate
                 End If
                 If Len(str_duration) > 0 Then appitem.Duration = str_duration
                 appitem.save()

@@ -7,6 +7,27 @@ Partial Public Class OUTLOOK
 
     Private Const PROCESS_ALL_ACCESS As Integer = &H1F0FFF
 
+    ' Managed stand-ins for user32 FindWindow and GetWindowThreadProcessId and kernel32 OpenProcess
+    ' (no Win32 here): the windows are the running processes' main windows.
+    Private Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+        For Each p As Process In Process.GetProcesses()
+            If p.MainWindowTitle = lpWindowName Then Return p.MainWindowHandle.ToInt32()
+        Next
+        Return 0
+    End Function
+
+    Private Function GetWindowThreadProcessId(ByVal hwnd As Integer, ByRef lpdwProcessId As Integer) As Integer
+        For Each p As Process In Process.GetProcesses()
+            If hwnd <> 0 AndAlso p.MainWindowHandle.ToInt32() = hwnd Then lpdwProcessId = p.Id
+        Next
+        Return 0
+    End Function
+
+    Private Function OpenProcess(ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal dwProcessId As Integer) As Integer
+        If dwProcessId = 0 Then Return 0
+        Return Process.GetProcessById(dwProcessId).Handle.ToInt32()
+    End Function
+
 
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     'UPDATE APPOINTMENTS IN OUTLOOK   '##### D O N E ######################
