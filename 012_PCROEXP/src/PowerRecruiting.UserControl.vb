@@ -256,7 +256,7 @@ Partial Public Class OUTLOOK
                 ' Every "{\header" group, in any case, becomes "{\par", so header text is kept as
                 ' an ordinary paragraph.
                 strRTF = Replace(fileContents, "{\header", "{\par", 1, , vbTextCompare)
-                Me.RichTextBox1.Text = strRTF
+                Me.RichTextBox1.Rtf = strRTF
                 strText = Me.RichTextBox1.Text
 
                 Exit Select
@@ -308,7 +308,7 @@ Partial Public Class OUTLOOK
                 FileClose(RetFileStatus)
                 Kill(GetTempDir() & "\pcroexp\convert.rtf")
                 strRTF = Replace(fileContents, "{\header", "{\par", 1, , vbTextCompare)
-                Me.RichTextBox1.Text = strRTF
+                Me.RichTextBox1.Rtf = strRTF
                 strText = Me.RichTextBox1.Text
                 If Len(Trim(strRTF)) < 5 Then
                     fileContents = ""

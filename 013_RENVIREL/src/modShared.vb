@@ -86,8 +86,12 @@ Module modShared
     Private Declare Function OpenClipboard Lib "user32" (ByVal hwnd As Integer) As Integer
     <System.Security.SuppressUnmanagedCodeSecurity>
     Declare Function GetMessage Lib "user32" Alias "GetMessageA" (ByRef lpMsg As MSG, ByVal hwnd As IntPtr, ByVal wMsgFilterMin As UInteger, ByVal wMsgFilterMax As UInteger) As Integer
-    <System.Security.SuppressUnmanagedCodeSecurity>
-    Declare Function PeekMessage Lib "user32" Alias "PeekMessageA" (ByRef lpMsg As MSG, ByVal hwnd As IntPtr, ByVal wMsgFilterMin As UInteger, ByVal wMsgFilterMax As UInteger, ByVal wRemoveMsg As UInteger) As Integer
+    ' Managed stand-in for user32 PeekMessage (no Win32 here): WinForms dispatches the thread's
+    ' pending messages, so none is left to return.
+    Function PeekMessage(ByRef lpMsg As MSG, ByVal hwnd As IntPtr, ByVal wMsgFilterMin As UInteger, ByVal wMsgFilterMax As UInteger, ByVal wRemoveMsg As UInteger) As Integer
+        System.Windows.Forms.Application.DoEvents()
+        Return 0
+    End Function
     <System.Security.SuppressUnmanagedCodeSecurity>
     Declare Function TranslateMessage Lib "user32" (ByRef lpMsg As MSG) As Integer
     <System.Security.SuppressUnmanagedCodeSecurity>
