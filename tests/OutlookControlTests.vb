@@ -159,10 +159,13 @@ Public Class OutlookControlTests
         Reply = Function(r) "<RESULT>200</RESULT><RETURNCOUNT>1</RETURNCOUNT><ITEM1><ACTION>D</ACTION><ID>[e-" & tag & "]</ID></ITEM1>"
         Send("USERNAME", "jdoe")
         ctl.oText1.Text = Now.AddDays(-1).ToString()
+        ctl.oCombo1.Text = "Import Changes"
 
         ctl.BG_Sync()
 
-        Assert.Contains("<ACTION>D</ACTION><ID>[d-" & tag & "]</ID>", Requests("POST /osync.exe").Single())
+        Dim post As String = Requests("POST /osync.exe").Single()
+        Assert.Contains("<IMPORT>NO</IMPORT>", post)
+        Assert.Contains("<ACTION>D</ACTION><ID>[d-" & tag & "]</ID>", post)
         Assert.Null(FindAppointment("[e-" & tag & "]"))
     End Sub
 
