@@ -134,7 +134,12 @@ Public Class OutlookControlTests
         ctl.oText1.Text = Now.AddDays(-1).ToString()
         ctl.oCombo1.Text = "Import/Export Changes"
 
-        ctl.BG_Sync()
+        ' Sync Now runs the sync on its own thread and enables the button again when done.
+        ctl.btnSyncNow.PerformClick()
+        Dim deadline As Date = Now.AddSeconds(30)
+        Do While Not ctl.btnSyncNow.Enabled AndAlso Now < deadline
+            Application.DoEvents()
+        Loop
 
         Dim post As String = Requests("POST /osync.exe").Single()
         Assert.Contains("<DatabaseId>DB1</DatabaseId><VER>", post)
@@ -167,6 +172,31 @@ Public Class OutlookControlTests
         Assert.Contains("<IMPORT>NO</IMPORT>", post)
         Assert.Contains("<ACTION>D</ACTION><ID>[d-" & tag & "]</ID>", post)
         Assert.Null(FindAppointment("[e-" & tag & "]"))
+    End Sub
+
+    <Fact>
+    Public Sub TaskSyncSendsTasksAndCreatesTheServers()
+        Dim local As Object = CreateObject("Outlook.Application").CreateItem(3)
+        local.Subject = "Follow up " & tag
+        local.DueDate = #1/9/2027#
+        local.Save()
+        Reply = Function(r) "<RESULT>200</RESULT><RETURNCOUNT>1</RETURNCOUNT><ITEM1><ACTION>M</ACTION><ID>[t-" & tag & "]</ID><BEG>2027/01/04</BEG><DUEDATE>2027/01/11</DUEDATE><STATUS>1</STATUS><PRIORITY>2</PRIORITY><SUBJECT>Send offer " & tag & "</SUBJECT><BODY></BODY><ALARM>Y</ALARM></ITEM1>"
+        Send("USERNAME", "jdoe")
+        ctl.isTask = True
+        ctl.oText1.Text = Now.AddDays(-1).ToString()
+        ctl.oCombo1.Text = "Import/Export Changes"
+
+        ctl.BG_Sync()
+
+        Dim post As String = Requests("POST /osync.exe").Single()
+        Assert.Contains("<IsTask>true</IsTask>", post)
+        Assert.Contains("<ID>" & local.UserProperties("PCRID").Value & "</ID><MODIFIED>", post)
+        Assert.Contains("<DUEDATE>2027/01/09 00:00:00</DUEDATE><BODY></BODY><SUBJECT>Follow up " & tag & "</SUBJECT>", post)
+        Dim created As Object = Folder(13).Items.Find("[PCRID] = '[t-" & tag & "]'")
+        Assert.Equal("Send offer " & tag, created.Subject)
+        Assert.Equal(#1/11/2027#, created.DueDate)
+        Assert.Equal(2, CInt(created.Importance))
+        Assert.True(created.ReminderSet)
     End Sub
 
     <Fact>
