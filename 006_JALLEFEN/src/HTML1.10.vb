@@ -9,7 +9,6 @@ Imports System.Drawing.Drawing2D
 Partial Public Class HTML1
     Inherits System.Windows.Forms.UserControl
 
-    Private Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As IntPtr, ByVal Msg As UInteger, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Boolean
 
     Private Sub ContextCopy_Click(sender As Object, e As EventArgs) Handles ContextCopy.Click
         Try

@@ -13,8 +13,6 @@ Partial Public Class HTML1
     Inherits System.Windows.Forms.UserControl
 
 
-    Private Declare Function GetTimeZoneInformation Lib "kernel32" (ByRef lpTimeZoneInformation As TIME_ZONE_INFORMATION) As Integer
-    Private Declare Function SetWindowPos Lib "user32" (ByVal hwnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal x As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal wFlags As Integer) As Integer
 
     Public Function AddBreaks(ByRef htmltext As String) As String
         Try
@@ -254,7 +252,7 @@ Partial Public Class HTML1
 
         ' Timer is seconds since midnight with a fraction, so 45296.25 becomes "45296_25". This
         ' makes the boundary strings differ between calls.
-        pcrdate = Replace(Timer, ".", "_")
+        pcrdate = Replace(DateAndTime.Timer, ".", "_")
 
         'build header section of RFC822 email message: from, to, cc, subject and date headers.
         'MIME header follows as we are supporting HTML and ATTACH doc types.

@@ -420,13 +420,12 @@ errhand:
                 dochtml = CStr(tempobj.data_arg1.ToString)
             Case "SETFOCUS"
                 ' Focus errors are ignored, so SETFOCUS never reaches the error log.
-                Try
+                On Error Resume Next
                     DHTMLedit1.Document.Focus()
                     activedoc.body.Focus()
                     PostMessage(Opener.targethwnd, (WM_SETFOCUS), IntPtr.Zero, IntPtr.Zero)
-                Catch
+                On Error GoTo errhand
 
-                End Try
             Case "BRUSH"
                 returnval = Brush()
 
