@@ -396,15 +396,15 @@ Partial Public Class HTML1
                 For i = LBound(mlist) To UBound(mlist)
                     p = InStr(1, mlist(i), "content-id:", CompareMethod.Text)
                     If p > 0 Then q = InStr(p + 12, mlist(i), vbCrLf, CompareMethod.Binary)
-                    contentid = Mid(mlist(i), p + 13, q - p - 14)
+                    If q - p - 14 > 0 Then contentid = Mid(mlist(i), p + 13, q - p - 14)
 
                     p = InStr(1, mlist(i), "name=", CompareMethod.Text)
                     If p > 0 Then q = InStr(p + 6, mlist(i), vbCrLf, CompareMethod.Binary)
-                    Dim filename As String = Mid(mlist(i), p + 6, q - p - 7)
+                    Dim filename As String = If(q - p - 7 > 0, Mid(mlist(i), p + 6, q - p - 7), "")
 
                     p = InStr(1, mlist(i), vbCrLf & vbCrLf, CompareMethod.Binary)
                     If p > 0 Then q = InStr(p + 5, mlist(i), vbCrLf & vbCrLf, CompareMethod.Binary)
-                    data = DecodeBase64(Mid(mlist(i), p + 4, q - p - 4))
+                    If q - p - 4 > 0 Then data = DecodeBase64(Mid(mlist(i), p + 4, q - p - 4))
 
                     fsearch = "cid:" & contentid
                     fname = GetTempDir() & "\pcrimg\" & Trim(contentid) & VB.Right(filename, 4)
@@ -501,9 +501,9 @@ Partial Public Class HTML1
     Private Function IsInImageFolder(ByVal fname As String) As Boolean
         Try
             Dim basedir As String = Path.GetFullPath(GetTempDir() & "\pcrimg\")
-            If Not basedir.EndsWith("\") Then basedir = basedir & "\"
+            If Not basedir.EndsWith(Path.DirectorySeparatorChar) Then basedir = basedir & Path.DirectorySeparatorChar
             Dim fullname As String = Path.GetFullPath(fname)
-            ' The trailing backslash keeps a sibling folder such as "pcrimg2" from matching. The
+            ' The trailing separator keeps a sibling folder such as "pcrimg2" from matching. The
             ' length test rejects the folder itself. Any path GetFullPath cannot resolve returns
             ' False.
             Return fullname.Length > basedir.Length AndAlso fullname.StartsWith(basedir, StringComparison.OrdinalIgnoreCase)

@@ -89,7 +89,7 @@ Public Module modShared
             ' Computed on the first read and then cached; Len of Nothing is 0.
             If Len(m_AppPath) = 0 Then
                 m_AppPath = System.Reflection.Assembly.GetExecutingAssembly().CodeBase
-                m_AppPath = Replace(Replace(m_AppPath, "file:///", "", 1, -1, CompareMethod.Text), "/", "\")
+                m_AppPath = New Uri(m_AppPath).LocalPath
                 m_AppPath = Path.GetDirectoryName(m_AppPath)
             End If
             AppPath = m_AppPath
