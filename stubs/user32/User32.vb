@@ -3,7 +3,7 @@
 ' of the window a handle names, IsWindow tells whether that window still exists, SetParent moves a
 ' window into another, PeekMessage pumps this thread's messages. A window of another process is
 ' reached over loopback: every process that calls in listens on 127.0.0.1 and leaves its port in
-' a file under the temp folder, and the process that owns a handle answers for it.
+' a file under the temp folder (one folder a display), and the process that owns a handle answers for it.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -26,7 +26,8 @@ Public Module User32
 
     Private ReadOnly Property Folder As String
         Get
-            Return Path.Combine(Path.GetTempPath(), "user32-standin")
+            ' Window handles are unique on one display only, so each display has its own folder.
+            Return Path.Combine(Path.GetTempPath(), "user32-standin", Replace(Environment.GetEnvironmentVariable("DISPLAY") & "", ":", "_"))
         End Get
     End Property
 
