@@ -311,6 +311,7 @@ Endit:
 		Dim start As Boolean
 		Dim end_Renamed As Integer
 		Dim highlightlist(0) As Wordlist
+		highlightlist(0) = New Wordlist
 		Dim removescript As Boolean
 		Dim stack As String = ""
 		Dim scan As Boolean
@@ -416,6 +417,7 @@ Endit:
 		If Len(Trim(parsedtext)) > 0 Then
 			Dim umax As Integer = UBound(highlightlist) + 1
 			ReDim Preserve highlightlist(umax)
+			highlightlist(umax) = New Wordlist
 			highlightlist(umax).word = parsedtext
 			highlightlist(umax).beg = offset
 			highlightlist(umax).endw = offset + loc - 1

@@ -67,6 +67,7 @@ Partial Public Class FILEM
         Dim sExt As String
         sExt = ""
         tmp = ParseXML("FILENAME", inidata)
+        fname = tmp
         lPos = InStrRev(tmp, ".")
         If lPos > 1 Then
             sExt = LCase(Mid(tmp, lPos + 1))
@@ -78,12 +79,12 @@ Partial Public Class FILEM
 
         If Len(savename) = 0 Then
             initdir()
-            savename = GetTempDir() & "\~pcrtemp\" & EncodeGuid(IdentityJet) & "." & sExt
+            savename = Path.Combine(GetTempDir(), "~pcrtemp", EncodeGuid(IdentityJet) & "." & sExt)
             tempfilelist.Add(savename, "")
         End If
         downloading = True
-        uurl = baseurl & "pcrbin/scripts.exe?i1=&i2=&i3=OPEN&i4=&i5=&i6=" & Killspace(scriptid) & "&i7=&i8=&i9=&i10=&talvinor-id=" & Killspace(sessionid)
-        Shell(Chr(34) & My.Application.Info.DirectoryPath & "\PCRCTLSVR_64.exe" & Chr(34) & " SHELLEXECUTE|" & Me.Handle.ToInt32 & "|" & savename & "|" & uurl, AppWinStyle.Hide, False)
+        uurl = baseurl & "/pcrbin/scripts.exe?i1=&i2=&i3=OPEN&i4=&i5=&i6=" & Killspace(scriptid) & "&i7=&i8=&i9=&i10=&talvinor-id=" & Killspace(sessionid)
+        Shell(Chr(34) & Path.Combine(My.Application.Info.DirectoryPath, "PCRCTLSVR_64.exe") & Chr(34) & " SHELLEXECUTE|" & Me.Handle.ToInt32 & "|" & savename & "|" & uurl, AppWinStyle.Hide, False)
 
         CMDedit.Text = helper.XLate("Edit")
         UStatus = ""
@@ -164,7 +165,7 @@ Partial Public Class FILEM
 
     Private Sub initdir()
         On Error Resume Next
-        MkDir(GetTempDir() & "\~pcrtemp")
+        MkDir(Path.Combine(GetTempDir(), "~pcrtemp"))
     End Sub
 
     Private Function CheckPath(ByRef PathName As String) As String
@@ -228,9 +229,9 @@ Partial Public Class FILEM
         Dim uurl As String
 
         downloading = True
-        uurl = baseurl & "pcrbin/scripts.exe?i1=&i2=&i3=OPEN&i4=&i5=&i6=" & Killspace(scriptid) & "&i7=&i8=&i9=&i10=&talvinor-id=" & Killspace(sessionid)
+        uurl = baseurl & "/pcrbin/scripts.exe?i1=&i2=&i3=OPEN&i4=&i5=&i6=" & Killspace(scriptid) & "&i7=&i8=&i9=&i10=&talvinor-id=" & Killspace(sessionid)
 
-        Shell(Chr(34) & My.Application.Info.DirectoryPath & "\PCRCTLSVR_64.exe" & Chr(34) & " SAVEEXECUTE|" & Me.Handle.ToInt32 & "|" & fname & "|" & uurl, AppWinStyle.Hide, True)
+        Shell(Chr(34) & Path.Combine(My.Application.Info.DirectoryPath, "PCRCTLSVR_64.exe") & Chr(34) & " SAVEEXECUTE|" & Me.Handle.ToInt32 & "|" & fname & "|" & uurl, AppWinStyle.Hide, True)
         CMDedit.Text = helper.XLate("Edit")
         UStatus = ""
         Cursor.Current = Cursors.Default
@@ -340,9 +341,9 @@ Partial Public Class FILEM
         End If
 
         Dim basedir As String = System.Reflection.Assembly.GetExecutingAssembly().CodeBase
-        basedir = Replace(Replace(basedir, "file:///", "", 1, -1, CompareMethod.Text), "/", "\")
+        basedir = New Uri(basedir).LocalPath
         basedir = System.IO.Path.GetDirectoryName(basedir)
-        Shell(Chr(34) & basedir & "\pcrspell64.exe" & Chr(34) & " APISHELL|" & CStr(Me.Handle.ToInt32) & "|" & dbPath, AppWinStyle.MinimizedFocus)
+        Shell(Chr(34) & Path.Combine(basedir, "pcrspell64.exe") & Chr(34) & " APISHELL|" & CStr(Me.Handle.ToInt32) & "|" & dbPath, AppWinStyle.MinimizedFocus)
 
         Cursor.Current = Cursors.Default
         Exit Sub
