@@ -313,7 +313,7 @@ Class Receiver1
             If DownloadFile(args(3), "", 60, Val(args(1)), args(2), asave) = True Then
                 If args(0) = "SHELLEXECUTE" Then
                     Dim targetpath As String = System.IO.Path.GetFullPath(args(2))
-                    Shell("""explorer.exe"" """ & targetpath & """", AppWinStyle.NormalFocus)
+                    Shell("""xdg-open"" """ & targetpath & """", AppWinStyle.NormalFocus)
                 End If
             End If
             End

@@ -131,6 +131,8 @@ Public Class TALVINORController
             ' Reading Me.Handle creates the window handle if it does not exist yet. The helper
             ' needs this handle to reply to.
             ipc.SourceHandle = Me.Handle
+            ' The helper's messages (WM_COPYDATA; WM_SIZE progress for FILEM) come from its process.
+            ipc.SetWindowsMessageFilter()
 
             If Controlname = "FILE" Then
                 fmancontrol = New PCRMANF.FILEM

@@ -23,7 +23,6 @@ Module WindowManipulation
         Return If(User32.PostMessage(hwnd, wMsg, wParam, lParam), 1, 0)
     End Function
     Public Declare Function ShowWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal nCmdShow As Integer) As Integer
-    Public Declare Function ChangeWindowMessageFilter Lib "user32.dll" (ByVal message As Integer, ByVal dwFlag As Integer) As Integer
     Public Declare Function GetLastError Lib "kernel32" () As Integer
     Public Const WM_SIZE As Integer = &H5
     Public Const WM_KEYDOWN As Integer = &H100

@@ -18,7 +18,6 @@ Public Class ipc_messaging
     ByRef lParam As CopyData) As IntPtr
     Public Declare Auto Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Boolean
     Public Declare Auto Function PostThreadMessage Lib "user32" Alias "PostThreadMessageA" (ByVal threadid As Integer, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Integer
-    Public Declare Function ChangeWindowMessageFilter Lib "user32.dll" (ByVal message As Integer, ByVal dwFlag As Integer) As Integer
     Public Const MSGFLT_ADD = 1
     ' Type of message filtering to perform.
     Public Const SMTO_ABORTIFHUNG = 2

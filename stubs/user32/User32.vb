@@ -1,9 +1,10 @@
 ' Stand-in for the user32 window-message calls the project makes (user32 is not on this
 ' machine). Same names and meaning: SendMessageTimeout and PostMessage call the window procedure
 ' of the window a handle names, IsWindow tells whether that window still exists, SetParent moves a
-' window into another, PeekMessage pumps this thread's messages. A window of another process is
-' reached over loopback: every process that calls in listens on 127.0.0.1 and leaves its port in
-' a file under the temp folder, and the process that owns a handle answers for it.
+' window into another, PeekMessage pumps this thread's messages, ChangeWindowMessageFilter lets
+' other processes' messages in. A window of another process is reached over loopback: every
+' process that calls in listens on 127.0.0.1 and leaves its port in a file under the temp folder,
+' and the process that owns a handle answers for it.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
@@ -199,6 +200,13 @@ Public Module User32
             Return True
         End If
         Return Ask(hwnd, "POST " & hwnd.ToInt64 & " " & wMsg & " " & wParam.ToInt64 & " " & lParam.ToInt64) = "1"
+    End Function
+
+    ' Lets messages of other processes reach this process's windows: the process starts
+    ' listening, so the others find its windows from then on.
+    Public Function ChangeWindowMessageFilter(ByVal message As Integer, ByVal dwFlag As Integer) As Integer
+        EnsureListening()
+        Return 1
     End Function
 
     ' Messages of other processes arrive through Control.Invoke, so pumping this thread's
