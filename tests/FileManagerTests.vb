@@ -1,0 +1,146 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+
+' 010's file manager FILEM, held by the controller (Controlname FILE) in a shown form as a page
+' holds it, and the spell helper pcrspell64.exe (007) run as FILEM and HTML1 start it.
+<Collection("UI")>
+Public Class FileManagerTests
+    Implements IDisposable
+
+    Private page As Form
+    Private controller As TALVINORController
+    Private ReadOnly boxes As New List(Of String)
+    Private answerer As Timer
+    Private answer As DialogResult = DialogResult.OK
+
+    ' The page's form with the controller in it, made on the test's own thread.
+    Private Sub Host()
+        ' The form is shown first: the controller disposes itself when it is hidden.
+        page = New Form
+        page.Show()
+        controller = New TALVINORController
+        page.Controls.Add(controller)
+        controller.Controlname = "FILE"
+        ' Message boxes are answered as the user would, noting each one's caption and buttons.
+        answerer = New Timer With {.Interval = 100}
+        AddHandler answerer.Tick, Sub()
+                                      For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible).ToList()
+                                          boxes.Add(box.Text & ": " & String.Join(",", box.Controls.OfType(Of Button).Select(Function(b) b.Text).OrderBy(Function(t) t)))
+                                          box.DialogResult = answer
+                                      Next
+                                  End Sub
+        answerer.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        answerer?.Dispose()
+        page?.Dispose()
+    End Sub
+
+    Private ReadOnly Property Manager As PCRMANF.FILEM
+        Get
+            Return controller.Controls.OfType(Of PCRMANF.FILEM).Single()
+        End Get
+    End Property
+
+    ' The desktop's opener (xdg-open) stands first on the PATH and notes what it is asked to open.
+    Private Shared Function Opened() As String
+        Dim bin As String = Path.Combine(Path.GetTempPath(), "opener-" & Process.GetCurrentProcess().Id)
+        Dim script As String = Path.Combine(bin, "xdg-open")
+        If Not File.Exists(script) Then
+            Directory.CreateDirectory(bin)
+            File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & bin & "/opened""" & vbLf)
+            Process.Start("chmod", "+x """ & script & """").WaitForExit()
+            Environment.SetEnvironmentVariable("PATH", bin & ":" & Environment.GetEnvironmentVariable("PATH"))
+        End If
+        Return Path.Combine(bin, "opened")
+    End Function
+
+    Private Shared Function WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 15) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        While Not done() AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Return done()
+    End Function
+
+    <Fact>
+    Public Sub SetParamsTakesTheBackgroundColour()
+        Host()
+        controller.SetParams("<BASEURL>http://127.0.0.1:1</BASEURL><SCRIPTID>7</SCRIPTID><BGCOLOR>Red</BGCOLOR>")
+        Assert.Equal(Color.Red, Manager.BackColor)
+    End Sub
+
+    <Fact>
+    Public Sub SetLanguageTranslatesTheButtons()
+        Host()
+        Assert.True(controller.SetLanguage(EncodeBase64("<Edit>Bearbeiten</Edit><Upload>Hochladen</Upload>")))
+        Assert.Equal("Bearbeiten", Manager.CMDedit.Text)
+        Assert.Equal("Hochladen", Manager.CMDupload.Text)
+    End Sub
+
+    <Fact>
+    Public Sub OpenAttachmentOpensTheFileThroughTheSpellHelper()
+        Host()
+        Dim log As String = Opened()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "cv-" & Guid.NewGuid().ToString("N") & ".txt")
+        IO.File.WriteAllText(file, "curriculum")
+        answer = DialogResult.Yes
+        controller.OpenAttachment(EncodeBase64(file))
+        Assert.Equal({"Confirm: No,Yes"}, boxes)
+        Assert.True(WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(file)))
+    End Sub
+
+    <Fact>
+    Public Sub OpenAttachmentRefusesABlockedExtension()
+        Host()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "setup-" & Guid.NewGuid().ToString("N") & ".exe")
+        IO.File.WriteAllText(file, "MZ")
+        controller.OpenAttachment(EncodeBase64(file))
+        Assert.Equal({"Confirm: OK"}, boxes)
+    End Sub
+End Class
+
+' pcrspell64.exe run as HTML1 runs it: with a .doc file to check, and with APICLIP before pasting.
+<Collection("UI")>
+Public Class SpellHelperTests
+    Private Shared Function Run(ByVal args As String) As Process
+        Dim exe As String = Path.Combine(AppContext.BaseDirectory, "pcrspell64.exe")
+        Return Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False})
+    End Function
+
+    <Fact>
+    Public Sub SpellCheckMarksTheMisspelledWordsInTheTmpFile()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "pcrdoctmp")
+        Directory.CreateDirectory(folder)
+        Dim doc As String = Path.Combine(folder, EncodeGuid(IdentityJet()) & ".doc")
+        Write_File(doc, "<p>This is a <b>sentense</b> with an eror &amp; more.</p>", enumfilemode.unicodemode)
+        Assert.True(Run(doc).WaitForExit(60000))
+        Dim result As String = ""
+        Assert.True(Read_File(Replace(doc, ".doc", ".tmp"), result, enumfilemode.unicodemode))
+        Assert.Equal("<p>This is a <b><span style=""background-color:yellow"">sentense</b></span> with an <span style=""background-color:yellow"">eror</span> &amp; more.</p>" & vbCrLf, result)
+    End Sub
+
+    <Fact>
+    Public Sub ApiClipTurnsWordsTextIntoPlainText()
+        ' The desktop's clipboard manager keeps what the helper copies after it exits.
+        Dim manager As Process = Process.Start(New ProcessStartInfo("xfce4-clipman") With {.UseShellExecute = False, .RedirectStandardError = True})
+        Try
+            Threading.Thread.Sleep(2000)
+            Dim word As New DataObject
+            word.SetData(DataFormats.Rtf, "{\rtf1\ansi{\fonttbl{\f0 Calibri;}}\f0 Dear \b Ann\b0 ,\par Thank you.\par}")
+            word.SetData(DataFormats.Text, "Dear Ann," & vbCrLf & "Thank you.")
+            Clipboard.SetDataObject(word)
+            Dim helper As Process = Run("APICLIP|XXX")
+            While Not helper.HasExited
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+            End While
+            Assert.Equal("Dear Ann," & vbCrLf & "Thank you." & vbCrLf, Clipboard.GetText())
+        Finally
+            manager.Kill()
+        End Try
+    End Sub
+End Class
