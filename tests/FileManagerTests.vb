@@ -1,11 +1,10 @@
 Imports System.IO
-Imports System.Reflection
 Imports Xunit
 
 ' 010's file manager FILEM, held by the controller (Controlname FILE) in a shown form as a page
 ' holds it, and the spell helper pcrspell64.exe (007) run as FILEM and HTML1 start it.
 <Collection("UI")>
-Public Class FileManagerTests
+Partial Public Class FileManagerTests
     Implements IDisposable
 
     Private page As Form
