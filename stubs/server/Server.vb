@@ -1,0 +1,115 @@
+' Stand-in for the recruiting server the controls call (alarm.exe, sched.exe, login.exe, ...): an
+' HTTP server on 127.0.0.1 at the port given on the command line, with its records in memory.
+' Each page the controls call is one Case in Serve; admin adds records and reads them back.
+'   mono TestServer.exe <port>
+Imports System.Globalization
+Imports System.IO
+Imports System.Net
+Imports System.Text
+Imports System.Web
+
+Module Server
+    ''' <summary>
+    ''' A task with an alarm: due at Due, for USER in database DB. The other fields are the tags
+    ''' alarm.exe lists (T2, DUR, SUB, BODY, CD, JMP, ROLLTYPE, ROLLNAME), kept as text.
+    ''' </summary>
+    Private ReadOnly Tasks As New List(Of Specialized.NameValueCollection)
+    Private ReadOnly Requests As New List(Of String)
+    Private NextId As Integer = 1
+    Private ReadOnly US As New CultureInfo("en-US")
+    Private ReadOnly Cp1252 As Encoding = Encoding.GetEncoding(1252)
+
+    Sub Main(ByVal args() As String)
+        Dim listener As New HttpListener
+        listener.Prefixes.Add("http://127.0.0.1:" & args(0) & "/")
+        listener.Start()
+        Console.WriteLine("Listening on http://127.0.0.1:" & args(0) & "/")
+        Do
+            Dim context As HttpListenerContext = listener.GetContext()
+            Dim reply As String
+            Try
+                reply = Serve(context.Request)
+            Catch ex As Exception
+                reply = "<code>500 " & ex.Message & "</code>"
+            End Try
+            If reply Is Nothing Then context.Response.StatusCode = 404 : reply = ""
+            Dim bytes() As Byte = Encoding.UTF8.GetBytes(reply)
+            context.Response.ContentType = "text/html; charset=utf-8"
+            context.Response.OutputStream.Write(bytes, 0, bytes.Length)
+            context.Response.Close()
+        Loop
+    End Sub
+
+    ' The query and a form body together, by name (case-insensitive); Nothing for an unknown page.
+    Private Function Serve(ByVal request As HttpListenerRequest) As String
+        Dim body As String = New StreamReader(request.InputStream, Encoding.UTF8).ReadToEnd()
+        Dim q As Specialized.NameValueCollection = HttpUtility.ParseQueryString(request.Url.Query)
+        q.Add(HttpUtility.ParseQueryString(body))
+        Dim page As String = LCase(Path.GetFileName(request.Url.AbsolutePath))
+        If page <> "admin" Then Requests.Add(request.HttpMethod & " " & request.Url.PathAndQuery & If(body = "", "", " " & body))
+        Select Case page & " " & UCase(q("action"))
+            Case "alarm.exe ALARM"
+                Return DueTasks(q("uid"), q("db"))
+            Case "alarm.exe KILLALARM"
+                Dim task = Find(q("id"))
+                If task Is Nothing Then Return "<code>404 Not Found</code>"
+                Tasks.Remove(task)
+                Return "<code>200 OK</code>"
+            Case "sched.exe ALARMEDIT"
+                Dim task = Find(q("taskid"))
+                If task Is Nothing Then Return "<code>404 Not Found</code>"
+                Dim due As Date = Date.Parse(q("date") & " " & q("time1"), US)
+                task("DUE") = due.ToString("s")
+                task("T2") = q("time2")
+                task("DUR") = CStr(CInt((Date.Parse(q("time2"), US).TimeOfDay - due.TimeOfDay).TotalMinutes))
+                ' Memo and subject come as base64 of their code page 1252 bytes.
+                task("BODY") = Cp1252.GetString(Convert.FromBase64String(q("memo")))
+                task("SUB") = Cp1252.GetString(Convert.FromBase64String(q("subject")))
+                Return "<status>Changes Were Saved.</status>"
+            Case "sched.exe UPDATESNOOZE"
+                Dim task = Find(q("taskid"))
+                If task Is Nothing Then Return "<code>404 Not Found</code>"
+                ' delay is the OLE date that lies the snooze span before 1/1/1980.
+                Dim span As TimeSpan = #1/1/1980# - Date.FromOADate(Double.Parse(q("delay"), CultureInfo.InvariantCulture))
+                task("DUE") = Now.Add(span).ToString("s")
+                Return "<status>Snoozed until " & Now.Add(span).ToString("g", US) & "</status>"
+            Case "login.exe "
+                If q("uid") = "endsessionclose" Then Return "<code>200 OK</code>"
+            Case "admin ADDTASK"
+                Dim task As New Specialized.NameValueCollection(q)
+                task.Remove("action")
+                task("ID") = CStr(NextId)
+                NextId += 1
+                Tasks.Add(task)
+                Return task("ID")
+            Case "admin TASKS"
+                Return String.Join(vbLf, Tasks.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
+            Case "admin REQUESTS"
+                Return String.Join(vbLf, Requests)
+        End Select
+        Return Nothing
+    End Function
+
+    Private Function Find(ByVal id As String) As Specialized.NameValueCollection
+        Return Tasks.FirstOrDefault(Function(t) t("ID") = id)
+    End Function
+
+    ' The user's tasks that are due, as TASK1..TASKn tags, and in MINS the minutes until the next
+    ' one falls due (at most 10).
+    Private Function DueTasks(ByVal user As String, ByVal db As String) As String
+        Dim mine = Tasks.Where(Function(t) String.Equals(t("USER"), user, StringComparison.OrdinalIgnoreCase) AndAlso t("DB") = db).ToList()
+        Dim due = mine.Where(Function(t) Date.Parse(t("DUE")) <= Now).Take(50).ToList()
+        Dim mins As Integer = 10
+        For Each t In mine.Except(due)
+            mins = Math.Max(1, Math.Min(mins, CInt(Math.Ceiling((Date.Parse(t("DUE")) - Now).TotalMinutes))))
+        Next
+        Dim out As New StringBuilder("<MINS>" & mins & "</MINS>")
+        For i As Integer = 0 To due.Count - 1
+            Dim t = due(i), at As Date = Date.Parse(t("DUE"))
+            out.Append("<TASK" & (i + 1) & "><ID>" & t("ID") & "</ID><DATE>" & at.ToString("M/d/yyyy", US) & "</DATE><T1>" & at.ToString("h:mm tt", US) & "</T1><T2>" & t("T2") & "</T2><DUR>" & t("DUR") & "</DUR>")
+            out.Append("<BODY>" & Convert.ToBase64String(Encoding.UTF8.GetBytes(t("BODY") & "")) & "</BODY><SUB>" & Convert.ToBase64String(Encoding.UTF8.GetBytes(t("SUB") & "")) & "</SUB>")
+            out.Append("<CD>" & t("CD") & "</CD><JMP>" & t("JMP") & "</JMP><ROLLTYPE>" & t("ROLLTYPE") & "</ROLLTYPE><ROLLNAME>" & t("ROLLNAME") & "</ROLLNAME></TASK" & (i + 1) & ">")
+        Next
+        Return out.ToString()
+    End Function
+End Module
