@@ -1,5 +1,6 @@
 ' Stand-in for the recruiting server the controls call (alarm.exe, sched.exe, login.exe, ...): an
-' HTTP server on 127.0.0.1 at the port given on the command line, with its records in memory.
+' HTTP server on 127.0.0.1 at the port given on the command line, with its records in memory
+' (tasks with alarms; script records with an attachment, which scripts.exe sends and takes back).
 ' Each page the controls call is one Case in Serve; admin adds records and reads them back.
 '   mono TestServer.exe <port>
 Imports System.Globalization
@@ -15,6 +16,8 @@ Module Server
     ''' </summary>
     Private ReadOnly Tasks As New List(Of Specialized.NameValueCollection)
     Private ReadOnly Requests As New List(Of String)
+    ''' <summary>A script record's attachment: its FILENAME and, in DATA, its bytes as base64.</summary>
+    Private ReadOnly Scripts As New List(Of Specialized.NameValueCollection)
     Private NextId As Integer = 1
     Private ReadOnly US As New CultureInfo("en-US")
     Private ReadOnly Cp1252 As Encoding = Encoding.GetEncoding(1252)
@@ -73,6 +76,20 @@ Module Server
                 Dim span As TimeSpan = #1/1/1980# - Date.FromOADate(Double.Parse(q("delay"), CultureInfo.InvariantCulture))
                 task("DUE") = Now.Add(span).ToString("s")
                 Return "<status>Snoozed until " & Now.Add(span).ToString("g", US) & "</status>"
+            Case "scripts.exe "
+                Select Case UCase(q("i3"))
+                    Case "OPEN"
+                        ' The attachment as base64 of its zlib stream.
+                        Dim script = Scripts.FirstOrDefault(Function(t) t("ID") = q("i6"))
+                        If script Is Nothing Then Return Nothing
+                        Return Convert.ToBase64String(ThroughZlib(Convert.FromBase64String(script("DATA")), 9))
+                    Case "REUPLOAD"
+                        Dim script = Scripts.FirstOrDefault(Function(t) t("ID") = q("sid"))
+                        If script Is Nothing OrElse UCase(q("i1")) <> "ADMIN" Then Return "<RESULT>404</RESULT>"
+                        script("FILENAME") = q("fname")
+                        script("DATA") = Convert.ToBase64String(ThroughZlib(Convert.FromBase64String(q("data")), -1))
+                        Return "<RESULT>200</RESULT>"
+                End Select
             Case "login.exe "
                 If q("uid") = "endsessionclose" Then Return "<code>200 OK</code>"
             Case "admin ADDTASK"
@@ -82,12 +99,30 @@ Module Server
                 NextId += 1
                 Tasks.Add(task)
                 Return task("ID")
+            Case "admin ADDSCRIPT"
+                Dim script As New Specialized.NameValueCollection(q)
+                script.Remove("action")
+                script("ID") = CStr(NextId)
+                NextId += 1
+                Scripts.Add(script)
+                Return script("ID")
+            Case "admin SCRIPTS"
+                Return String.Join(vbLf, Scripts.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
             Case "admin TASKS"
                 Return String.Join(vbLf, Tasks.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
             Case "admin REQUESTS"
                 Return String.Join(vbLf, Requests)
         End Select
         Return Nothing
+    End Function
+
+    ' Deflates into a zlib stream at a level, or inflates one at level -1.
+    Private Function ThroughZlib(ByVal data() As Byte, ByVal level As Integer) As Byte()
+        Dim out As New MemoryStream
+        Dim z As New zlib.ZOutputStream(out, level)
+        z.Write(data, 0, data.Length)
+        z.Close()
+        Return out.ToArray()
     End Function
 
     Private Function Find(ByVal id As String) As Specialized.NameValueCollection
