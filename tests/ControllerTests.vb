@@ -15,14 +15,15 @@ Public Class ControllerTests
             p.StandardInput.Close()
             Dim out As Task(Of String) = p.StandardOutput.ReadToEndAsync()
             If Not p.WaitForExit(60000) Then p.Kill()
-            Return out.Result.Replace(vbCr, "").TrimEnd(ChrW(10)).Split(ChrW(10))
+            Dim lines As String = out.Result.Replace(vbCr, "")
+            Return lines.Substring(0, Math.Max(lines.Length - 1, 0)).Split(ChrW(10))
         End Using
     End Function
 
     <Fact>
     Public Sub HelperHostsRtfControlAndEndsWithTheController()
         Dim r() As String = RunHost("RTF", "SetText|Hello from the page", "GetPlainText", "SetSize|400|300", "GetSize", "ProcId")
-        Assert.Equal("Hello from the page", r(1))
+        Assert.Equal("Hello from the page\n", r(1))
         Assert.Equal("400,300", r(3))
         Dim helper As Process = Process.GetProcessById(CInt(r(4)))
         Assert.True(helper.WaitForExit(10000))

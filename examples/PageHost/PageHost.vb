@@ -3,7 +3,8 @@ Imports System.Threading
 ''' <summary>
 ''' The web page's part: holds the controller in a form as a page does, sets Controlname from the
 ''' command line, then calls the controller's public method named on each line of standard input
-''' ("Method|arg1|arg2"; "Name=value" sets a property) and prints each result.
+''' ("Method|arg1|arg2"; "Name=value" sets a property) and prints each result on one line, its
+''' line breaks written as \n.
 ''' </summary>
 Module PageHost
     Private page As Form
@@ -30,7 +31,7 @@ Module PageHost
         Dim line As String = Console.ReadLine()
         While line IsNot Nothing
             Dim command As String = line
-            Console.WriteLine(CStr(page.Invoke(Function() Run(command))))
+            Console.WriteLine(Replace(Replace(CStr(page.Invoke(Function() Run(command))), vbCr, ""), vbLf, "\n"))
             line = Console.ReadLine()
         End While
         page.Invoke(Sub() page.Close())
@@ -46,7 +47,10 @@ Module PageHost
             Dim parts() As String = Split(line, "|")
             Dim args(parts.Length - 2) As Object
             Array.Copy(parts, 1, args, 0, args.Length)
-            Dim result As Object = CallByName(controller, parts(0), CallType.Method, args)
+            ' A field or a property without arguments is read; anything else is called.
+            Dim member() As Reflection.MemberInfo = controller.GetType().GetMember(parts(0), Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase)
+            Dim kind As CallType = If(args.Length = 0 AndAlso member.Length > 0 AndAlso member(0).MemberType <> Reflection.MemberTypes.Method, CallType.Get, CallType.Method)
+            Dim result As Object = CallByName(controller, parts(0), kind, args)
             Return If(result Is Nothing, "OK", CStr(result))
         Catch ex As Exception
             Return "ERROR: " & If(ex.InnerException, ex).Message
