@@ -5,7 +5,6 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 Module Additional
 	Public HeaderOn As Boolean
 	Public Const HKEY_LOCAL_MACHINE As Int32 = &H80000002
-	Declare Function IsWindow Lib "user32" (ByVal hwnd As Integer) As Integer
 	''' <summary>
 	''' Upper bound is inclusive: 2001 entries, indexed 0 to 2000.
 	''' </summary>

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The Insert Fields dialog: lists the merge fields in Additional.Fields. Insert (or a double
-''' click) hands the chosen field back in helper.droptext; Cancel leaves it empty.
+''' click) hands the chosen field's name back in helper.droptext; Cancel leaves it empty. The
+''' default entries read "Name: First_Name"; their field name is the part after the label.
 ''' </summary>
 Friend Class Insert
 	Inherits System.Windows.Forms.Form
@@ -36,6 +37,7 @@ Friend Class Insert
 
 	Private Sub Command1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Command1.Click, List1.DoubleClick
 		If List1.SelectedIndex >= 0 Then helper.droptext = CStr(List1.SelectedItem)
+		If List1.SelectedIndex >= 0 AndAlso CStr(List1.Items(0)) = "Name: Print_Date" Then helper.droptext = Mid(helper.droptext, InStr(helper.droptext, ": ") + 2)
 		Hide()
 	End Sub
 

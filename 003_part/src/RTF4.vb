@@ -19,10 +19,6 @@ Partial Public Class RTF4
 
     Private Declare Function GetTempPath Lib "kernel32" Alias "GetTempPathA" (ByVal nBufferLength As Integer, ByVal lpBuffer As String) As Integer
 
-    Private Declare Function FindExecutable Lib "shell32.dll" Alias "FindExecutableA" _
-        (ByVal lpFile As String, ByVal lpDirectory As String,
-        ByVal lpResult As String) As Integer
-
     Private Declare Function GetSystemDirectory Lib "kernel32" Alias "GetSystemDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
 
     <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="SetParent", CharSet:=System.Runtime.InteropServices.CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)>
@@ -475,13 +471,13 @@ ErrHandler:
 
             owordapp.ActiveDocument.PrintOut()
         Else
-            ' In RTF mode a uniquely named copy is saved and opened through explorer.exe.
+            ' In RTF mode a uniquely named copy is saved and opened with the desktop's opener.
             ' Expire_Temp_Files removes it after 90 minutes.
             Dim pcrdoctmp As String = GetTempDir() & "\pcrdoctmp"
             Dim pcrdoc As String = pcrdoctmp & "\" & EncodeGuid(IdentityJet()) & ".rtf"
             MkDir(pcrdoctmp)
             RichTextBox1.SaveFile(pcrdoc)
-            Shell("explorer.exe """ & pcrdoc & """", AppWinStyle.NormalFocus)
+            Shell("xdg-open """ & pcrdoc & """", AppWinStyle.NormalFocus)
 
         End If
 ErrHandler2:
@@ -1555,7 +1551,7 @@ Try_Again:
 
         ' Reuses an already embedded Word and only closes its current document. Saved = True stops
         ' Close from prompting.
-        If Additional.IsWindow(wordhwnd) <> 0 Or LCase(TypeName(owordapp)) = "object" Then
+        If IsWindow(wordhwnd) <> 0 Or LCase(TypeName(owordapp)) = "object" Then
             Timer1.Enabled = False
             oworddoc.saved = True
 
@@ -1594,7 +1590,7 @@ Try_Again:
             End If
         End If
         '
-        If Additional.IsWindow(wordhwnd) <> 0 And LCase(TypeName(owordapp)) <> "object" Then
+        If IsWindow(wordhwnd) <> 0 And LCase(TypeName(owordapp)) <> "object" Then
             ' Embeds Word's top-level window in Picture2. It is placed at 50x50 here and sized to
             ' the panel by Resize_All below.
             SetParent(wordhwnd, CInt(Picture2.Handle))
@@ -1839,6 +1835,10 @@ Try_Again:
                 Me.SetDocumentView(tempobj.data_arg1)
             Case "BRUSH"
                 Return Me.Brush()
+            Case "SETLANGUAGE"
+                ' The controller passes the language XML on as base64 of UTF-8.
+                helper.languagexml = UTF8ToUTF16(DecodeBase64(tempobj.data_arg1), 65001)
+                SetLanguage(helper.languagexml)
         End Select
 
     End Function
