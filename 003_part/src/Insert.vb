@@ -38,11 +38,11 @@ Friend Class Insert
 	Private Sub Command1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Command1.Click, List1.DoubleClick
 		If List1.SelectedIndex >= 0 Then helper.droptext = CStr(List1.SelectedItem)
 		If List1.SelectedIndex >= 0 AndAlso CStr(List1.Items(0)) = "Name: Print_Date" Then helper.droptext = Mid(helper.droptext, InStr(helper.droptext, ": ") + 2)
-		Hide()
+		Close()
 	End Sub
 
 	Private Sub Command2_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Command2.Click
 		helper.droptext = ""
-		Hide()
+		Close()
 	End Sub
 End Class

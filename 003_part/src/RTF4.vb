@@ -473,8 +473,9 @@ ErrHandler:
         Else
             ' In RTF mode a uniquely named copy is saved and opened with the desktop's opener.
             ' Expire_Temp_Files removes it after 90 minutes.
-            Dim pcrdoctmp As String = GetTempDir() & "\pcrdoctmp"
-            Dim pcrdoc As String = pcrdoctmp & "\" & EncodeGuid(IdentityJet()) & ".rtf"
+            ' The path goes to another program, so it is built with this system's separator.
+            Dim pcrdoctmp As String = IO.Path.Combine(GetTempDir(), "pcrdoctmp")
+            Dim pcrdoc As String = IO.Path.Combine(pcrdoctmp, EncodeGuid(IdentityJet()) & ".rtf")
             MkDir(pcrdoctmp)
             RichTextBox1.SaveFile(pcrdoc)
             Shell("xdg-open """ & pcrdoc & """", AppWinStyle.NormalFocus)
