@@ -152,6 +152,7 @@ Public Class Document
 
     ' Marks every place of the word in one of Word's highlight colours (WdColorIndex 1-16).
     Friend Function Highlight(ByVal word As String, ByVal matchCase As Boolean, ByVal wholeWord As Boolean, ByVal colorIndex As Integer) As Boolean
+        If Find(word, matchCase, wholeWord).Count = 0 Then Return False
         Dim rgb As Integer = {&H0, &HFF, &HFFFF, &HFF00, &HFF00FF, &HFF0000, &HFFFF00, &HFFFFFF, &H80, &H8080, &H8000, &H800080, &H800000, &H808000, &H808080, &HC0C0C0}(colorIndex - 1)
         Dim entry As String = "\red" & (rgb >> 16) & "\green" & ((rgb >> 8) And 255) & "\blue" & (rgb And 255) & ";"
         ' The colour goes at the end of the colour table, which is made after the font table if
@@ -169,8 +170,8 @@ Public Class Document
         For Each p As Integer In places
             rtf = rtf.Insert(ends(p + word.Length - 1), "\highlight0 ").Insert(starts(p), "\highlight" & index & " ")
         Next
-        If places.Count > 0 Then Saved = False
-        Return places.Count > 0
+        Saved = False
+        Return True
     End Function
 End Class
 
