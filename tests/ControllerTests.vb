@@ -14,7 +14,7 @@ Public Class ControllerTests
             Next
             p.StandardInput.Close()
             Dim out As Task(Of String) = p.StandardOutput.ReadToEndAsync()
-            If Not p.WaitForExit(60000) Then p.Kill()
+            If Not p.WaitForExit(30000) Then p.Kill()
             Dim lines As String = out.Result.Replace(vbCr, "")
             Return lines.Substring(0, Math.Max(lines.Length - 1, 0)).Split(ChrW(10))
         End Using
@@ -22,11 +22,15 @@ Public Class ControllerTests
 
     <Fact>
     Public Sub HelperHostsRtfControlAndEndsWithTheController()
-        Dim r() As String = RunHost("RTF", "SetText|Hello from the page", "GetPlainText", "SetSize|400|300", "GetSize", "ProcId")
+        Dim r() As String = RunHost("RTF", "SetText|Hello from the page", "GetPlainText", "SetSize|400|300", "GetSize", "ProcId", "Destroy")
         Assert.Equal("Hello from the page\n", r(1))
         Assert.Equal("400,300", r(3))
-        Dim helper As Process = Process.GetProcessById(CInt(r(4)))
-        Assert.True(helper.WaitForExit(10000))
+        ' Destroy ends PCRCTLSVR.
+        Dim until As Date = Now.AddSeconds(10)
+        While Process.GetProcesses().Any(Function(x) x.Id = CInt(r(4))) AndAlso Now < until
+            Threading.Thread.Sleep(100)
+        End While
+        Assert.DoesNotContain(Process.GetProcesses(), Function(x) x.Id = CInt(r(4)))
     End Sub
 
     <Fact>
