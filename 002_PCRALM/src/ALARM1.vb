@@ -172,9 +172,6 @@ ErrorHandler:
             End With
             Application.DoEvents()
         Next
-        ' The foreground window is captured before the popup is shown, while it still belongs to
-        ' the user's previous window.
-        helper.foregroundwindow = GetForegroundWindow()
         Dim mtask As New Almpop1(Me)
         ' Nothing in this method turns Timer2 back on; polling resumes only when ResetTimer runs
         ' or BaseURL is set again.

@@ -216,7 +216,7 @@ Partial Friend Class Almpop1
             ' TopMost is dropped so the browser window can come to the front over this form.
             ' Quotes in the URL become %22 so they cannot end the quoted command-line argument.
             Me.TopMost = False
-            Shell("iexplore.exe """ & Replace(helper.outlookurl & hotkey, """", "%22") & """", AppWinStyle.NormalFocus, False)
+            Shell("xdg-open """ & Replace(helper.outlookurl & hotkey, """", "%22") & """", AppWinStyle.NormalFocus, False)
             Exit Sub
         Catch
             Error_Log("Error btnJumpTo_Click(): " & Err.Description)
@@ -433,8 +433,8 @@ Partial Friend Class Almpop1
 
     Private Sub Almpop1_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Try
-            ' OpenWindow and CloseWindow move the form from background threads. Without this
-            ' setting those property writes raise a cross-thread exception.
+            ' OpenWindow moves the form from a background thread. Without this setting those
+            ' property writes raise a cross-thread exception.
             Control.CheckForIllegalCrossThreadCalls = False
 
             Me.Opacity = 0.95
@@ -507,11 +507,11 @@ Partial Friend Class Almpop1
     End Sub
     Public Sub Do_Exit()
         Try
-            Dim cThread As System.Threading.Thread = New System.Threading.Thread(New System.Threading.ThreadStart(AddressOf CloseWindow))
-            cThread.IsBackground = True
-            cThread.Start()
-            ' The timer is reset at once with helper.almcount while the slide-out runs on its own
-            ' thread. A snooze chosen in this window has already lowered almcount.
+            ' The slide-out runs on the form's own thread once this click is handled; moved and
+            ' closed from another thread, the form hung the UI.
+            Me.BeginInvoke(New MethodInvoker(AddressOf CloseWindow))
+            ' The timer is reset at once with helper.almcount, before the slide-out runs. A snooze
+            ' chosen in this window has already lowered almcount.
             opener.resetTimer(helper.almcount)
         Catch
             Error_Log("Error CloseWindow(): " & Err.Description)

@@ -13,7 +13,6 @@ Module Almglobals
     Private Declare Function GetSystemDirectory Lib "kernel32" Alias "GetSystemDirectoryA" (ByVal lpBuffer As String, _
      ByVal nSize As Integer) As Integer
 
-    Public Declare Function tapiRequestMakeCall Lib "tapi32.dll" Alias "tapiRequestMakeCall" (ByVal stNumber As String, ByVal stDummy1 As String, ByVal stDummy2 As String, ByVal stDummy3 As String) As Integer
 
     Public Const CP_ACP As Short = 0
     Public Const CP_OEMCP As Short = 1

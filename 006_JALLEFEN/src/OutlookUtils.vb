@@ -39,15 +39,36 @@ Module OutlookUtils
     Private Const LOCALE_S1159 = &H28
     Private Const LOCALE_S2359 = &H29
 
-    Public Declare Function GetThreadLocale Lib "kernel32.dll" Alias "GetThreadLocale" () As Integer
+    ' Managed stand-ins for kernel32's GetThreadLocale, SetThreadLocale and GetLocaleInfoW (no
+    ' Win32 here): the thread locale is the thread's culture, named by its LCID.
+    Public Function GetThreadLocale() As Integer
+        Return Threading.Thread.CurrentThread.CurrentCulture.LCID
+    End Function
 
-    Public Declare Function SetThreadLocale Lib "kernel32.dll" Alias "SetThreadLocale" (ByVal Locale As Integer) As Integer
+    Public Function SetThreadLocale(ByVal Locale As Integer) As Integer
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(Locale)
+            Return 1
+        Catch
+            Return 0
+        End Try
+    End Function
 
-    Private Declare Function GetLocaleInfo Lib "kernel32.dll" _
-            Alias "GetLocaleInfoW" (ByVal Locale As Integer, _
-                                    ByVal LCType As Integer, _
-                                    ByVal lpLCData As Byte(), _
-                                    ByVal cchData As Integer) As Integer
+    ' Writes the value and a terminating null as UTF-16 into lpLCData when it is given, and returns
+    ' the character count with the null.
+    Private Function GetLocaleInfo(ByVal Locale As Integer, ByVal LCType As Integer, ByVal lpLCData As Byte(), ByVal cchData As Integer) As Integer
+        Dim c As New Globalization.CultureInfo(Locale)
+        Dim info As String = ""
+        Select Case LCType
+            Case LOCALE_IDATE : info = CStr(InStr("Mdy", Left(c.DateTimeFormat.ShortDatePattern, 1)) - 1)
+            Case LOCALE_SDATE : info = c.DateTimeFormat.DateSeparator
+            Case LOCALE_SMONDECIMALSEP : info = c.NumberFormat.CurrencyDecimalSeparator
+            Case LOCALE_S1159 : info = c.DateTimeFormat.AMDesignator
+            Case LOCALE_S2359 : info = c.DateTimeFormat.PMDesignator
+        End Select
+        If lpLCData IsNot Nothing AndAlso cchData > info.Length Then System.Text.Encoding.Unicode.GetBytes(info & vbNullChar, 0, info.Length + 1, lpLCData, 0)
+        Return info.Length + 1
+    End Function
 
     ''' <summary>
     ''' Keeps the first entry of a comma list and splits it into language and subtag. For example,

@@ -144,6 +144,7 @@ Public Class TALVINORController
                 ' The alarm component is created but never added to Controls or shown. It is used
                 ' only as a target for the ALARM calls below.
                 alarmcontrol = New PCRALM.ALARM1
+                alarmcontrol.Opener = Me
 
             Else
                 'start the wrapper process and wait for it to respond back to controller 
@@ -578,10 +579,12 @@ Public Class TALVINORController
         End Get
         Set(ByVal value As String)
             Try
-                ' For ALARM the value is only stored, and the getter returns it. For other names
-                ' it is forwarded, and the getter returns what was last stored.
+                ' For ALARM the value is stored and handed to the alarm control, and the getter
+                ' returns it. For other names it is forwarded, and the getter returns what was
+                ' last stored.
                 If Controlname = "ALARM" Then
                     Me.m_dialinfo = value
+                    alarmcontrol.DialInfo = value
                 Else
                     ipc.SendData("dialinfo", value, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False)
                 End If
