@@ -16,7 +16,7 @@ Public Class AlarmTests
 
     Public Sub New()
         page.Show()
-        taskId = server.AddTask("USER=bob&DB=7&DUE=" & Now.AddMinutes(-5).ToString("s") & "&T2=&DUR=30&SUB=Call+Ann&BODY=About+the+offer&CD=C&JMP=42")
+        taskId = server.AddTask("USER=bob&DB=7&DUE=" & Now.AddMinutes(-5).ToString("s") & "&T2=11:30+PM&DUR=30&SUB=Call+Ann&BODY=About+the+offer&CD=C&JMP=42")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -69,8 +69,8 @@ Public Class AlarmTests
 
     <Fact>
     Public Sub DueTaskPopsUpThroughTheController()
-        server.AddTask("USER=bob&DB=7&DUE=" & Now.AddMinutes(-1).ToString("s") & "&T2=&DUR=15&SUB=Second&BODY=&CD=N&JMP=9")
-        server.AddTask("USER=bob&DB=7&DUE=" & Now.AddHours(3).ToString("s") & "&T2=&DUR=15&SUB=Later&BODY=&CD=N&JMP=9")
+        server.AddTask("USER=bob&DB=7&DUE=" & Now.AddMinutes(-1).ToString("s") & "&T2=11:45+PM&DUR=15&SUB=Second&BODY=&CD=N&JMP=9")
+        server.AddTask("USER=bob&DB=7&DUE=" & Now.AddHours(3).ToString("s") & "&T2=11:45+PM&DUR=15&SUB=Later&BODY=&CD=N&JMP=9")
         Dim controller As New TALVINORController
         page.Controls.Add(controller)
         controller.Controlname = "ALARM"
@@ -81,6 +81,7 @@ Public Class AlarmTests
         Dim pop As PCRALM.Almpop1 = Popup()
         Assert.Equal("Call Ann", pop.tbSubject.Text)
         Assert.Equal("About the offer", pop.tbMessage.Text)
+        Assert.Equal("11:30 PM", pop.tbEndTime.Text)
         Assert.Equal("ALARM (bob) 1 of 2", pop.Text)
         Assert.Equal(2, pop.cboSelector.Items.Count)
         Assert.Contains("GET /pcrbin/alarm.exe?uid=bob&db=7&action=ALARM&BASE64=1", server.Requests())
@@ -88,7 +89,7 @@ Public Class AlarmTests
 
     <Fact>
     Public Sub NextAndPrevBrowseTheDueTasks()
-        server.AddTask("USER=bob&DB=7&DUE=" & Now.AddMinutes(-1).ToString("s") & "&T2=&DUR=15&SUB=Second&BODY=&CD=N&JMP=9")
+        server.AddTask("USER=bob&DB=7&DUE=" & Now.AddMinutes(-1).ToString("s") & "&T2=11:45+PM&DUR=15&SUB=Second&BODY=&CD=N&JMP=9")
         Dim pop As PCRALM.Almpop1 = Shown()
         Assert.False(pop.cmdPrev.Enabled)
         pop.cmdNext.PerformClick()
@@ -125,7 +126,6 @@ Public Class AlarmTests
     <Fact>
     Public Sub RemovingATaskTheServerNoLongerHasShowsItsAnswer()
         Dim pop As PCRALM.Almpop1 = Shown()
-        server.Requests()
         Using web As New Net.WebClient
             web.DownloadString(server.Root & "/pcrbin/alarm.exe?action=KILLALARM&id=" & taskId)
         End Using
@@ -173,6 +173,31 @@ Public Class AlarmTests
         Assert.EndsWith("&talvinor-id=7", File.ReadAllLines(log).Last())
     End Sub
 
+    <Fact>
+    Public Sub RollupTaskJumpsToItsList()
+        Dim log As String = Opened()
+        Dim id As String = server.AddTask("USER=bob&DB=7&DUE=" & Now.AddMinutes(-1).ToString("s") & "&T2=11:45+PM&DUR=15&SUB=Rollup&CD=C&BODY=" & Web.HttpUtility.UrlEncode("Look <Rollup/[[Leads][7][NAMES]]>"))
+        Dim pop As PCRALM.Almpop1 = Shown()
+        pop.cmdNext.PerformClick()
+        Assert.Equal("Look", pop.tbMessage.Text)
+        pop.btnJumpTo.PerformClick()
+        Assert.True(WaitFor(Function() File.Exists(log), 10))
+        Dim url As String = File.ReadAllLines(log).Last()
+        Assert.StartsWith(server.Root & "/pcrbin/hot.exe?I1=bob&", url)
+        Assert.Contains("&I5=LIST&I6=Leads%24%247&I7=NAMES&I8=FRAMES&I9=&taskid=" & id & "&talvinor-id=7", url)
+    End Sub
+
+    <Fact>
+    Public Sub WithNoTaskDuePollsAgainWhenTheNextFallsDue()
+        Using web As New Net.WebClient
+            web.DownloadString(server.Root & "/pcrbin/alarm.exe?action=KILLALARM&id=" & taskId)
+        End Using
+        server.AddTask("USER=bob&DB=7&DUE=" & Now.AddMinutes(3).ToString("s") & "&T2=11:45+PM&DUR=15&SUB=Later")
+        Monitor()
+        Assert.True(WaitFor(Function() alarm.Timer2.Interval = 3 * 60000, 10))
+        Assert.Null(Popup())
+    End Sub
+
     ' The desktop's opener (xdg-open) stands first on the PATH and notes what it is asked to open.
     Private Shared Function Opened() As String
         Dim bin As String = Path.Combine(Path.GetTempPath(), "opener-" & Process.GetCurrentProcess().Id)
@@ -199,20 +224,24 @@ Public Class AlarmTests
 
     <Fact>
     Public Sub MailIconShowsAndHidesTheTrayIcon()
-        alarm = New PCRALM.ALARM1
-        alarm.MailIcon("1")
-        Assert.True(alarm.NotifyIcon1.Visible)
-        Assert.NotNull(alarm.NotifyIcon1.Icon)
-        alarm.MailIcon("0")
-        Assert.False(alarm.NotifyIcon1.Visible)
+        Using controller As New TALVINORController
+            controller.Controlname = "ALARM"
+            Dim tray As NotifyIcon = CType(GetType(TALVINORController).GetField("alarmcontrol", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(controller), PCRALM.ALARM1).NotifyIcon1
+            Assert.True(controller.MailIcon("1"))
+            Assert.True(tray.Visible)
+            Assert.NotNull(tray.Icon)
+            controller.MailIcon("0")
+            Assert.False(tray.Visible)
+        End Using
     End Sub
 
     Private Shared Function Dialed(ByVal dialinfo As String, ByVal number As String) As String
         File.Delete(Tapi32.LogFile)
-        Dim controller As New TALVINORController
-        controller.Controlname = "ALARM"
-        controller.DialInfo = dialinfo
-        controller.DialOut(number, "Ann")
+        Using controller As New TALVINORController
+            controller.Controlname = "ALARM"
+            controller.DialInfo = dialinfo
+            controller.DialOut(number, "Ann")
+        End Using
         Return File.ReadAllText(Tapi32.LogFile)
     End Function
 
@@ -229,9 +258,10 @@ Public Class AlarmTests
 
     <Fact>
     Public Sub SettingsAreKeptPerUser()
-        Dim controller As New TALVINORController
-        controller.SaveRegistry("AlarmTest", "Zoë")
-        Assert.Equal("Zoë", controller.OpenRegistry("AlarmTest"))
+        Using controller As New TALVINORController
+            controller.SaveRegistry("AlarmTest", "Zoë")
+            Assert.Equal("Zoë", controller.OpenRegistry("AlarmTest"))
+        End Using
     End Sub
 
     <Fact>
