@@ -12,7 +12,7 @@ Public Class AlarmTests
     Private ReadOnly page As New Form
     Private ReadOnly logged As New List(Of String)
     Private alarm As PCRALM.ALARM1
-    Private taskId As String
+    Private ReadOnly taskId As String
 
     Public Sub New()
         page.Show()
@@ -51,15 +51,14 @@ Public Class AlarmTests
 
     ' The control as PCRCTLSVR holds it, signed in as bob to database 7; its first poll is made
     ' soon rather than after the designer's 10 seconds.
-    Private Function Monitor() As PCRALM.ALARM1
+    Private Sub Monitor()
         alarm = New PCRALM.ALARM1 With {.Opener = Me}
         page.Controls.Add(alarm)
         alarm.Timer2.Interval = 100
         Send("USERNAME", "bob")
         Send("DATABASEID", "7")
         Send("SETBASEURL", server.Root & "/pcrbin")
-        Return alarm
-    End Function
+    End Sub
 
     Private Function Shown() As PCRALM.Almpop1
         Monitor()
