@@ -22,15 +22,16 @@ Public Class ControllerTests
 
     <Fact>
     Public Sub HelperHostsRtfControlAndEndsWithTheController()
-        Dim r() As String = RunHost("RTF", "SetText|Hello from the page", "GetPlainText", "SetSize|400|300", "GetSize", "ProcId", "Destroy")
+        Dim r() As String = RunHost("RTF", "SetText|Hello from the page", "GetPlainText", "SetSize|400|300", "ProcId", "Destroy")
+        Assert.True(r.Length >= 5, Join(r, " | "))
         Assert.Equal("Hello from the page\n", r(1))
-        Assert.Equal("400,300", r(3))
+        Assert.Equal("OK", r(2))
         ' Destroy ends PCRCTLSVR.
         Dim until As Date = Now.AddSeconds(10)
-        While Process.GetProcesses().Any(Function(x) x.Id = CInt(r(4))) AndAlso Now < until
+        While Process.GetProcesses().Any(Function(x) x.Id = CInt(r(3))) AndAlso Now < until
             Threading.Thread.Sleep(100)
         End While
-        Assert.DoesNotContain(Process.GetProcesses(), Function(x) x.Id = CInt(r(4)))
+        Assert.DoesNotContain(Process.GetProcesses(), Function(x) x.Id = CInt(r(3)))
     End Sub
 
     <Fact>

@@ -27,8 +27,10 @@ Public Module User32
 
     Private ReadOnly Property Folder As String
         Get
-            ' Window handles are unique on one display only, so each display has its own folder.
-            Return Path.Combine(Path.GetTempPath(), "user32-standin", Replace(Environment.GetEnvironmentVariable("DISPLAY") & "", ":", "_"))
+            ' Window handles are unique on one display only, and a display number comes back with a
+            ' new server, so each display and its authority file has its own folder.
+            Dim display As String = Environment.GetEnvironmentVariable("DISPLAY") & "|" & Environment.GetEnvironmentVariable("XAUTHORITY")
+            Return Path.Combine(Path.GetTempPath(), "user32-standin", CStr(display.GetHashCode() And &H7FFFFFFF))
         End Get
     End Property
 
@@ -138,11 +140,11 @@ Public Module User32
                 Dim writer As New StreamWriter(client.GetStream()) With {.AutoFlush = True}
                 writer.WriteLine(request)
                 Dim reply As Task(Of String) = New StreamReader(client.GetStream()).ReadLineAsync()
-                ' A thread that waits for its own window's answer keeps handling its messages, as
+                ' A thread that waits for a sent message's answer keeps handling its messages, as
                 ' Windows does for a thread blocked in SendMessage.
                 Dim until As Date = Now.AddMilliseconds(timeout)
                 While Not reply.IsCompleted AndAlso Now < until
-                    If Application.MessageLoop Then Application.DoEvents()
+                    If Application.MessageLoop AndAlso request.StartsWith("SEND") Then Application.DoEvents()
                     reply.Wait(1)
                 End While
                 Return If(reply.IsCompleted, reply.Result, Nothing)

@@ -3,8 +3,7 @@ Imports System.Reflection
 Imports Xunit
 
 ' FILEM's Edit (then Upload) and Save a copy, which start PCRCTLSVR_64.exe (005) beside FILEM,
-' against the server stand-in's scripts.exe. Out of the build until 005 builds: then rename this
-' file to .vb and reference 005 in Tests.vbproj. It runs the server through ServerStandIn.
+' against the server stand-in's scripts.exe, which runs through ServerStandIn.
 Partial Public Class FileManagerTests
     ' A label button is clicked as the user clicks it.
     Private Shared Sub Click(ByVal button As Label)
