@@ -130,9 +130,9 @@ Public Module modShared
     Function Read_File(ByRef fname As String, ByRef contents As String, Optional ByVal mode As enumfilemode = enumfilemode.binarymode) As Boolean
         Try
             If mode = enumfilemode.binarymode Then
-                ' Binary mode decodes with the system ANSI code page. Write_File's binary mode
-                ' encodes with the same one, so the pair round-trips on one machine.
-                contents = System.Text.Encoding.Default.GetString(My.Computer.FileSystem.ReadAllBytes(fname))
+                ' Binary mode decodes with code page 1252, one character per byte, as
+                ' BytesToString does. Write_File's binary mode encodes with the same one.
+                contents = BytesToString(My.Computer.FileSystem.ReadAllBytes(fname))
             Else
                 contents = My.Computer.FileSystem.ReadAllText(fname, System.Text.Encoding.UTF8)
             End If
@@ -172,7 +172,7 @@ Public Module modShared
     Function Write_File(ByRef fname As String, ByRef contents As String, Optional ByVal mode As enumfilemode = enumfilemode.binarymode) As Boolean
         Try
             If mode = enumfilemode.binarymode Then
-                My.Computer.FileSystem.WriteAllBytes(fname, System.Text.Encoding.Default.GetBytes(contents), False)
+                My.Computer.FileSystem.WriteAllBytes(fname, StringToBytes(contents), False)
             Else
                 My.Computer.FileSystem.WriteAllText(fname, contents, False, System.Text.Encoding.UTF8)
             End If
