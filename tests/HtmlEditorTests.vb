@@ -231,3 +231,14 @@ Public Class HtmlEditorTests
         Assert.Equal("<html><body><p>Hi <b>there</b></p></body></html>", editor.Clean_Doc(html))
     End Sub
 End Class
+
+' The same editor as the page's example host reaches it: Controlname HTML, PCRCTLSVR in its own process.
+<Collection("UI")>
+Public Class HtmlEditorHostTests
+    <Fact>
+    Public Sub ThePageReachesTheEditorThroughTheController()
+        Dim r() As String = ControllerTests.RunHost("HTML", "AddItem|First_Name", "Show_Attachments", "CheckSpelling", "Brush", "Destroy")
+        Assert.Equal({"True", "True", "1"}, r.Take(3).ToArray())
+        Assert.StartsWith("data:image/png;base64,", r(3))
+    End Sub
+End Class
