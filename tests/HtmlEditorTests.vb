@@ -201,9 +201,15 @@ Public Class HtmlEditorTests
     End Sub
 
     <Fact>
-    Public Sub SetFocusIgnoresWhatCannotTakeFocus()
-        Assert.Null(Send("SETFOCUS"))
-        Assert.Empty(receiver.Log)
+    Public Sub SetFocusTellsTheHostWindowToTakeFocus()
+        Using hostWindow As New TextBox
+            Dim focused As Boolean
+            AddHandler hostWindow.GotFocus, Sub() focused = True
+            receiver.targethwnd = hostWindow.Handle
+            Assert.Null(Send("SETFOCUS"))
+            Application.DoEvents()
+            Assert.True(focused)
+        End Using
     End Sub
 
     <Fact>

@@ -147,11 +147,6 @@ Partial Public Class HTML1
     Private Const SWP_ASYNCWINDOWPOS = &H4000
     Private Const HWND_BOTTOM = 1
     ''' <summary>
-    ''' Returns as soon as the message is queued and does not wait for the window to handle it. The
-    ''' Boolean reports queueing only.
-    ''' </summary>
-    Private Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As IntPtr, ByVal Msg As UInteger, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Boolean
-    ''' <summary>
     ''' Blocks until the target window procedure returns. A window on a hung thread therefore stalls
     ''' the caller.
     ''' </summary>
