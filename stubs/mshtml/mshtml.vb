@@ -1,10 +1,11 @@
-' Stand-in for IE's mshtml type library (the COM interop assembly of the IE document engine is
-' not to be had here): only the interfaces and members the HTML editor (006) names in its code.
-' The objects behind them are made by the browser engine, which is not rebuilt; there is none
-' on Mono, so nothing here implements them.
+' Stand-in for IE's mshtml type library (the interop assembly of IE's document engine is not to
+' be had here): only the interfaces and members the HTML editor (006) names in its code. The
+' objects behind them come from the engine through WebBrowser.Document.DomDocument, and the
+' engine is not rebuilt; Mono's WebBrowser has none (Document stays Nothing, and its DomDocument
+' throws NotSupportedException anyway), so nothing here implements them.
 
 Public Interface IHTMLElement
-    Function getAttribute(ByVal strAttributeName As String, Optional ByVal lFlags As Integer = 0) As Object
+    Function getAttribute(ByVal name As String, ByVal flags As Integer) As Object
     ReadOnly Property parentElement As IHTMLElement
     Property outerHTML As String
     Property innerHTML As String
@@ -22,9 +23,9 @@ End Interface
 
 Public Interface IHTMLTxtRange
     Sub pasteHTML(ByVal html As String)
-    Function findText(ByVal [String] As String, Optional ByVal count As Integer = 1073741823, Optional ByVal Flags As Integer = 0) As Boolean
+    Function findText(ByVal text As String, ByVal count As Integer, ByVal flags As Integer) As Boolean
     Sub [select]()
-    Sub collapse(Optional ByVal Start As Boolean = True)
+    Sub collapse(ByVal start As Boolean)
 End Interface
 
 Public Interface HTMLDocument
