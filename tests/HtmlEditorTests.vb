@@ -6,6 +6,8 @@ Imports Xunit
 ' 006's mail editor JALLEFEN.HTML1, driven as PCRCTLSVR drives it: one SerialObject per job through
 ' Dispatch_Message. Mono's WebBrowser has no engine (its Document stays Nothing), so a job that
 ' reads or writes the page reports the error the control logs to its opener; the rest runs.
+' Mono's WinForms is not safe across threads, so this runs in the UI collection, one test at a time.
+<Collection("UI")>
 Public Class HtmlEditorTests
     Implements IDisposable
 
