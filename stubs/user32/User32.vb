@@ -64,7 +64,8 @@ Public Module User32
             Dim reader As New StreamReader(client.GetStream())
             Dim writer As New StreamWriter(client.GetStream()) With {.AutoFlush = True}
             Dim f() As String = Split(reader.ReadLine() & "", " ")
-            Dim answer As String = "0"
+            ' A window this process does not hold gets "0", or nothing for a sent message.
+            Dim answer As String = If(f(0) = "SEND", "", "0")
             Try
                 Dim target As Control = Control.FromHandle(New IntPtr(CLng(f(1))))
                 If target IsNot Nothing AndAlso Not target.IsDisposed Then
@@ -187,7 +188,7 @@ Public Module User32
                 Return New IntPtr(1)
             End If
             Dim answer As String = Ask(hwnd, "SEND " & hwnd.ToInt64 & " " & msg & " " & wParam.ToInt64 & " 0" & data, uTimeout)
-            If answer IsNot Nothing Then
+            If answer IsNot Nothing AndAlso answer <> "" Then
                 lpdwResult = New IntPtr(CLng(answer))
                 Return New IntPtr(1)
             End If
