@@ -38,9 +38,9 @@ Friend Class CrossThreadingDispatch
 		req.completed.WaitOne()
 		req.completed.Close()
 
-		errOccurred = Thread.VolatileRead(req.errOccurred)
+		errOccurred = Volatile.Read(req.errOccurred)
 
-		Return Thread.VolatileRead(req.returnvalue)
+		Return Volatile.Read(req.returnvalue)
 	End Function
 
 	Public Sub InvokeNoWait(ByVal target As Object, ByVal func As [Delegate], ByVal ParamArray args As Object())
@@ -87,12 +87,12 @@ Friend Class CrossThreadingDispatch
 					If req.dele IsNot Nothing Then
 						' Reflection wraps exceptions from the called method in
 						' TargetInvocationException, which the Catch below turns into errOccurred.
-						Thread.VolatileWrite(req.returnvalue, req.dele.Method.Invoke(req.target, req.args))
+						Volatile.Write(req.returnvalue, req.dele.Method.Invoke(req.target, req.args))
 					ElseIf req.func IsNot Nothing Then
-						Thread.VolatileWrite(req.returnvalue, req.func.Invoke())
+						Volatile.Write(req.returnvalue, req.func.Invoke())
 					End If
 				Catch ex As Reflection.TargetInvocationException
-					Thread.VolatileWrite(req.errOccurred, True)
+					Volatile.Write(req.errOccurred, True)
 					Log_Error(req.dele.Method.Name)
 				End Try
 

@@ -10,10 +10,10 @@ Module Globals
         Get
             ' The document is swapped whole on one thread and read on others; volatile access lets
             ' each reader see the latest reference without a lock.
-            Return Thread.VolatileRead(_ASPNotices)
+            Return Volatile.Read(_ASPNotices)
         End Get
         Set(value As XmlDocument)
-            Thread.VolatileWrite(_ASPNotices, value)
+            Volatile.Write(_ASPNotices, value)
         End Set
     End Property
 
@@ -147,19 +147,19 @@ Module Globals
     Public Inet1 As New briveRen.talvinorINET
     Private _isTerminating As Boolean = False
     ''' <summary>
-    ''' Like the mail flags below, this is written with VolatileWrite and read with VolatileRead, so
+    ''' Like the mail flags below, this is written with Volatile.Write and read with Volatile.Read, so
     ''' a change made on one thread is seen by code polling it on another.
     ''' </summary>
     Public Property isTerminating As Boolean
         Get
             Dim z = False
-            Dim x = Thread.VolatileRead(_isTerminating)
+            Dim x = Volatile.Read(_isTerminating)
             z = x
             Return z
 
         End Get
         Set(value As Boolean)
-            Thread.VolatileWrite(_isTerminating, value)
+            Volatile.Write(_isTerminating, value)
         End Set
     End Property
 
@@ -174,34 +174,34 @@ Module Globals
     Public Property newMailflag As Boolean
         Get
             Dim z = False
-            Dim x = Thread.VolatileRead(_newMailflag)
+            Dim x = Volatile.Read(_newMailflag)
             z = x
             Return z
         End Get
         Set(value As Boolean)
-            Thread.VolatileWrite(_newMailflag, value)
+            Volatile.Write(_newMailflag, value)
         End Set
     End Property
     Public Property newSentMailflag As Boolean
         Get
             Dim z = False
-            Dim x = Thread.VolatileRead(_newSentMailflag)
+            Dim x = Volatile.Read(_newSentMailflag)
             z = x
             Return z
         End Get
         Set(value As Boolean)
-            Thread.VolatileWrite(_newSentMailflag, value)
+            Volatile.Write(_newSentMailflag, value)
         End Set
     End Property
     Public Property aSyncWaitFlag As Boolean
         Get
             Dim z = False
-            Dim x = Thread.VolatileRead(_aSyncWaitFlag)
+            Dim x = Volatile.Read(_aSyncWaitFlag)
             z = x
             Return z
         End Get
         Set(value As Boolean)
-            Thread.VolatileWrite(_aSyncWaitFlag, value)
+            Volatile.Write(_aSyncWaitFlag, value)
         End Set
     End Property
     Public inbox_mail_processed_counter As Integer = 0

@@ -29,18 +29,18 @@ Friend Class TALVINORLicense
     Public _new_version_available As Boolean = False
     Property version_available As String
         Get
-            Return Threading.Thread.VolatileRead(_version_available)
+            Return Threading.Volatile.Read(_version_available)
         End Get
         Set(value As String)
-            Threading.Thread.VolatileWrite(_version_available, value)
+            Threading.Volatile.Write(_version_available, value)
         End Set
     End Property
     Property new_version_available As Boolean
         Get
-            Return Threading.Thread.VolatileRead(_new_version_available)
+            Return Threading.Volatile.Read(_new_version_available)
         End Get
         Set(value As Boolean)
-            Threading.Thread.VolatileWrite(_new_version_available, value)
+            Threading.Volatile.Write(_new_version_available, value)
         End Set
     End Property
     Private ReadOnly Property lick(ByVal info As eLICENSE_INFO) As String
