@@ -24,32 +24,59 @@ Public Class AddinStartTests
         SollaNix.PersistantValues.Store("Username", "tester")
         SollaNix.PersistantValues.Store("RememberPassword", "1")
         SollaNix.PersistantValues.Store("Password", "secret", True)
+        SollaNix.PersistantValues.Store("URL1", server.Url)
+        SollaNix.PersistantValues.Store("DatabaseId1", "SECONDDB")
+        SollaNix.PersistantValues.Store("Username1", "other")
+        SollaNix.PersistantValues.Store("RememberPassword1", "1")
+        SollaNix.PersistantValues.Store("Password1", "secret", True)
         SollaNix.Globals.isTerminating = False
         addin = New SollaNix.AddinModule With {.HostApplication = New Microsoft.Office.Interop.Outlook.Application}
         addin.RaiseAddinStartupComplete()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not SollaNix.Globals.isTerminating Then addin.adxOutlookEvents.RaiseQuit()
         For Each name In {"Name", "URL", "DatabaseId", "Username", "RememberPassword", "Password"}
             SollaNix.PersistantValues.Store(name, "")
+            SollaNix.PersistantValues.Store(name & "1", "")
         Next
         server.Dispose()
     End Sub
 
+    ' One host session: a second start-up in the same process waits forever (the add-in keeps
+    ' static state across a Quit, as one Outlook run has one add-in), so the events run in order.
     <Fact>
-    Public Sub StartUpLogsOnTheStoredConnectionAndStartsTheThreads()
+    Public Sub EachEventRunsItsHandlerInOneHostSession()
+        ' Start-up: both stored connections logged on, the first current, the threads running.
         Assert.Same(addin, SollaNix.Globals.AddinModule_Ref)
         Assert.Equal("S-tester", SollaNix.Globals.cred_web.SessionId)
         Assert.Equal(server.Url, SollaNix.Globals.PCRlocationURL)
-        Assert.Equal({"TESTDB"}, addin.AdxCommandBarDropDownDatabase.Items.ToArray())
+        Assert.Equal({"TESTDB", "SECONDDB"}, addin.AdxCommandBarDropDownDatabase.Items.ToArray())
         Assert.Equal("Logout", addin.Toolbar_Logout.Caption)
         Assert.True(SollaNix.Globals.bgcrawlercalendarsync.IsAlive)
         Assert.Equal(0, SollaNix.Globals.TALVINORLick.valid)
-    End Sub
 
-    <Fact>
-    Public Sub QuitLogsOffAndStopsTheThreads()
+        ' A pick in the database list makes that database current.
+        addin.AdxCommandBarDropDownDatabase.RaiseChange(2)
+        Assert.Equal("SECONDDB", SollaNix.Globals.DatabaseId)
+        Assert.Equal("S-other", SollaNix.Globals.cred_web.SessionId)
+        Assert.Equal(1, addin.AdxRibbonDropDown_Database.SelectedItemIndex)
+
+        ' The new-mail timer sends the crawlers rescanning.
+        SollaNix.Globals.newMailflag = False
+        SollaNix.Globals.newSentMailflag = False
+        GetType(Timer).GetMethod("OnTick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(addin.NewMailTimer, {EventArgs.Empty})
+        Assert.True(SollaNix.Globals.newMailflag)
+        Assert.True(SollaNix.Globals.newSentMailflag)
+
+        ' Config opens one options form, from the toolbar or the ribbon.
+        addin.Toolbar_Config.RaiseClick()
+        Dim options As SollaNix.frmConfiguration = SollaNix.Globals.config
+        Assert.True(options.Visible)
+        addin.AdxRibbonButton_Config.RaiseOnClick()
+        Assert.Same(options, SollaNix.Globals.config)
+        options.Close()
+
+        ' Quit logs off every database and stops the threads.
         addin.adxOutlookEvents.RaiseQuit()
         Assert.Contains("urn:Logoff", server.Actions)
         Assert.Null(SollaNix.Globals.cred_web)
