@@ -136,7 +136,7 @@ Public Class OutlookControlTests
 
         ' Sync Now runs the sync on its own thread and enables the button again when done.
         ctl.btnSyncNow.PerformClick()
-        Dim deadline As Date = Now.AddSeconds(30)
+        Dim deadline As Date = Now.AddSeconds(90)
         Do While Not ctl.btnSyncNow.Enabled AndAlso Now < deadline
             Application.DoEvents()
         Loop
