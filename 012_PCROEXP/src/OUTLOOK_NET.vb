@@ -321,7 +321,7 @@ Partial Public Class OUTLOOK
         Try
 
             Dim token As String = ""
-            Dim syncObj = Nothing
+            Dim syncObj = New TALVINORGoogle.Contacts(googleuser, googlepcrid, googlebaseurl)
             token = googleauthtoken
 
             If Not syncObj.IsTokenValid(token) Then
@@ -348,7 +348,7 @@ Partial Public Class OUTLOOK
         Try
 
             Dim token As String = ""
-            Dim syncObj = Nothing
+            Dim syncObj = New TALVINORGoogle.Calendar(googleuser, googlepcrid, googlebaseurl)
 
             token = googleauthtoken
             If Not syncObj.IsTokenValid(token) Then
