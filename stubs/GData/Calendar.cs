@@ -90,6 +90,7 @@ namespace Google.GData.Calendar
             {
                 account.EventsOf(feedUri.AbsoluteUri).Add(stored as EventEntry);
             }
+            account.Changed();
             return GoogleAccount.Copy(stored);
         }
 
@@ -106,6 +107,7 @@ namespace Google.GData.Calendar
             T stored = GoogleAccount.Copy(entry);
             stored.Updated = DateTime.Now;
             events[events.FindIndex(e => e.Id.AbsoluteUri == entry.Id.AbsoluteUri)] = stored;
+            Account.Changed();
             return GoogleAccount.Copy(stored);
         }
     }

@@ -14,11 +14,15 @@ namespace Google.GData.Client
     /// <summary>
     /// One Google account in memory: contact groups, contacts, calendars and each calendar's
     /// events (by calendar id). Creating one makes its token a valid AuthSub session token.
-    /// Requests hand out and take in copies, as a server would.
+    /// Requests hand out and take in copies, as a server would. A kept account lives in a file
+    /// under the temp folder named by its token, so other processes sign in to it too.
     /// </summary>
+    [Serializable]
     public class GoogleAccount
     {
         static readonly Dictionary<string, GoogleAccount> accounts = new Dictionary<string, GoogleAccount>();
+        readonly string token;
+        bool kept;
         public readonly List<Group> Groups = new List<Group>();
         public readonly List<Contact> Contacts = new List<Contact>();
         public readonly List<CalendarEntry> Calendars = new List<CalendarEntry>();
@@ -27,7 +31,38 @@ namespace Google.GData.Client
 
         public GoogleAccount(string token)
         {
+            this.token = token;
             lock (accounts) accounts[token] = this;
+        }
+
+        static string FileOf(string token)
+        {
+            return Path.Combine(Path.GetTempPath(), "gdata-standin", token);
+        }
+
+        /// <summary>Writes the account to its file; from then on every change is written there.</summary>
+        public void Keep()
+        {
+            kept = true;
+            Changed();
+        }
+
+        internal void Changed()
+        {
+            if (!kept) return;
+            Directory.CreateDirectory(Path.GetDirectoryName(FileOf(token)));
+            using (var stream = new MemoryStream())
+            {
+                new BinaryFormatter().Serialize(stream, this);
+                File.WriteAllBytes(FileOf(token), stream.ToArray());
+            }
+        }
+
+        /// <summary>The kept account as its file holds it now.</summary>
+        public static GoogleAccount Kept(string token)
+        {
+            using (var stream = File.OpenRead(FileOf(token)))
+                return (GoogleAccount)new BinaryFormatter().Deserialize(stream);
         }
 
         internal static GoogleAccount For(string token)
@@ -35,6 +70,8 @@ namespace Google.GData.Client
             lock (accounts)
             {
                 if (token != null && accounts.TryGetValue(token, out GoogleAccount account)) return account;
+                if (token != null && token.IndexOfAny(Path.GetInvalidFileNameChars()) < 0 && File.Exists(FileOf(token)))
+                    return accounts[token] = Kept(token);
             }
             throw new UnauthorizedAccessException("401 Unauthorized: unknown AuthSub token");
         }

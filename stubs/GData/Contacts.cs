@@ -88,6 +88,7 @@ namespace Google.Contacts
                 contact.Updated = DateTime.Now;
                 account.Contacts.Add(contact);
             }
+            account.Changed();
             return GoogleAccount.Copy(stored);
         }
 
@@ -106,6 +107,7 @@ namespace Google.Contacts
             T stored = GoogleAccount.Copy(entry);
             stored.Updated = DateTime.Now;
             account.Contacts[at] = stored;
+            account.Changed();
             return GoogleAccount.Copy(stored);
         }
     }

@@ -1,6 +1,7 @@
 ' Stand-in for the recruiting server the controls call (alarm.exe, sched.exe, login.exe, ...): an
 ' HTTP server on 127.0.0.1 at the port given on the command line, with its records in memory
-' (tasks with alarms; script records with an attachment, which scripts.exe sends and takes back).
+' (tasks with alarms; script records with an attachment, which scripts.exe sends and takes back;
+' gsync.exe's contacts and events, in Gsync.vb).
 ' Each page the controls call is one Case in Serve; admin adds records and reads them back.
 '   mono TestServer.exe <port>
 Imports System.Globalization
@@ -90,6 +91,8 @@ Module Server
                         script("DATA") = Convert.ToBase64String(ThroughZlib(Convert.FromBase64String(q("data")), -1))
                         Return "<RESULT>200</RESULT>"
                 End Select
+            Case "gsync.exe " & UCase(q("action")), "admin ADDCONTACT", "admin ADDEVENT", "admin GSYNC"
+                Return Gsync.Serve(page, q)
             Case "login.exe "
                 If q("uid") = "endsessionclose" Then Return "<code>200 OK</code>"
             Case "admin ADDTASK"
