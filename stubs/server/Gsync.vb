@@ -75,7 +75,7 @@ Module Gsync
                 record("lastModified") = stamp
                 Return record.Value(Of String)("candidateId")
             Case "admin addevent"
-                Dim record = NewRecord(Events, q("user"), "talvinorId", "googleId", "")
+                Dim record = NewRecord(Events, q("user"), "talvinorId", "googleId", If(q("googleId"), ""))
                 For Each key As String In {"title", "description", "location", "startDate", "endDate"}
                     record(key) = If(q(key), "")
                 Next

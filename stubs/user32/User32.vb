@@ -114,7 +114,9 @@ Public Module User32
         End SyncLock
         If port = 0 Then
             For Each entry As String In Directory.GetFiles(Folder)
-                Dim p As Integer = CInt(Val(File.ReadAllText(entry)))
+                Dim p As Integer
+                ' Another thread or process may have removed a stale entry since the listing.
+                Try : p = CInt(Val(File.ReadAllText(entry))) : Catch : Continue For : End Try
                 If p = CType(listener.LocalEndpoint, IPEndPoint).Port Then Continue For
                 If Not Directory.Exists("/proc/" & Path.GetFileName(entry)) AndAlso Directory.Exists("/proc") Then
                     Try : File.Delete(entry) : Catch : End Try
