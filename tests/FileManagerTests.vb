@@ -137,6 +137,12 @@ Public Class SpellHelperTests
                 Application.DoEvents()
                 Threading.Thread.Sleep(10)
             End While
+            ' The manager takes the helper's text over a moment after it exits.
+            Dim until As Date = Now.AddSeconds(10)
+            While Clipboard.GetText() <> "Dear Ann," & vbCrLf & "Thank you." & vbCrLf AndAlso Now < until
+                Application.DoEvents()
+                Threading.Thread.Sleep(100)
+            End While
             Assert.Equal("Dear Ann," & vbCrLf & "Thank you." & vbCrLf, Clipboard.GetText())
         Finally
             manager.Kill()
