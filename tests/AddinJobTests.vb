@@ -10,6 +10,7 @@ Public Class AddinJobTests
 
     Private ReadOnly server As New ServerStandIn
     Private addin As SollaNix.AddinModule
+    Private ReadOnly outlook As New Microsoft.Office.Interop.Outlook.Application
 
     Public Sub New()
         server.AddUser("DB=TESTDB&USER=tester&PASSWORD=secret&SECURITY=Administrator%3D0%3BData_Transfer%3D2&PREFERENCES=Use_Titles_Table_instead_of_On_The_Fly_Titles_Dropdown_Box%3D1")
@@ -23,13 +24,13 @@ Public Class AddinJobTests
         SollaNix.PersistantValues.Store("RememberPassword", "1")
         SollaNix.PersistantValues.Store("Password", password, True)
         SollaNix.Globals.isTerminating = False
-        addin = New SollaNix.AddinModule With {.HostApplication = New Microsoft.Office.Interop.Outlook.Application}
+        addin = New SollaNix.AddinModule With {.HostApplication = outlook}
         addin.RaiseAddinStartupComplete()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If addin IsNot Nothing AndAlso Not SollaNix.Globals.isTerminating Then addin.adxOutlookEvents.RaiseQuit()
-        For Each name In {"Name", "URL", "DatabaseId", "Username", "RememberPassword", "Password"}
+        For Each name In {"Name", "URL", "DatabaseId", "Username", "RememberPassword", "Password", "ActivitiesProfile"}
             SollaNix.PersistantValues.Store(name, "")
         Next
         server.Dispose()
@@ -52,5 +53,45 @@ Public Class AddinJobTests
         Assert.Equal(2, Soap("Logoff").Length)
         Assert.Null(SollaNix.Globals.cred_web)
         Assert.Equal("Login", addin.Toolbar_Logout.Caption)
+    End Sub
+
+    ''' <summary>While the add-in runs, fills in and confirms the first shown form of type T.</summary>
+    Private Sub Answer(Of T As Form)(ByVal fill As Action(Of T))
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   Dim f As T = System.Windows.Forms.Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                   If f Is Nothing Then Return
+                                   timer.Stop()
+                                   fill(f)
+                               End Sub
+        timer.Start()
+    End Sub
+
+    <Fact>
+    Public Sub TwoFactorLogonAsksForTheCode()
+        server.AddUser("DB=TESTDB&USER=coder&PASSWORD=pw&TWOFACTOR=424242")
+        Answer(Of SollaNix.frm2fa)(Sub(f)
+                                       f.tbCode.Text = "424242"
+                                       f.btnOK.PerformClick()
+                                   End Sub)
+        Start("coder", "pw")
+        Assert.Contains("<TwoFactorCode>424242</TwoFactorCode>", Soap("Logon").Last())
+        Assert.Equal(SollaNix.Globals.cred_api.SessionId, SollaNix.Globals.cred_web.SessionId)
+    End Sub
+
+    <Fact>
+    Public Sub ExpiredPasswordIsResetThroughRest()
+        server.AddUser("DB=TESTDB&USER=old&PASSWORD=pw&EXPIRED=1")
+        Answer(Of SollaNix.frmChangePassword)(Sub(f)
+                                                  f.tbCurrentPassword.Text = "pw"
+                                                  f.tbNewPassword.Text = "pw2"
+                                                  f.tbNewPasswordConfirm.Text = "pw2"
+                                                  f.btnChange.PerformClick()
+                                              End Sub)
+        Start("old", "pw")
+        Assert.Equal("pw2", server.Users().Single(Function(u) u("USER") = "old")("PASSWORD"))
+        Assert.Equal("pw2", SollaNix.PersistantValues.Retrieve("Password", True))
+        ' The add-in does not log on again after the reset; the next logon uses the new password.
+        Assert.Null(SollaNix.Globals.cred_web)
     End Sub
 End Class
