@@ -6,6 +6,7 @@ Imports PCROEXP
 ' 012's Outlook control (PCROEXP.OUTLOOK) hosted in a form as PCRCTLSVR hosts it, over the Outlook
 ' and Word stand-ins, talking to a tiny recruiting server on 127.0.0.1 that records each request
 ' and answers with Reply.
+<Collection("UI")>
 Public Class OutlookControlTests
     Implements IDisposable
 
