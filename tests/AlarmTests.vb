@@ -32,15 +32,6 @@ Public Class AlarmTests
         logged.Add(message)
     End Sub
 
-    Private Shared Function WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 20) As Boolean
-        Dim until As Date = Now.AddSeconds(seconds)
-        While Not done() AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-        Return done()
-    End Function
-
     Private Shared Function Popup() As PCRALM.Almpop1
         Return Application.OpenForms.OfType(Of PCRALM.Almpop1).FirstOrDefault(Function(f) f.Visible)
     End Function
@@ -62,7 +53,7 @@ Public Class AlarmTests
 
     Private Function Shown() As PCRALM.Almpop1
         Monitor()
-        Assert.True(WaitFor(Function() Popup() IsNot Nothing), String.Join(vbLf, logged))
+        Assert.True(WaitFor(Function() Popup() IsNot Nothing, 20), String.Join(vbLf, logged))
         Return Popup()
     End Function
 
@@ -76,7 +67,7 @@ Public Class AlarmTests
         controller.Username = "bob"
         controller.DatabaseId = "7"
         controller.BaseURL = server.Root & "/pcrbin"
-        Assert.True(WaitFor(Function() Popup() IsNot Nothing))
+        Assert.True(WaitFor(Function() Popup() IsNot Nothing, 20))
         Dim pop As PCRALM.Almpop1 = Popup()
         Assert.Equal("Call Ann", pop.tbSubject.Text)
         Assert.Equal("About the offer", pop.tbMessage.Text)
@@ -197,26 +188,12 @@ Public Class AlarmTests
         Assert.Null(Popup())
     End Sub
 
-    ' The desktop's opener (xdg-open) stands first on the PATH and notes what it is asked to open.
-    Private Shared Function Opened() As String
-        Dim bin As String = Path.Combine(Path.GetTempPath(), "opener-" & Process.GetCurrentProcess().Id)
-        Dim script As String = Path.Combine(bin, "xdg-open")
-        If Not File.Exists(script) Then
-            Directory.CreateDirectory(bin)
-            File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & bin & "/opened""" & vbLf)
-            Process.Start("chmod", "+x """ & script & """").WaitForExit()
-            Environment.SetEnvironmentVariable("PATH", bin & ":" & Environment.GetEnvironmentVariable("PATH"))
-        End If
-        File.Delete(Path.Combine(bin, "opened"))
-        Return Path.Combine(bin, "opened")
-    End Function
-
     <Fact>
     Public Sub LanguageTranslatesThePopup()
         Monitor()
         Send("SETLANGUAGE", EncodeBase64(System.Text.Encoding.UTF8.GetBytes("<Done>Fertig</Done><(1) of (2)>(1) von (2)</(1) of (2)><ALARM>Wecker</ALARM>")))
         Assert.Contains("<Done>Fertig</Done>", alarm.GetLanguage())
-        Assert.True(WaitFor(Function() Popup() IsNot Nothing))
+        Assert.True(WaitFor(Function() Popup() IsNot Nothing, 20))
         Assert.Equal("Fertig", Popup().cmdOK.Text)
         Assert.Equal("Wecker (bob) 1 von 1", Popup().Text)
     End Sub

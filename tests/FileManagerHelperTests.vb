@@ -36,15 +36,15 @@ Partial Public Class FileManagerTests
             Assert.True(WaitFor(Function()
                                     saved = If(File.Exists(log), File.ReadAllLines(log).LastOrDefault(Function(l) l.Contains("~pcrtemp")), Nothing)
                                     Return saved IsNot Nothing
-                                End Function))
+                                End Function, 15))
             Assert.EndsWith(".txt", saved)
             Assert.Equal("Quarterly figures", File.ReadAllText(saved))
             ' The helper's last progress message has reached FILEM.
-            Assert.True(WaitFor(Function() Not Manager.downloading))
+            Assert.True(WaitFor(Function() Not Manager.downloading, 15))
             ' The user's editor saves the file and reads it back.
             File.AppendAllText(saved, " revised")
             File.ReadAllText(saved)
-            Assert.True(WaitFor(Function() Manager.CMDupload.Visible))
+            Assert.True(WaitFor(Function() Manager.CMDupload.Visible, 15))
             Click(Manager.CMDupload)
             Assert.Equal({"Upload Attachment: OK"}, boxes)
             Assert.Equal({"report.txt|Quarterly figures revised"}, Scripts(server))

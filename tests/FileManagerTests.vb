@@ -43,28 +43,6 @@ Partial Public Class FileManagerTests
         End Get
     End Property
 
-    ' The desktop's opener (xdg-open) stands first on the PATH and notes what it is asked to open.
-    Private Shared Function Opened() As String
-        Dim bin As String = Path.Combine(Path.GetTempPath(), "opener-" & Process.GetCurrentProcess().Id)
-        Dim script As String = Path.Combine(bin, "xdg-open")
-        If Not File.Exists(script) Then
-            Directory.CreateDirectory(bin)
-            File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & bin & "/opened""" & vbLf)
-            Process.Start("chmod", "+x """ & script & """").WaitForExit()
-            Environment.SetEnvironmentVariable("PATH", bin & ":" & Environment.GetEnvironmentVariable("PATH"))
-        End If
-        Return Path.Combine(bin, "opened")
-    End Function
-
-    Private Shared Function WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 15) As Boolean
-        Dim until As Date = Now.AddSeconds(seconds)
-        While Not done() AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-        Return done()
-    End Function
-
     <Fact>
     Public Sub SetParamsTakesTheBackgroundColour()
         Host()
@@ -89,7 +67,7 @@ Partial Public Class FileManagerTests
         answer = DialogResult.Yes
         controller.OpenAttachment(EncodeBase64(file))
         Assert.Equal({"Confirm: No,Yes"}, boxes)
-        Assert.True(WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(file)))
+        Assert.True(WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(file), 15))
     End Sub
 
     <Fact>

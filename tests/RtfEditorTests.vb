@@ -86,15 +86,6 @@ Public Class RtfEditorTests
                  End Sub)
     End Sub
 
-    Private Shared Function WaitFor(ByVal done As Func(Of Boolean), Optional ByVal seconds As Double = 10) As Boolean
-        Dim until As Date = Now.AddSeconds(seconds)
-        While Not done() AndAlso Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-        Return done()
-    End Function
-
     <Fact>
     Public Sub TextSetInIsReadBackAsRtfAndPlainText()
         Dim r As RTF4 = Editor()
@@ -268,7 +259,7 @@ Public Class RtfEditorTests
             Dim r As RTF4 = Editor()
             Send(r, "SETTEXT", Letter)
             Part(Of Button)(r, "Command13").PerformClick()
-            Assert.True(WaitFor(Function() File.Exists(Path.Combine(bin, "printed"))))
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(bin, "printed")), 10))
             Assert.Equal(CStr(Send(r, "GETTEXT")), File.ReadAllText(Path.Combine(bin, "printed")))
         Finally
             Environment.SetEnvironmentVariable("PATH", oldpath)
