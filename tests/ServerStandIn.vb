@@ -33,6 +33,24 @@ Public Class ServerStandIn
         Return Admin("ADDTASK", fields)
     End Function
 
+    ''' <summary>Adds a user of the SOAP service from form fields (DB, USER, PASSWORD, SECURITY, PREFERENCES).</summary>
+    Public Sub AddUser(ByVal fields As String)
+        Admin("ADDUSER", fields)
+    End Sub
+
+    Public Function Users() As List(Of NameValueCollection)
+        Return Split(Admin("USERS"), vbLf).Where(Function(l) l <> "").Select(Function(l) Web.HttpUtility.ParseQueryString(l)).ToList()
+    End Function
+
+    ''' <summary>Adds a record from form fields (TYPE, ID, EMAIL).</summary>
+    Public Sub AddRecord(ByVal fields As String)
+        Admin("ADDRECORD", fields)
+    End Sub
+
+    Public Function Activities() As List(Of NameValueCollection)
+        Return Split(Admin("ACTIVITIES"), vbLf).Where(Function(l) l <> "").Select(Function(l) Web.HttpUtility.ParseQueryString(l)).ToList()
+    End Function
+
     Public Function Tasks() As List(Of NameValueCollection)
         Return Split(Admin("TASKS"), vbLf).Where(Function(l) l <> "").Select(Function(l) Web.HttpUtility.ParseQueryString(l)).ToList()
     End Function

@@ -1,7 +1,8 @@
 ' Stand-in for the recruiting server the controls call (alarm.exe, sched.exe, login.exe, ...): an
 ' HTTP server on 127.0.0.1 at the port given on the command line, with its records in memory
 ' (tasks with alarms; script records with an attachment, which scripts.exe sends and takes back;
-' gsync.exe's contacts and events, in Gsync.vb).
+' gsync.exe's contacts and events, in Gsync.vb; users of the SOAP service pcrbin/API.exe, Api.vb).
+' license.exe always refuses.
 ' Each page the controls call is one Case in Serve; admin adds records and reads them back.
 '   mono TestServer.exe <port>
 Imports System.Globalization
@@ -30,6 +31,7 @@ Module Server
         Console.WriteLine("Listening on http://127.0.0.1:" & args(0) & "/")
         Do
             Dim context As HttpListenerContext = listener.GetContext()
+            If LCase(Path.GetFileName(context.Request.Url.AbsolutePath)) = "api.exe" Then Api.Serve(context, Requests) : Continue Do
             Dim reply As String
             Try
                 reply = Serve(context.Request)
@@ -95,6 +97,25 @@ Module Server
                 Return Gsync.Serve(page, q)
             Case "login.exe "
                 If q("uid") = "endsessionclose" Then Return "<code>200 OK</code>"
+            Case "resetpassword "
+                Return Api.ResetPassword(body)
+            Case "admin ADDRECORD"
+                Dim record As New Specialized.NameValueCollection(q)
+                record.Remove("action")
+                Api.Records.Add(record)
+                Return record("ID")
+            Case "admin ACTIVITIES"
+                Return String.Join(vbLf, Api.Activities.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
+            Case "admin USERS"
+                Return String.Join(vbLf, Api.Users.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
+            Case "license.exe "
+                ' The licence server never grants a licence: the answer does not start with "1".
+                Return "0 No licence for this serial number"
+            Case "admin ADDUSER"
+                Dim user As New Specialized.NameValueCollection(q)
+                user.Remove("action")
+                Api.Users.Add(user)
+                Return user("USER")
             Case "admin ADDTASK"
                 Dim task As New Specialized.NameValueCollection(q)
                 task.Remove("action")

@@ -1,0 +1,139 @@
+' Stand-in for the recruiting server's SOAP service pcrbin/API.exe that the Outlook add-in calls:
+' SOAP 1.1, each message gzip-compressed both ways, the operation in SOAPAction "urn:<Op>", the
+' messages wrapped in <Op>/<Op>Response with no namespace. Users (admin ADDUSER), sessions and
+' configurations are kept in memory; a failed call answers a SOAP fault "<code>: <reason>".
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Net
+Imports System.Text
+Imports System.Xml.Linq
+
+Module Api
+    ''' <summary>A user: DB, USER, PASSWORD; SECURITY and PREFERENCES as Name=Value;... lists.</summary>
+    Friend ReadOnly Users As New List(Of Specialized.NameValueCollection)
+    ''' <summary>Records (admin ADDRECORD): TYPE (RECORD_TYPE_CANDIDATES, ...), ID, EMAIL.</summary>
+    Friend ReadOnly Records As New List(Of Specialized.NameValueCollection)
+    ''' <summary>Activities and campaign analytics written (admin ACTIVITIES): DB, TYPE, ID, SUBJECT, ...</summary>
+    Friend ReadOnly Activities As New List(Of Specialized.NameValueCollection)
+    ''' <summary>The open sessions by their id: the user's record.</summary>
+    Private ReadOnly Sessions As New Dictionary(Of String, Specialized.NameValueCollection)
+    ''' <summary>Each database's configurations by name ("DB|CONFIGURATION_BASEURL").</summary>
+    Private ReadOnly Configurations As New Dictionary(Of String, String)
+    Private NextSession As Integer = 1
+    Private ReadOnly SoapNs As XNamespace = "http://schemas.xmlsoap.org/soap/envelope/"
+
+    Sub Serve(ByVal context As HttpListenerContext, ByVal requests As List(Of String))
+        Dim action As String = context.Request.Headers("SOAPAction").Trim(""""c)
+        Dim body As XElement
+        Using gz As New GZipStream(context.Request.InputStream, CompressionMode.Decompress)
+            body = XDocument.Load(gz).Descendants(SoapNs + "Body").First().Elements().First()
+        End Using
+        requests.Add("SOAP " & action & " " & body.ToString(SaveOptions.DisableFormatting))
+        Dim reply As XElement
+        Try
+            reply = New XElement(body.Name.LocalName & "Response", Answer(Mid(action, 5), body))
+        Catch ex As Exception
+            context.Response.StatusCode = 500
+            reply = New XElement(SoapNs + "Fault", New XElement("faultcode", "s:Server"), New XElement("faultstring", ex.Message))
+        End Try
+        Dim envelope() As Byte = Encoding.UTF8.GetBytes(New XElement(SoapNs + "Envelope", New XAttribute(XNamespace.Xmlns + "s", SoapNs), New XElement(SoapNs + "Body", reply)).ToString(SaveOptions.DisableFormatting))
+        context.Response.ContentType = "application/x-gzip"
+        Using gz As New GZipStream(context.Response.OutputStream, CompressionMode.Compress)
+            gz.Write(envelope, 0, envelope.Length)
+        End Using
+        context.Response.Close()
+    End Sub
+
+    ' The response's members for one operation.
+    Private Function Answer(ByVal op As String, ByVal body As XElement) As Object
+        Dim cred As XElement = body.Element("Credentials")
+        If op = "Logon" Then Return New XElement("Credentials", Logon(cred))
+        If op = "LogonWithPasswordChange" Then
+            ' The old password must be right; the user's password is then the new one.
+            Dim changed = Users.FirstOrDefault(Function(u) u("USER") = CStr(cred.Element("UserName")) AndAlso u("PASSWORD") = CStr(cred.Element("Password")))
+            If changed Is Nothing Then Throw New Exception("100: Invalid username or password")
+            changed("PASSWORD") = CStr(body.Element("NewPassword"))
+            changed.Remove("EXPIRED")
+            cred.Element("Password").Value = changed("PASSWORD")
+            Return New XElement("Credentials", Logon(cred))
+        End If
+        Dim user As Specialized.NameValueCollection = Nothing
+        If Not Sessions.TryGetValue(CStr(cred.Element("SessionId")), user) Then Throw New Exception("105: Session not found")
+        Dim db As String = user("DB")
+        Select Case op
+            Case "Logoff"
+                Sessions.Remove(CStr(cred.Element("SessionId")))
+                Return New XElement("Return", "true")
+            Case "GetConfigurations"
+                Return New XElement("Configurations", body.Elements().ElementAt(1).Elements().Select(Function(c) New XElement("item", Lookup(db & "|" & c.Value))))
+            Case "SetConfigurations"
+                Dim names = body.Elements().ElementAt(1).Elements().ToList(), values = body.Elements().ElementAt(2).Elements().ToList()
+                For i As Integer = 0 To Math.Min(names.Count, values.Count) - 1
+                    Configurations(db & "|" & names(i).Value) = values(i).Value
+                Next
+                Return New XElement("Return", "true")
+            Case "CreateEmailActivities"
+                ' One activity on the record named, or else on each record whose address is among
+                ' the mail's addresses; the count written.
+                Dim addresses As String = LCase(String.Join(",", {"FromAddress", "ToAddresses", "CCAddresses", "BCCAddresses"}.Select(Function(n) CStr(body.Element(n)))))
+                Dim targets = If(CStr(body.Element("RecordId")) <> "", {New Specialized.NameValueCollection From {{"TYPE", CStr(body.Element("RecordType"))}, {"ID", CStr(body.Element("RecordId"))}}}.ToList(),
+                                 Records.Where(Function(r) r("EMAIL") <> "" AndAlso addresses.Contains(LCase(r("EMAIL")))).ToList())
+                For Each r In targets
+                    Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "EMAIL"}, {"TYPE", r("TYPE")}, {"ID", r("ID")}, {"SUBJECT", CStr(body.Element("Subject"))}, {"OUTGOING", CStr(body.Element("DirectionOutgoing"))}, {"BODY", CStr(body.Element("Body"))}})
+                Next
+                Return New XElement("Return", targets.Count)
+            Case "CreateCampaignAnalytic"
+                Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "CAMPAIGN"}, {"ID", CStr(body.Element("CampaignId"))}, {"SUBJECT", CStr(body.Element("Subject"))}})
+                Return New XElement("Return", 1)
+            Case "GetUserSecurities", "GetUserSecuritiesV2"
+                Return New XElement("UserSecurities", Pairs(user("SECURITY"), "UserSecurity"))
+            Case "GetUserPreferences"
+                Return New XElement("UserPreferences", Pairs(user("PREFERENCES"), "UserPreference"))
+        End Select
+        Throw New Exception("501: " & op & " is not supported")
+    End Function
+
+    ' The user's credentials with a new session, or a fault for a wrong database, name or password.
+    Private Function Logon(ByVal cred As XElement) As IEnumerable(Of XElement)
+        Dim user = Users.FirstOrDefault(Function(u) String.Equals(u("DB"), CStr(cred.Element("DatabaseId")), StringComparison.OrdinalIgnoreCase) AndAlso
+                                            String.Equals(u("USER"), CStr(cred.Element("UserName")), StringComparison.OrdinalIgnoreCase))
+        If user Is Nothing OrElse user("PASSWORD") <> CStr(cred.Element("Password")) Then Throw New Exception("100: Invalid username or password")
+        ' A user with a two-factor code must send it; one whose password expired gets a reset token.
+        If user("TWOFACTOR") <> "" AndAlso CStr(cred.Element("TwoFactorCode")) <> user("TWOFACTOR") Then Throw New Exception("612: Two-factor code required")
+        If user("EXPIRED") = "1" Then
+            user("TOKEN") = Guid.NewGuid().ToString("N")
+            Throw New Exception("101: Password expired <tokenpwreset>" & user("TOKEN") & "</tokenpwreset>")
+        End If
+        Dim id As String = "S" & NextSession
+        NextSession += 1
+        Sessions(id) = user
+        ' In the contract's order: the members before SessionId, the new session, the rest.
+        Dim before() As String = {"UserName", "DatabaseId", "Usage", "LanguageId"}
+        Return cred.Elements().Where(Function(e) before.Contains(e.Name.LocalName)).Concat({New XElement("SessionId", id)}) _
+            .Concat(cred.Elements().Where(Function(e) Not before.Contains(e.Name.LocalName) AndAlso e.Name <> "Password" AndAlso e.Name <> "SessionId"))
+    End Function
+
+    ''' <summary>
+    ''' The REST password reset (rest/uiapi/access-token/resetpassword): root/OldPassword, tokenpwreset
+    ''' and Password; the user the token was given to gets the new password.
+    ''' </summary>
+    Function ResetPassword(ByVal body As String) As String
+        Dim root As XElement = XElement.Parse(body)
+        Dim user = Users.FirstOrDefault(Function(u) u("TOKEN") <> "" AndAlso u("TOKEN") = CStr(root.Element("tokenpwreset")))
+        If user Is Nothing OrElse user("PASSWORD") <> CStr(root.Element("OldPassword")) Then Return "<root><success>false</success><error>Invalid reset token or password</error></root>"
+        user("PASSWORD") = CStr(root.Element("Password"))
+        user.Remove("TOKEN")
+        user.Remove("EXPIRED")
+        Return "<root><success>true</success></root>"
+    End Function
+
+    Private Function Lookup(ByVal key As String) As String
+        Dim value As String = Nothing
+        Return If(Configurations.TryGetValue(key, value), value, "")
+    End Function
+
+    ' "Name=Value;..." as <element><Name>..</Name><Value>..</Value></element> items.
+    Private Function Pairs(ByVal list As String, ByVal element As String) As IEnumerable(Of XElement)
+        Return Split(list & "", ";").Where(Function(p) p.Contains("=")).Select(Function(p) New XElement(element, New XElement("Name", Split(p, "=")(0)), New XElement("Value", Split(p, "=")(1))))
+    End Function
+End Module
