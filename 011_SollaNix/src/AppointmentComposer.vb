@@ -30,7 +30,7 @@ Friend Class AppointmentComposer
                 Dim item_ptr As IntPtr = Runtime.InteropServices.Marshal.GetIUnknownForObject(oAppointment)
                 ' The new runtime wrapper is distinct from the caller's, so releasing it in
                 ' Dispose leaves the caller's own reference to the appointment usable.
-                Me.oAppointment = CType(Runtime.InteropServices.Marshal.GetUniqueObjectForIUnknown(item_ptr), AppointmentItem)
+                Me.oAppointment = CType(UniqueObjectForIUnknown(item_ptr), AppointmentItem)
                 ' GetIUnknownForObject added a reference to the pointer. This balances it, and the
                 ' new wrapper keeps its own reference.
                 Runtime.InteropServices.Marshal.Release(item_ptr)

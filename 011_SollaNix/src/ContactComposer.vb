@@ -28,7 +28,7 @@ Class ContactComposer
                 ' Releasing it in Dispose then leaves the caller's wrapper untouched.
                 ' Marshal.Release balances the reference taken by GetIUnknownForObject.
                 Dim iUnk As IntPtr = Runtime.InteropServices.Marshal.GetIUnknownForObject(oContact)
-                Me.oContact = Runtime.InteropServices.Marshal.GetUniqueObjectForIUnknown(iUnk)
+                Me.oContact = UniqueObjectForIUnknown(iUnk)
                 Marshal.Release(iUnk)
             Else
                 ' With auto_release the caller's wrapper is shared, so Dispose releases the

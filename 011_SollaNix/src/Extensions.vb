@@ -54,6 +54,18 @@ Module Extensions
     End Sub
 
     ''' <summary>
+    ''' Marshal.GetUniqueObjectForIUnknown; where the runtime has no COM wrappers (Mono) the
+    ''' object behind the pointer, which is what it gives for a managed object.
+    ''' </summary>
+    Public Function UniqueObjectForIUnknown(ByVal unknown As IntPtr) As Object
+        Try
+            Return Runtime.InteropServices.Marshal.GetUniqueObjectForIUnknown(unknown)
+        Catch ex As PlatformNotSupportedException
+            Return Runtime.InteropServices.Marshal.GetObjectForIUnknown(unknown)
+        End Try
+    End Function
+
+    ''' <summary>
     ''' True only when called on the thread whose managed id was stored in main_thread_id. Logging
     ''' happens only when log_entry is set.
     ''' </summary>
@@ -70,8 +82,6 @@ Module Extensions
     ''' The ANSI entry points are bound explicitly; ExactSpelling stops the runtime from looking for
     ''' other name variants.
     ''' </summary>
-    <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="PeekMessageA", ExactSpelling:=True, SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi), System.Security.SuppressUnmanagedCodeSecurity> Public Function PeekMessage(ByRef lpMsg As MSG, ByVal hwnd As IntPtr, ByVal wMsgFilterMin As UInt32, ByVal wMsgFilterMax As UInt32, ByVal wRemoveMsg As UInt32) As Int32
-    End Function
 
     <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="TranslateMessage", ExactSpelling:=True, SetLastError:=True, CharSet:=System.Runtime.InteropServices.CharSet.Ansi), System.Security.SuppressUnmanagedCodeSecurity> Public Function TranslateMessage(ByRef lpMsg As MSG) As Int32
     End Function

@@ -669,7 +669,7 @@ Imports System.Runtime.Serialization
             If Not auto_release Then
                 'auto_release does not handle Inspector listed items
                 Dim ptr = Marshal.GetIUnknownForObject(oMail)
-                Me.oMail = Marshal.GetUniqueObjectForIUnknown(ptr)
+                Me.oMail = UniqueObjectForIUnknown(ptr)
                 Marshal.Release(ptr)
             Else
                 Me.oMail = oMail

@@ -18,7 +18,7 @@ Class Outlook_Attachment
         Try
             If auto_release = False Then
                 Dim i As IntPtr = Marshal.GetIUnknownForObject(a)
-                Me.Attachment = Marshal.GetUniqueObjectForIUnknown(i)
+                Me.Attachment = UniqueObjectForIUnknown(i)
                 ' Balances the reference GetIUnknownForObject added; the new wrapper holds its
                 ' own.
                 Marshal.Release(i)

@@ -48,7 +48,7 @@ Friend Class Outlook_Proxy
             ' Marshal.Release then drops the reference that GetIUnknownForObject added. The unique
             ' wrapper keeps its own reference.
             Dim ptr As IntPtr = Runtime.InteropServices.Marshal.GetIUnknownForObject(stores)
-            Me.s = Runtime.InteropServices.Marshal.GetUniqueObjectForIUnknown(ptr)
+            Me.s = UniqueObjectForIUnknown(ptr)
             Runtime.InteropServices.Marshal.Release(ptr)
             ' Keep this release after Me.s is built, because the pointer above is taken from
             ' stores.

@@ -467,7 +467,7 @@ x:
             ' balances the reference added by GetIUnknownForObject.
             If auto_release = False Then
                 Dim p As IntPtr = Runtime.InteropServices.Marshal.GetIUnknownForObject(oMail)
-                oReport = CType(Runtime.InteropServices.Marshal.GetUniqueObjectForIUnknown(p), Microsoft.Office.Interop.Outlook.ReportItem)
+                oReport = CType(UniqueObjectForIUnknown(p), Microsoft.Office.Interop.Outlook.ReportItem)
                 Runtime.InteropServices.Marshal.Release(p)
             Else
                 ' With auto_release the caller's wrapper is used as-is, so Dispose releases the

@@ -26,7 +26,9 @@ Module WindowManipulation
 
     <SuppressUnmanagedCodeSecurity()> Private Declare Function IsWindowVisible Lib "user32" (ByVal hwnd As IntPtr) As Integer
     <SuppressUnmanagedCodeSecurity()> Public Declare Function GetParent Lib "user32" (ByVal hwnd As IntPtr) As Integer
-    <SuppressUnmanagedCodeSecurity()> Public Declare Function SetParent Lib "user32" (ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As IntPtr
+    Public Function SetParent(ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As IntPtr
+        Return User32.SetParent(hWndChild, hWndNewParent)
+    End Function
     ''' <summary>
     ''' -1 marks "no window found" throughout this module.
     ''' </summary>

@@ -37,9 +37,8 @@ Friend Class frmPCRecruiter
     Public Shared Function GetWindowRect(ByVal hwnd As IntPtr, ByRef lpRect As RECT) As IntPtr
     End Function
 
-    <DllImport("user32", CharSet:=CharSet.Ansi, SetLastError:=True, ExactSpelling:=True,
-      EntryPoint:="SetParent"), SuppressUnmanagedCodeSecurity()>
     Private Shared Function SetParent(ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As IntPtr
+        Return User32.SetParent(hWndChild, hWndNewParent)
     End Function
 
     Public Sub New()

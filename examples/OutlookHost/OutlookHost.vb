@@ -12,49 +12,74 @@ Imports Microsoft.Office.Interop.Outlook
 '''   Toolbar_Company              a click on a command-bar or ribbon button, by its name
 '''   AdxCommandBarDropDownDatabase 2   a pick in a drop-down list (from 1; a ribbon drop-down from 0)
 '''   select Inbox|Calendar|Contacts subject   selects the item with that subject in the explorer
-'''   newmail subject              a mail arrives in the Inbox; the add-in's new-mail timer ticks
+'''   newmail sender subject       a mail arrives in the Inbox; the add-in's new-mail timer ticks
 '''   pane                         the explorer shows the add-in's pane
+'''   answer frm2fa tbCode=1 btnOK  fills in boxes of the open window of that type, clicks a button
 '''   Quit                         Outlook closes (also at the end of input)
-''' With four arguments (server URL, database, user, password) the connection is stored first, as
-''' the options form stores it (HKCU\Software\TELNEREX).
+''' An event that opens a modal window prints when the window shows; the next lines can answer it.
+''' Each four arguments (server URL, database, user, password) are a connection, stored first as
+''' the options form stores them (HKCU\Software\TELNEREX, URL, URL1, ...) in place of those stored.
 ''' </summary>
 Module OutlookHost
     Private outlook As New Application
     Private addin As Object
     Private host As Form
+    Private ReadOnly waiting As New Stack(Of IAsyncResult)
 
     <STAThread>
     Sub Main(ByVal args() As String)
-        If args.Length = 4 Then StoreConnection(args(0), args(1), args(2), args(3))
+        If args.Length >= 4 Then Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\TELNEREX", False)
+        For i As Integer = 0 To args.Length - 4 Step 4
+            StoreConnection(If(i = 0, "", CStr(i \ 4)), args(i), args(i + 1), args(i + 2), args(i + 3))
+        Next
         host = New Form With {.Text = "Outlook", .ShowInTaskbar = False, .Opacity = 0}
-        AddHandler host.Shown, Sub() Start()
+        AddHandler host.Shown, Sub() Call New Thread(AddressOf ReadEvents) With {.IsBackground = True}.Start()
         System.Windows.Forms.Application.Run(host)
     End Sub
 
-    Private Sub Start()
-        addin = CreateObject("SollaNix.AddinModule")
-        addin.HostApplication = outlook
-        addin.RaiseAddinStartupComplete()
-        Console.WriteLine("started: " & State())
-        Dim reader As New Thread(AddressOf ReadEvents) With {.IsBackground = True}
-        reader.Start()
-    End Sub
-
     Private Sub ReadEvents()
+        Run("started")
         Dim line As String = Console.ReadLine()
         Do While line IsNot Nothing AndAlso line.Trim() <> "Quit"
-            Dim command As String = line.Trim()
-            If command <> "" Then Console.WriteLine(CStr(host.Invoke(Function() Raise(command))))
+            If line.Trim() <> "" Then Run(line.Trim())
             line = Console.ReadLine()
         Loop
-        Console.WriteLine(CStr(host.Invoke(Function() Raise("Quit"))))
+        Run("Quit")
         host.Invoke(Sub() host.Close())
+    End Sub
+
+    ''' <summary>
+    ''' Raises one event on the UI thread and prints when it is done. An event that opens a modal
+    ''' window prints then and waits under it; it and the events before it print when they end.
+    ''' </summary>
+    Private Sub Run(ByVal command As String)
+        waiting.Push(host.BeginInvoke(Function() Raise(command)))
+        Dim printed As Boolean = False
+        Do While waiting.Count > 0
+            If waiting.Peek().AsyncWaitHandle.WaitOne(100) Then
+                Console.WriteLine(CStr(host.EndInvoke(waiting.Pop())))
+                printed = True
+            ElseIf CBool(host.Invoke(Function() System.Windows.Forms.Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal AndAlso f.Visible))) Then
+                If Not printed Then Console.WriteLine(CStr(host.Invoke(Function() command & ": " & State())))
+                Return
+            End If
+        Loop
     End Sub
 
     Private Function Raise(ByVal line As String) As String
         Try
             Dim words() As String = line.Split(New Char() {" "c}, 3)
             Select Case words(0)
+                Case "started"
+                    addin = CreateObject("SollaNix.AddinModule")
+                    addin.HostApplication = outlook
+                    addin.RaiseAddinStartupComplete()
+                Case "answer"
+                    Dim window As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).First(Function(f) f.GetType().Name = words(1) AndAlso f.Visible)
+                    For Each setting As String In words(2).Split(" "c)
+                        Dim c As Control = Control(setting.Split("="c)(0), window)
+                        If setting.Contains("=") Then c.Text = setting.Substring(setting.IndexOf("="c) + 1) Else CType(c, IButtonControl).PerformClick()
+                    Next
                 Case "Quit"
                     Control("adxOutlookEvents").RaiseQuit()
                 Case "pane"
@@ -66,7 +91,8 @@ Module OutlookHost
                     explorer.AddToSelection(folder.Items.Find("[Subject] = '" & words(2) & "'"))
                 Case "newmail"
                     Dim mail As MailItem = CType(outlook.CreateItem(OlItemType.olMailItem), MailItem)
-                    mail.Subject = words(1) & If(words.Length > 2, " " & words(2), "")
+                    mail.SenderEmailAddress = words(1)
+                    mail.Subject = words(2)
                     mail.Move(outlook.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox))
                     Tick(Control("NewMailTimer"))
                 Case Else
@@ -92,11 +118,12 @@ Module OutlookHost
         End Try
     End Function
 
-    ''' <summary>A control of the add-in by its name, as the loader knows them from the module.</summary>
-    Private Function Control(ByVal name As String) As Object
-        Dim p As PropertyInfo = addin.GetType().GetProperty(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance)
+    ''' <summary>A control of the add-in (or of a window) by its name, as the loader knows them from the module.</summary>
+    Private Function Control(ByVal name As String, Optional ByVal owner As Object = Nothing) As Object
+        owner = If(owner, addin)
+        Dim p As PropertyInfo = owner.GetType().GetProperty(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance)
         If p Is Nothing Then Throw New ArgumentException("no such control: " & name)
-        Return p.GetValue(addin)
+        Return p.GetValue(owner)
     End Function
 
     ''' <summary>The timer's interval has passed.</summary>
@@ -115,12 +142,12 @@ Module OutlookHost
     End Function
 
     ''' <summary>The connection as the options form stores it: Base64 text, the password under DPAPI.</summary>
-    Private Sub StoreConnection(ByVal url As String, ByVal database As String, ByVal user As String, ByVal password As String)
+    Private Sub StoreConnection(ByVal n As String, ByVal url As String, ByVal database As String, ByVal user As String, ByVal password As String)
         Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\TELNEREX")
         Dim utf8 As Text.Encoding = Text.Encoding.UTF8
         For Each setting In {("Name", database), ("URL", url), ("DatabaseId", database), ("Username", user), ("RememberPassword", "1")}
-            key.SetValue("PERSIST_" & setting.Item1, Convert.ToBase64String(utf8.GetBytes(setting.Item2)))
+            key.SetValue("PERSIST_" & setting.Item1 & n, Convert.ToBase64String(utf8.GetBytes(setting.Item2)))
         Next
-        key.SetValue("PERSIST_Password", Convert.ToBase64String(ProtectedData.Protect(utf8.GetBytes(password), utf8.GetBytes("SollaNix"), DataProtectionScope.CurrentUser)))
+        key.SetValue("PERSIST_Password" & n, Convert.ToBase64String(ProtectedData.Protect(utf8.GetBytes(password), utf8.GetBytes("SollaNix"), DataProtectionScope.CurrentUser)))
     End Sub
 End Module

@@ -241,6 +241,7 @@ Public Module User32
             holder.Controls.Add(child)
             holder.Show()
         Else
+            If TypeOf child Is Form Then CType(child, Form).TopLevel = False
             child.Parent = parent
         End If
         Return old

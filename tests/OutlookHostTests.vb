@@ -1,0 +1,90 @@
+Imports System.IO
+Imports Xunit
+
+' 011's start, events and jobs from Outlook's example host (examples/OutlookHost) against the server
+' stand-in (stubs/server, SOAP service pcrbin/API.exe): the host stores the connection it is given
+' (HKCU\Software\TELNEREX, pointed at 127.0.0.1), creates the add-in over the Outlook stand-in,
+' raises start-up, then one event a line, printing "<event>: <windows, Login/Logout, database>".
+<Collection("UI")>
+Public Class OutlookHostTests
+    Implements IDisposable
+
+    Private ReadOnly server As New ServerStandIn
+
+    Public Sub New()
+        server.AddUser("DB=TESTDB&USER=tester&PASSWORD=secret&SECURITY=Data_Transfer%3D2")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        server.Dispose()
+    End Sub
+
+    ' Runs the host as its user does, one event a line, and returns the line it printed for each.
+    ' Each logon is "database user password" on the server stand-in.
+    Private Function Host(ByVal logons() As String, ByVal ParamArray events() As String) As Dictionary(Of String, String)
+        Dim dir As String = Path.GetDirectoryName(New Uri(GetType(OutlookHostTests).Assembly.CodeBase).LocalPath)
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(dir, "OutlookHost.exe") & """ " & String.Join(" ", logons.Select(Function(l) server.Root & " " & l))) With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .WorkingDirectory = dir}
+        Dim printed As New Dictionary(Of String, String)
+        Using p As Process = Process.Start(psi)
+            For Each e As String In events
+                p.StandardInput.WriteLine(e)
+            Next
+            p.StandardInput.Close()
+            ' The helper programs the add-in starts share the output, so reading stops at Quit.
+            Dim reading As Task = Task.Run(Sub()
+                                               Dim line As String = p.StandardOutput.ReadLine()
+                                               Do While line IsNot Nothing
+                                                   Dim colon As Integer = line.IndexOf(": ")
+                                                   If colon > 0 AndAlso Not printed.ContainsKey(line.Substring(0, colon)) Then printed(line.Substring(0, colon)) = line.Substring(colon + 2)
+                                                   If line.StartsWith("Quit: ") Then Exit Do
+                                                   line = p.StandardOutput.ReadLine()
+                                               Loop
+                                           End Sub)
+            reading.Wait(180000)
+            If Not p.WaitForExit(10000) Then p.Kill()
+        End Using
+        Return printed
+    End Function
+
+    Private Function Soap(ByVal action As String) As String()
+        Return server.Requests().Where(Function(r) r.StartsWith("SOAP urn:" & action & " ")).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub StartUpLogsOnEachConnectionAndQuitLogsOff()
+        server.AddUser("DB=SECONDDB&USER=other&PASSWORD=secret")
+        Dim r = Host({"TESTDB tester secret", "SECONDDB other secret"}, "AdxCommandBarDropDownDatabase 2", "AdxRibbonDropDown_Database 0", "Toolbar_Config", "AdxRibbonButton_Config")
+        Assert.EndsWith("Logout button, database TESTDB", r("started"))
+        Assert.Contains({"tester", "other"}, Function(u) Soap("Logon").Any(Function(s) s.Contains("<UserName>" & u & "</UserName>")))
+        ' A pick in either database list makes that database current.
+        Assert.EndsWith("database SECONDDB", r("AdxCommandBarDropDownDatabase 2"))
+        Assert.EndsWith("database TESTDB", r("AdxRibbonDropDown_Database 0"))
+        ' Config opens the options form, and once only.
+        Assert.StartsWith("windows [frmConfiguration ", r("Toolbar_Config"))
+        Assert.Equal(r("Toolbar_Config"), r("AdxRibbonButton_Config"))
+        ' The server base URL is written back, as the server had none.
+        Assert.Contains("<item>" & server.Root & "/pcrbin</item>", Soap("SetConfigurations").First())
+        ' Quit logs off every session.
+        Assert.Contains("Login button", r("Quit"))
+        Assert.Equal(Soap("Logon").Length, Soap("Logoff").Length)
+    End Sub
+
+    <Fact>
+    Public Sub TwoFactorLogonAsksForTheCode()
+        server.AddUser("DB=TESTDB&USER=coder&PASSWORD=pw&TWOFACTOR=424242")
+        Dim r = Host({"TESTDB coder pw"}, "answer frm2fa tbCode=424242 btnOK", "Toolbar_Logout")
+        Assert.Contains("frm2fa ""Two-Factor Verification""", r("started"))
+        Assert.Contains("<TwoFactorCode>424242</TwoFactorCode>", Soap("Logon").Last())
+        Assert.EndsWith("Logout button, database TESTDB", r("Toolbar_Logout"))
+    End Sub
+
+    <Fact>
+    Public Sub ExpiredPasswordIsResetThroughRest()
+        server.AddUser("DB=TESTDB&USER=old&PASSWORD=pw&EXPIRED=1")
+        Dim r = Host({"TESTDB old pw"}, "answer frmChangePassword tbCurrentPassword=pw tbNewPassword=pw2 tbNewPasswordConfirm=pw2 btnChange")
+        Assert.Contains("frmChangePassword", r("started"))
+        Assert.Equal("pw2", server.Users().Single(Function(u) u("USER") = "old")("PASSWORD"))
+        Assert.Contains(server.Requests(), Function(s) s.Contains("resetpassword"))
+    End Sub
+End Class
