@@ -26,6 +26,17 @@ Public Class OutlookHostTests
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(dir, "OutlookHost.exe") & """ " & String.Join(" ", logons.Select(Function(l) server.Root & " " & l))) With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .WorkingDirectory = dir}
         Dim printed As New Dictionary(Of String, String)
+        ' Each browser the add-in opens starts PCRCTLSVR, whose WebView2 has no runtime here and says
+        ' so in a box; the user answers it.
+        Dim running As Boolean = True
+        Dim user As Task = Task.Run(Sub()
+                                        While running
+                                            For Each w As String In Xdotool("search --name ^Error.Initializing.Browser$").Split(ChrW(10)).Where(Function(x) x <> "")
+                                                Xdotool("windowfocus --sync " & w & " key Return")
+                                            Next
+                                            Threading.Thread.Sleep(300)
+                                        End While
+                                    End Sub)
         Using p As Process = Process.Start(psi)
             For Each e As String In events
                 p.StandardInput.WriteLine(e)
@@ -44,7 +55,17 @@ Public Class OutlookHostTests
             reading.Wait(180000)
             If Not p.WaitForExit(10000) Then p.Kill()
         End Using
+        running = False
+        user.Wait()
         Return printed
+    End Function
+
+    Private Shared Function Xdotool(ByVal args As String) As String
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim out As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return out
+        End Using
     End Function
 
     Private Function Soap(ByVal action As String) As String()
@@ -86,5 +107,25 @@ Public Class OutlookHostTests
         Assert.Contains("frmChangePassword", r("started"))
         Assert.Equal("pw2", server.Users().Single(Function(u) u("USER") = "old")("PASSWORD"))
         Assert.Contains(server.Requests(), Function(s) s.Contains("resetpassword"))
+    End Sub
+
+    ' New mail from a record's address becomes an e-mail activity on it: the new-mail timer sends
+    ' the inbox crawler scanning, the mail is tagged and queued, the writer thread sends it.
+    <Fact>
+    Public Sub NewMailFromARecordBecomesItsActivity()
+        server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com")
+        Host({"TESTDB tester secret"}, "newmail ann@example.com Offer letter", "wait 20")
+        Dim activity = Assert.Single(server.Activities())
+        Assert.Equal({"7", "Offer letter", "false"}, {activity("ID"), activity("SUBJECT"), activity("OUTGOING")})
+    End Sub
+
+    ' The selected mail's sender: a known address opens its name record, another a new one.
+    <Fact>
+    Public Sub IndicatorLooksUpTheSender()
+        server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com")
+        Dim r = Host({"TESTDB tester secret"}, "newmail ann@example.com Hello", "select Inbox Hello", "Toolbar_Indicator",
+                     "newmail bob@example.com Hi", "select Inbox Hi", "AdxRibbonButton_Indicator")
+        Assert.StartsWith("windows [frmDropdown ""Name Record""]", r("Toolbar_Indicator"))
+        Assert.Contains("frmDropdown ""Create Name Record""", r("AdxRibbonButton_Indicator"))
     End Sub
 End Class

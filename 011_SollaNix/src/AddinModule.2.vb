@@ -45,6 +45,14 @@ Partial Public Class AddinModule
         Try
             AddinModule_Ref = Me
             OlApp = CType(HostApplication, Microsoft.Office.Interop.Outlook._Application)
+            ' The default folders' names, by which the other stores' folders are found.
+            With OlApp.Session
+                inbox_name = .GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderInbox).Name
+                sentitems_name = .GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderSentMail).Name
+                outbox_name = .GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderOutbox).Name
+                drafts_name = .GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDrafts).Name
+                deleteditems_name = .GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDeletedItems).Name
+            End With
             main_thread_id = Threading.Thread.CurrentThread.ManagedThreadId
             apppath = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "PCLIENT")
             IO.Directory.CreateDirectory(apppath)

@@ -14,6 +14,7 @@ Imports Microsoft.Office.Interop.Outlook
 '''   select Inbox|Calendar|Contacts subject   selects the item with that subject in the explorer
 '''   newmail sender subject       a mail arrives in the Inbox; the add-in's new-mail timer ticks
 '''   pane                         the explorer shows the add-in's pane
+'''   wait 15                      Outlook runs on for that many seconds
 '''   answer frm2fa tbCode=1 btnOK  fills in boxes of the open window of that type, clicks a button
 '''   Quit                         Outlook closes (also at the end of input)
 ''' An event that opens a modal window prints when the window shows; the next lines can answer it.
@@ -82,6 +83,12 @@ Module OutlookHost
                     Next
                 Case "Quit"
                     Control("adxOutlookEvents").RaiseQuit()
+                Case "wait"
+                    Dim until As Date = Now.AddSeconds(CDbl(words(1)))
+                    Do While Now < until
+                        System.Windows.Forms.Application.DoEvents()
+                        Thread.Sleep(50)
+                    Loop
                 Case "pane"
                     Control("TALVINORMain").ShowForm()
                 Case "select"
@@ -145,7 +152,7 @@ Module OutlookHost
     Private Sub StoreConnection(ByVal n As String, ByVal url As String, ByVal database As String, ByVal user As String, ByVal password As String)
         Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\TELNEREX")
         Dim utf8 As Text.Encoding = Text.Encoding.UTF8
-        For Each setting In {("Name", database), ("URL", url), ("DatabaseId", database), ("Username", user), ("RememberPassword", "1")}
+        For Each setting In {("Name", database), ("URL", url), ("DatabaseId", database), ("Username", user), ("RememberPassword", "1"), ("ActivitiesProfile", outlook.Session.DefaultStore.DisplayName)}
             key.SetValue("PERSIST_" & setting.Item1 & n, Convert.ToBase64String(utf8.GetBytes(setting.Item2)))
         Next
         key.SetValue("PERSIST_Password" & n, Convert.ToBase64String(ProtectedData.Protect(utf8.GetBytes(password), utf8.GetBytes("SollaNix"), DataProtectionScope.CurrentUser)))

@@ -14,7 +14,7 @@ Public MustInherit Class OutlookItem
     Friend Home As Folder
     Private ReadOnly props As New UserProperties(Me)
     Private ReadOnly files As New Attachments
-    Private ReadOnly accessor As New PropertyAccessor
+    Private ReadOnly accessor As New PropertyAccessor With {.Owner = Me}
 
     Friend Shared Function Create(type As OlItemType) As OutlookItem
         Return CType(New _Application().CreateItem(type), OutlookItem)
@@ -564,9 +564,15 @@ End Class
 ''' <summary>Named properties of an item or attachment, set and read back by their schema name.</summary>
 Public Class PropertyAccessor
     Private ReadOnly values As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
+    Friend Owner As OutlookItem
+    ' MAPI properties that are the item's own members.
+    Private Shared ReadOnly members As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
+        {"http://schemas.microsoft.com/mapi/proptag/0x0C1F001E", "SenderEmailAddress"},
+        {"http://schemas.microsoft.com/mapi/proptag/0x0C1A001E", "SenderName"}}
 
     Public Function GetProperty(SchemaName As String) As Object
         Dim v As Object = Nothing
+        If members.TryGetValue(SchemaName, v) AndAlso TypeOf Owner Is MailItem Then Return CallByName(Owner, CStr(v), CallType.Get)
         If Not values.TryGetValue(SchemaName, v) Then Throw New COMException("The property """ & SchemaName & """ is unknown or cannot be found.")
         Return v
     End Function

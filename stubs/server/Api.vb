@@ -11,7 +11,7 @@ Imports System.Xml.Linq
 Module Api
     ''' <summary>A user: DB, USER, PASSWORD; SECURITY and PREFERENCES as Name=Value;... lists.</summary>
     Friend ReadOnly Users As New List(Of Specialized.NameValueCollection)
-    ''' <summary>Records (admin ADDRECORD): TYPE (RECORD_TYPE_CANDIDATES, ...), ID, EMAIL.</summary>
+    ''' <summary>Records (admin ADDRECORD): TYPE (RECORD_TYPE_CANDIDATES, ...), ID, EMAIL, NAME.</summary>
     Friend ReadOnly Records As New List(Of Specialized.NameValueCollection)
     ''' <summary>Activities and campaign analytics written (admin ACTIVITIES): DB, TYPE, ID, SUBJECT, ...</summary>
     Friend ReadOnly Activities As New List(Of Specialized.NameValueCollection)
@@ -85,6 +85,13 @@ Module Api
             Case "CreateCampaignAnalytic"
                 Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "CAMPAIGN"}, {"ID", CStr(body.Element("CampaignId"))}, {"SUBJECT", CStr(body.Element("Subject"))}})
                 Return New XElement("Return", 1)
+            Case "SearchCandidateRecords", "SearchCompanyRecords", "SearchPositionRecords"
+                ' The records of that type whose fields the query names hold the quoted values
+                ' (Email_Address and FText are the record's EMAIL, Company_Name its NAME).
+                Dim type As String = "RECORD_TYPE_" & UCase(Mid(op, 7, op.Length - 13)).Replace("COMPANY", "COMPANIE") & "S"
+                Dim wanted = RegularExpressions.Regex.Matches(CStr(body.Element("Query")), "(\w+)\s*=\s*'((?:[^']|'')*)'").Cast(Of RegularExpressions.Match)() _
+                    .Select(Function(m) (Field:=If(m.Groups(1).Value = "Company_Name", "NAME", "EMAIL"), Value:=m.Groups(2).Value.Replace("''", "'"))).ToList()
+                Return New XElement("RecordId", Records.Where(Function(r) r("TYPE") = type AndAlso wanted.Any(Function(w) String.Equals(r(w.Field), w.Value, StringComparison.OrdinalIgnoreCase))).Select(Function(r) New XElement("item", r("ID"))))
             Case "GetUserSecurities", "GetUserSecuritiesV2"
                 Return New XElement("UserSecurities", Pairs(user("SECURITY"), "UserSecurity"))
             Case "GetUserPreferences"
