@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports Xunit
 
 ' 011's start, events and jobs from Outlook's example host (examples/OutlookHost) against the server
@@ -25,6 +26,10 @@ Public Class OutlookHostTests
         Dim dir As String = Path.GetDirectoryName(New Uri(GetType(OutlookHostTests).Assembly.CodeBase).LocalPath)
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(dir, "OutlookHost.exe") & """ " & String.Join(" ", logons.Select(Function(l) server.Root & " " & l))) With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .WorkingDirectory = dir}
+        ' A home of its own: the stored connections, the add-in's folder and its scan marks.
+        Dim home As String = Path.Combine(Path.GetTempPath(), "outlookhost-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(home)
+        psi.EnvironmentVariables("HOME") = home
         Dim printed As New Dictionary(Of String, String)
         ' Each browser the add-in opens starts PCRCTLSVR, whose WebView2 has no runtime here and says
         ' so in a box; the user answers it.
@@ -57,6 +62,7 @@ Public Class OutlookHostTests
         End Using
         running = False
         user.Wait()
+        Directory.Delete(home, True)
         Return printed
     End Function
 
@@ -127,5 +133,20 @@ Public Class OutlookHostTests
                      "newmail bob@example.com Hi", "select Inbox Hi", "AdxRibbonButton_Indicator")
         Assert.StartsWith("windows [frmDropdown ""Name Record""]", r("Toolbar_Indicator"))
         Assert.Contains("frmDropdown ""Create Name Record""", r("AdxRibbonButton_Indicator"))
+    End Sub
+
+    ' The calendar sync brings the user's task into Outlook; the calendar buttons open its record,
+    ' its candidate, its rollup, its activities and a new activity.
+    <Fact>
+    Public Sub CalendarButtonsOpenTheSyncedTasksRecords()
+        server.AddTask("USER=tester&DB=TESTDB&DUE=2026-12-16T10:00:00&DUR=30&SUB=Interview+Ann&BODY=Room+2&CD=N&JMP=7&CAID=7&ROLLTYPE=N&ROLLNAME=Shortlist")
+        Dim r = Host({"TESTDB tester secret"}, "wait 15", "select Calendar Interview Ann", "AdxCommandBarCalendarJumpToRecord1", "AdxCommandBarCalendarJumpToRecord2",
+                     "AdxCommandBarCalendarJumpToRollup", "AdxCommandBarCalendarViewActivities", "AdxRibbonButton_CalendarCreateActivity")
+        Assert.Contains(server.Requests(), Function(q) q.StartsWith("POST /pcrbin/osync.exe"))
+        Dim pickers = Function(e As String) Regex.Matches(r(e), "frmDropdown """).Count
+        Assert.Equal("windows [frmDropdown ""Name Record""], Logout button, database TESTDB", r("AdxCommandBarCalendarJumpToRecord1"))
+        Assert.Equal({2, 3}, {pickers("AdxCommandBarCalendarJumpToRecord2"), pickers("AdxCommandBarCalendarJumpToRollup")})
+        Assert.Contains("frmDropdown ""View Activities""]", r("AdxCommandBarCalendarViewActivities"))
+        Assert.Contains("frmDropdown ""Create Activity""]", r("AdxRibbonButton_CalendarCreateActivity"))
     End Sub
 End Class

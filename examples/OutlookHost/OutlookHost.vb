@@ -152,7 +152,7 @@ Module OutlookHost
     Private Sub StoreConnection(ByVal n As String, ByVal url As String, ByVal database As String, ByVal user As String, ByVal password As String)
         Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\TELNEREX")
         Dim utf8 As Text.Encoding = Text.Encoding.UTF8
-        For Each setting In {("Name", database), ("URL", url), ("DatabaseId", database), ("Username", user), ("RememberPassword", "1"), ("ActivitiesProfile", outlook.Session.DefaultStore.DisplayName)}
+        For Each setting In {("Name", database), ("URL", url), ("DatabaseId", database), ("Username", user), ("RememberPassword", "1"), ("ActivitiesProfile", outlook.Session.DefaultStore.DisplayName), ("SyncType", "Sync Changes In Both Directions")}
             key.SetValue("PERSIST_" & setting.Item1 & n, Convert.ToBase64String(utf8.GetBytes(setting.Item2)))
         Next
         key.SetValue("PERSIST_Password" & n, Convert.ToBase64String(ProtectedData.Protect(utf8.GetBytes(password), utf8.GetBytes("SollaNix"), DataProtectionScope.CurrentUser)))

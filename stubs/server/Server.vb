@@ -1,7 +1,8 @@
 ' Stand-in for the recruiting server the controls call (alarm.exe, sched.exe, login.exe, ...): an
 ' HTTP server on 127.0.0.1 at the port given on the command line, with its records in memory
 ' (tasks with alarms; script records with an attachment, which scripts.exe sends and takes back;
-' gsync.exe's contacts and events, in Gsync.vb; users of the SOAP service pcrbin/API.exe, Api.vb).
+' gsync.exe's contacts and events, in Gsync.vb; users of the SOAP service pcrbin/API.exe, Api.vb;
+' osync.exe, the Outlook calendar sync, answers with the tasks).
 ' license.exe always refuses.
 ' Each page the controls call is one Case in Serve; admin adds records and reads them back.
 '   mono TestServer.exe <port>
@@ -14,7 +15,8 @@ Imports System.Web
 Module Server
     ''' <summary>
     ''' A task with an alarm: due at Due, for USER in database DB. The other fields are the tags
-    ''' alarm.exe lists (T2, DUR, SUB, BODY, CD, JMP, ROLLTYPE, ROLLNAME), kept as text.
+    ''' alarm.exe lists (T2, DUR, SUB, BODY, CD, JMP, ROLLTYPE, ROLLNAME; CAID, the candidate of a
+    ''' sendout, for osync.exe), kept as text.
     ''' </summary>
     Private ReadOnly Tasks As New List(Of Specialized.NameValueCollection)
     Private ReadOnly Requests As New List(Of String)
@@ -95,6 +97,20 @@ Module Server
                 End Select
             Case "gsync.exe " & UCase(q("action")), "admin ADDCONTACT", "admin ADDEVENT", "admin GSYNC"
                 Return Gsync.Serve(page, q)
+            Case "osync.exe "
+                ' The Outlook calendar sync: the posted Outlook changes are noted with the request;
+                ' the reply lists the user's tasks in that database as new or changed items.
+                Dim sync As XElement = XElement.Parse("<SYNC>" & body & "</SYNC>")
+                Dim out As New StringBuilder("<RESULT>200</RESULT>")
+                Dim n As Integer = 0
+                For Each t In Tasks.Where(Function(x) x("USER") = CStr(sync.Element("UserName")) AndAlso x("DB") = CStr(sync.Element("DatabaseId")))
+                    Dim due As Date = Date.Parse(t("DUE"), CultureInfo.InvariantCulture)
+                    n += 1
+                    out.Append("<ITEM" & n & "><ACTION>M</ACTION><ID>" & t("ID") & "</ID><SUBJECT>" & HttpUtility.HtmlEncode(t("SUB")) & "</SUBJECT><BODY>" & HttpUtility.HtmlEncode(t("BODY")) &
+                               "</BODY><DATE>" & due.ToString("yyyy/M/d", CultureInfo.InvariantCulture) & "</DATE><BEG>" & due.ToString("HH:mm:ss", CultureInfo.InvariantCulture) & "</BEG><DUR>" & t("DUR") &
+                               "</DUR><JUMPCODE>" & t("CD") & "</JUMPCODE><JUMPID>" & t("JMP") & "</JUMPID><JUMPCAID>" & t("CAID") & "</JUMPCAID><ROLLTYPE>" & t("ROLLTYPE") & "</ROLLTYPE><ROLLCODE>" & HttpUtility.HtmlEncode(t("ROLLNAME")) & "</ROLLCODE></ITEM" & n & ">")
+                Next
+                Return out.ToString()
             Case "login.exe "
                 If q("uid") = "endsessionclose" Then Return "<code>200 OK</code>"
             Case "resetpassword "
