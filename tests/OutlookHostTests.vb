@@ -149,4 +149,28 @@ Public Class OutlookHostTests
         Assert.Contains("frmDropdown ""View Activities""]", r("AdxCommandBarCalendarViewActivities"))
         Assert.Contains("frmDropdown ""Create Activity""]", r("AdxRibbonButton_CalendarCreateActivity"))
     End Sub
+
+    ' Synchronizing a contact the server does not know creates its name record, and the activity
+    ' thread notes the sync on it.
+    <Fact>
+    Public Sub ContactSyncCreatesTheNameRecord()
+        server.AddUser("DB=TESTDB&USER=writer&PASSWORD=pw&SECURITY=Data_Transfer%3D1")
+        Host({"TESTDB writer pw"}, "newcontact bob@example.com Bob Brown", "select Contacts Bob Brown", "AdxCommandBar_ContactsSynchronize", "wait 20")
+        Assert.Contains("<FieldName>Email_Address</FieldName><FieldValue>bob@example.com</FieldValue>", Soap("CreateCandidateRecord").Single())
+        Dim activity = Assert.Single(server.Activities())
+        Assert.Equal({"PORTALSYNC", "1000"}, {activity("KIND"), activity("ID")})
+    End Sub
+
+    ' With the pane shown, Help and Learning Center open their windows, as Notices does without it,
+    ' each once; Quit closes the pane.
+    <Fact>
+    Public Sub HelpNoticesAndLearningCenterOpenTheirWindows()
+        Dim r = Host({"TESTDB tester secret"}, "pane", "wait 5", "Toolbar_Help", "AdxRibbonButton_LearningCenter", "AdxRibbonButton_Notices", "AdxRibbonButton_Help")
+        Assert.Contains("frmPCRecruiter ""PCRecruiter Portal""", r("pane"))
+        Assert.EndsWith("frmDropdown ""PCRecruiter Help""], Logout button, database TESTDB", r("Toolbar_Help"))
+        Assert.EndsWith("frmDropdown ""New Features""], Logout button, database TESTDB", r("AdxRibbonButton_LearningCenter"))
+        Assert.EndsWith("frmDropdown ""PCRecruiter Notices""], Logout button, database TESTDB", r("AdxRibbonButton_Notices"))
+        Assert.Equal(r("AdxRibbonButton_Notices"), r("AdxRibbonButton_Help"))
+        Assert.DoesNotContain("frmPCRecruiter", r("Quit"))
+    End Sub
 End Class

@@ -13,6 +13,7 @@ Imports Microsoft.Office.Interop.Outlook
 '''   AdxCommandBarDropDownDatabase 2   a pick in a drop-down list (from 1; a ribbon drop-down from 0)
 '''   select Inbox|Calendar|Contacts subject   selects the item with that subject in the explorer
 '''   newmail sender subject       a mail arrives in the Inbox; the add-in's new-mail timer ticks
+'''   newcontact address full name a contact is added to Contacts
 '''   pane                         the explorer shows the add-in's pane
 '''   wait 15                      Outlook runs on for that many seconds
 '''   answer frm2fa tbCode=1 btnOK  fills in boxes of the open window of that type, clicks a button
@@ -96,6 +97,12 @@ Module OutlookHost
                     Dim explorer As Explorer = outlook.ActiveExplorer()
                     explorer.ClearSelection()
                     explorer.AddToSelection(folder.Items.Find("[Subject] = '" & words(2) & "'"))
+                Case "newcontact"
+                    Dim contact As ContactItem = CType(outlook.CreateItem(OlItemType.olContactItem), ContactItem)
+                    contact.Email1Address = words(1)
+                    contact.FullName = words(2)
+                    contact.Subject = words(2)
+                    contact.Move(outlook.Session.GetDefaultFolder(OlDefaultFolders.olFolderContacts))
                 Case "newmail"
                     Dim mail As MailItem = CType(outlook.CreateItem(OlItemType.olMailItem), MailItem)
                     mail.SenderEmailAddress = words(1)

@@ -37,11 +37,15 @@ Module Api
             reply = New XElement(SoapNs + "Fault", New XElement("faultcode", "s:Server"), New XElement("faultstring", ex.Message))
         End Try
         Dim envelope() As Byte = Encoding.UTF8.GetBytes(New XElement(SoapNs + "Envelope", New XAttribute(XNamespace.Xmlns + "s", SoapNs), New XElement(SoapNs + "Body", reply)).ToString(SaveOptions.DisableFormatting))
-        context.Response.ContentType = "application/x-gzip"
-        Using gz As New GZipStream(context.Response.OutputStream, CompressionMode.Compress)
+        ' Compressed whole first, so the reply goes with its length rather than chunked, and on a
+        ' connection of its own: a kept-alive one now and then left the next request unanswered.
+        Dim packed As New MemoryStream
+        Using gz As New GZipStream(packed, CompressionMode.Compress)
             gz.Write(envelope, 0, envelope.Length)
         End Using
-        context.Response.Close()
+        context.Response.ContentType = "application/x-gzip"
+        context.Response.KeepAlive = False
+        context.Response.Close(packed.ToArray(), False)
     End Sub
 
     ' The response's members for one operation.
@@ -92,6 +96,22 @@ Module Api
                 Dim wanted = RegularExpressions.Regex.Matches(CStr(body.Element("Query")), "(\w+)\s*=\s*'((?:[^']|'')*)'").Cast(Of RegularExpressions.Match)() _
                     .Select(Function(m) (Field:=If(m.Groups(1).Value = "Company_Name", "NAME", "EMAIL"), Value:=m.Groups(2).Value.Replace("''", "'"))).ToList()
                 Return New XElement("RecordId", Records.Where(Function(r) r("TYPE") = type AndAlso wanted.Any(Function(w) String.Equals(r(w.Field), w.Value, StringComparison.OrdinalIgnoreCase))).Select(Function(r) New XElement("item", r("ID"))))
+            Case "CreateCandidateRecord", "CreateCompanyRecord"
+                ' A record from the fields sent: EMAIL is Email_Address, NAME Company_Name or the
+                ' first and last name.
+                Dim fields = body.Descendants().Where(Function(e) e.Element("FieldName") IsNot Nothing).ToList()
+                Dim field = Function(name As String) CStr(fields.FirstOrDefault(Function(e) CStr(e.Element("FieldName")) = name)?.Element("FieldValue"))
+                Dim record As New Specialized.NameValueCollection From {{"TYPE", If(op = "CreateCandidateRecord", "RECORD_TYPE_CANDIDATES", "RECORD_TYPE_COMPANIES")}, {"ID", CStr(1000 + Records.Count)},
+                    {"EMAIL", field("Email_Address")}, {"NAME", If(op = "CreateCandidateRecord", Trim(field("First_Name") & " " & field("Last_Name")), field("Company_Name"))}}
+                Records.Add(record)
+                Return New XElement("RecordId", record("ID"))
+            Case "CreateCandidateActivitiesWithMerge"
+                Dim ids As New List(Of XElement)
+                For Each a In body.Descendants("CandidateActivityWithMerge")
+                    Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", CStr(a.Element("ActivityType"))}, {"TYPE", "RECORD_TYPE_CANDIDATES"}, {"ID", CStr(a.Element("Id"))}, {"SUBJECT", CStr(a.Element("ActivityText"))}})
+                    ids.Add(New XElement("item", Activities.Count))
+                Next
+                Return New XElement("ActivityId", ids)
             Case "GetUserSecurities", "GetUserSecuritiesV2"
                 Return New XElement("UserSecurities", Pairs(user("SECURITY"), "UserSecurity"))
             Case "GetUserPreferences"

@@ -43,8 +43,8 @@ Module Server
             If reply Is Nothing Then context.Response.StatusCode = 404 : reply = ""
             Dim bytes() As Byte = Encoding.UTF8.GetBytes(reply)
             context.Response.ContentType = "text/html; charset=utf-8"
-            context.Response.OutputStream.Write(bytes, 0, bytes.Length)
-            context.Response.Close()
+            context.Response.KeepAlive = False
+            context.Response.Close(bytes, False)
         Loop
     End Sub
 
