@@ -81,7 +81,8 @@ Public Class OutlookHostTests
     <Fact>
     Public Sub StartUpLogsOnEachConnectionAndQuitLogsOff()
         server.AddUser("DB=SECONDDB&USER=other&PASSWORD=secret")
-        Dim r = Host({"TESTDB tester secret", "SECONDDB other secret"}, "AdxCommandBarDropDownDatabase 2", "AdxRibbonDropDown_Database 0", "Toolbar_Config", "AdxRibbonButton_Config")
+        Dim r = Host({"TESTDB tester secret", "SECONDDB other secret"}, "AdxCommandBarDropDownDatabase 2", "AdxRibbonDropDown_Database 0", "Toolbar_Config", "AdxRibbonButton_Config",
+                     "answer frmConfiguration btnTestConnection", "answer MessageBoxForm", "answer frmConfiguration btnClose")
         Assert.EndsWith("Logout button, database TESTDB", r("started"))
         Assert.Contains({"tester", "other"}, Function(u) Soap("Logon").Any(Function(s) s.Contains("<UserName>" & u & "</UserName>")))
         ' A pick in either database list makes that database current.
@@ -90,11 +91,15 @@ Public Class OutlookHostTests
         ' Config opens the options form, and once only.
         Assert.StartsWith("windows [frmConfiguration ", r("Toolbar_Config"))
         Assert.Equal(r("Toolbar_Config"), r("AdxRibbonButton_Config"))
+        ' Its test logs on with what it holds and says how that went; Close saves and closes it.
+        Assert.Contains("MessageBoxForm", r("answer frmConfiguration btnTestConnection"))
+        Assert.StartsWith("windows [], Logout button", r("answer frmConfiguration btnClose"))
         ' The server base URL is written back, as the server had none.
         Assert.Contains("<item>" & server.Root & "/pcrbin</item>", Soap("SetConfigurations").First())
-        ' Quit logs off every session.
+        ' Quit logs off every session but the options form's test logon.
         Assert.Contains("Login button", r("Quit"))
-        Assert.Equal(Soap("Logon").Length, Soap("Logoff").Length)
+        Assert.Single(Soap("Logon"), Function(q) q.Contains("<Usage>TEST</Usage>"))
+        Assert.Equal(Soap("Logon").Length - 1, Soap("Logoff").Length)
     End Sub
 
     <Fact>
@@ -125,14 +130,16 @@ Public Class OutlookHostTests
         Assert.Equal({"7", "Offer letter", "false"}, {activity("ID"), activity("SUBJECT"), activity("OUTGOING")})
     End Sub
 
-    ' The selected mail's sender: a known address opens its name record, another a new one.
+    ' The selected mail: its sender is looked up (a known address opens its name record, another a
+    ' new one), and its body goes to resume parsing.
     <Fact>
-    Public Sub IndicatorLooksUpTheSender()
+    Public Sub SelectedMailIsLookedUpAndParsed()
         server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com")
         Dim r = Host({"TESTDB tester secret"}, "newmail ann@example.com Hello", "select Inbox Hello", "Toolbar_Indicator",
-                     "newmail bob@example.com Hi", "select Inbox Hi", "AdxRibbonButton_Indicator")
+                     "newmail bob@example.com Hi", "select Inbox Hi", "AdxRibbonButton_Indicator", "AdxCommandBarButton_ADDREmailText", "answer frmDropdown")
         Assert.StartsWith("windows [frmDropdown ""Name Record""]", r("Toolbar_Indicator"))
         Assert.Contains("frmDropdown ""Create Name Record""", r("AdxRibbonButton_Indicator"))
+        Assert.Contains("frmDropdown ""Parse Resume""]", r("AdxCommandBarButton_ADDREmailText"))
     End Sub
 
     ' The calendar sync brings the user's task into Outlook; the calendar buttons open its record,

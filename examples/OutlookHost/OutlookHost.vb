@@ -17,6 +17,7 @@ Imports Microsoft.Office.Interop.Outlook
 '''   pane                         the explorer shows the add-in's pane
 '''   wait 15                      Outlook runs on for that many seconds
 '''   answer frm2fa tbCode=1 btnOK  fills in boxes of the open window of that type, clicks a button
+'''                                (with nothing after the window, closes it)
 '''   Quit                         Outlook closes (also at the end of input)
 ''' An event that opens a modal window prints when the window shows; the next lines can answer it.
 ''' Each four arguments (server URL, database, user, password) are a connection, stored first as
@@ -78,7 +79,8 @@ Module OutlookHost
                     addin.RaiseAddinStartupComplete()
                 Case "answer"
                     Dim window As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).First(Function(f) f.GetType().Name = words(1) AndAlso f.Visible)
-                    For Each setting As String In words(2).Split(" "c)
+                    If words.Length < 3 Then window.Close()
+                    For Each setting As String In If(words.Length < 3, {}, words(2).Split(" "c))
                         Dim c As Control = Control(setting.Split("="c)(0), window)
                         If setting.Contains("=") Then c.Text = setting.Substring(setting.IndexOf("="c) + 1) Else CType(c, IButtonControl).PerformClick()
                     Next
