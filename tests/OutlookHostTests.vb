@@ -31,17 +31,6 @@ Public Class OutlookHostTests
         Directory.CreateDirectory(home)
         psi.EnvironmentVariables("HOME") = home
         Dim printed As New Dictionary(Of String, String)
-        ' Each browser the add-in opens starts PCRCTLSVR, whose WebView2 has no runtime here and says
-        ' so in a box; the user answers it.
-        Dim running As Boolean = True
-        Dim user As Task = Task.Run(Sub()
-                                        While running
-                                            For Each w As String In Xdotool("search --name ^Error.Initializing.Browser$").Split(ChrW(10)).Where(Function(x) x <> "")
-                                                Xdotool("windowfocus --sync " & w & " key Return")
-                                            Next
-                                            Threading.Thread.Sleep(300)
-                                        End While
-                                    End Sub)
         Using p As Process = Process.Start(psi)
             For Each e As String In events
                 p.StandardInput.WriteLine(e)
@@ -60,18 +49,8 @@ Public Class OutlookHostTests
             reading.Wait(180000)
             If Not p.WaitForExit(10000) Then p.Kill()
         End Using
-        running = False
-        user.Wait()
         Directory.Delete(home, True)
         Return printed
-    End Function
-
-    Private Shared Function Xdotool(ByVal args As String) As String
-        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
-            Dim out As String = p.StandardOutput.ReadToEnd()
-            p.WaitForExit()
-            Return out
-        End Using
     End Function
 
     Private Function Soap(ByVal action As String) As String()
@@ -179,5 +158,17 @@ Public Class OutlookHostTests
         Assert.EndsWith("frmDropdown ""PCRecruiter Notices""], Logout button, database TESTDB", r("AdxRibbonButton_Notices"))
         Assert.Equal(r("AdxRibbonButton_Notices"), r("AdxRibbonButton_Help"))
         Assert.DoesNotContain("frmPCRecruiter", r("Quit"))
+    End Sub
+
+    ' The pane opens on the start page; Logout shows the header image and logs off, and a module
+    ' button logs on again before it changes the pane's page.
+    <Fact>
+    Public Sub ToolbarNavigatesThePaneAndLogsOutAndIn()
+        Dim r = Host({"TESTDB tester secret"}, "pane", "wait 5", "Toolbar_Logout", "Toolbar_Company")
+        Assert.Contains(server.Requests(), Function(q) q.StartsWith("GET /pcrbin/Outlook.asp?user=tester&l=%2fpcrbin%2fwelcome.exe"))
+        Assert.Contains("GET /pcrimg/header.gif", server.Requests())
+        Assert.EndsWith("Login button, database *LOGGED OUT* - TESTDB", r("Toolbar_Logout"))
+        Assert.EndsWith("Logout button, database TESTDB", r("Toolbar_Company"))
+        Assert.Equal(2, Soap("Logon").Count(Function(q) q.Contains("<Usage>WEB_OUTLOOK</Usage>")))
     End Sub
 End Class
