@@ -171,4 +171,21 @@ Public Class OutlookHostTests
         Assert.EndsWith("Logout button, database TESTDB", r("Toolbar_Company"))
         Assert.Equal(2, Soap("Logon").Count(Function(q) q.Contains("<Usage>WEB_OUTLOOK</Usage>")))
     End Sub
+
+    ' The selected mail's attachments, right-clicked: Inhale makes a name record of each and opens
+    ' it, Parse Resume sends each to resume parsing, Import Attachment asks for the name record.
+    <Fact>
+    Public Sub AttachmentButtonsTakeTheRightClickedAttachments()
+        Dim cv As String = Path.Combine(Path.GetTempPath(), "cv-" & Guid.NewGuid().ToString("N") & ".txt")
+        File.WriteAllText(cv, "Ann Alder, recruiter")
+        Dim r = Host({"TESTDB tester secret"}, "newmail ann@example.com CV", "select Inbox CV", "attach " & cv, "attachments",
+                     "AdxCommandBar_AttachmentsInhale", "AdxCommandBar_AttachmentsADDR", "answer frmDropdown", "AdxRibbonButton_AttachmentsAdd", "answer frmDropdown")
+        File.Delete(cv)
+        Dim inhale As String = Soap("InhaleDocument").Single()
+        Assert.Contains("<FileName>" & Path.GetFileName(cv) & "</FileName>", inhale)
+        Assert.Contains("<EmailFolderName>Inbox</EmailFolderName>", inhale)
+        Assert.Equal("windows [frmDropdown ""Name Record""], Logout button, database TESTDB", r("AdxCommandBar_AttachmentsInhale"))
+        Assert.Contains("frmDropdown ""Parse Resume""]", r("AdxCommandBar_AttachmentsADDR"))
+        Assert.Contains("frmDropdown ""Select Name""]", r("AdxRibbonButton_AttachmentsAdd"))
+    End Sub
 End Class

@@ -282,6 +282,23 @@ Partial Public Class AddinModule
     End Sub
 
     ''' <summary>
+    ''' The attachments the context menu was opened on, and their mail's folder, for the attachment
+    ''' buttons.
+    ''' </summary>
+    Private Sub adxOutlookEvents_AttachmentContextMenuDisplay(sender As Object, commandBar As Object, target As Object) Handles adxOutlookEvents.AttachmentContextMenuDisplay
+        Try
+            Dim selection As New List(Of Outlook_Attachment)
+            For Each a As Microsoft.Office.Interop.Outlook.Attachment In target
+                selection.Add(New Outlook_Attachment(a, False))
+            Next
+            attachments_selected = selection.ToArray()
+            attachments_fromfolder = target.Parent.Parent.Name
+        Catch
+            Error_Logging.Log_Error("")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Parse Resume: each selected attachment goes to ADDR as a new name, as a dropped file does.
     ''' </summary>
     Private Sub AdxCommandBar_AttachmentsADDR_Click() Handles AdxCommandBar_AttachmentsADDR.Click, AdxRibbonButton_AttachmentsADDR.OnClick

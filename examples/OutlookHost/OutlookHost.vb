@@ -14,9 +14,11 @@ Imports Microsoft.Office.Interop.Outlook
 '''   select Inbox|Calendar|Contacts subject   selects the item with that subject in the explorer
 '''   newmail sender subject       a mail arrives in the Inbox; the add-in's new-mail timer ticks
 '''   newcontact address full name a contact is added to Contacts
+'''   attach file                  the file is attached to the selected mail
+'''   attachments                  the selected mail's attachments are right-clicked
 '''   pane                         the explorer shows the add-in's pane
 '''   wait 15                      Outlook runs on for that many seconds
-'''   answer frm2fa tbCode=1 btnOK  fills in boxes of the open window of that type, clicks a button
+'''   answer frm2fa tbCode=1 btnOK  fills in boxes of the newest open window of that type, clicks a button
 '''                                (with nothing after the window, closes it)
 '''   Quit                         Outlook closes (also at the end of input)
 ''' An event that opens a modal window prints when the window shows; the next lines can answer it.
@@ -78,7 +80,7 @@ Module OutlookHost
                     addin.HostApplication = outlook
                     addin.RaiseAddinStartupComplete()
                 Case "answer"
-                    Dim window As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).First(Function(f) f.GetType().Name = words(1) AndAlso f.Visible)
+                    Dim window As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Last(Function(f) f.GetType().Name = words(1) AndAlso f.Visible)
                     If words.Length < 3 Then window.Close()
                     For Each setting As String In If(words.Length < 3, {}, words(2).Split(" "c))
                         Dim c As Control = Control(setting.Split("="c)(0), window)
@@ -99,6 +101,15 @@ Module OutlookHost
                     Dim explorer As Explorer = outlook.ActiveExplorer()
                     explorer.ClearSelection()
                     explorer.AddToSelection(folder.Items.Find("[Subject] = '" & words(2) & "'"))
+                Case "attach"
+                    For Each item As Object In outlook.ActiveExplorer().Selection
+                        item.Attachments.Add(words(1))
+                    Next
+                Case "attachments"
+                    Dim selected As Object = outlook.ActiveExplorer().Selection.Cast(Of Object).First()
+                    Dim target As New AttachmentSelection With {.Parent = selected}
+                    target.AddRange(CType(selected.Attachments, Attachments).Cast(Of Attachment))
+                    Control("adxOutlookEvents").RaiseAttachmentContextMenuDisplay(target)
                 Case "newcontact"
                     Dim contact As ContactItem = CType(outlook.CreateItem(OlItemType.olContactItem), ContactItem)
                     contact.Email1Address = words(1)

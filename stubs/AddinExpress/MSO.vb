@@ -318,9 +318,15 @@ Namespace AddinExpress.MSO
         End Sub
 
         Public Event Quit(sender As Object, e As EventArgs)
+        Public Event AttachmentContextMenuDisplay(sender As Object, commandBar As Object, target As Object)
 
         Public Sub RaiseQuit()
             RaiseEvent Quit(Me, EventArgs.Empty)
+        End Sub
+
+        ''' <summary>Outlook shows the attachments' context menu; target is the AttachmentSelection.</summary>
+        Public Sub RaiseAttachmentContextMenuDisplay(target As Object)
+            RaiseEvent AttachmentContextMenuDisplay(Me, Nothing, target)
         End Sub
     End Class
 

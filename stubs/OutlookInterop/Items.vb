@@ -544,6 +544,12 @@ Public Class Attachment
     End Function
 End Class
 
+''' <summary>The attachments right-clicked in an item, which is their Parent.</summary>
+Public Class AttachmentSelection
+    Inherits List(Of Attachment)
+    Public Property Parent As Object
+End Class
+
 Public Class Attachments
     Inherits OutlookCollection(Of Attachment)
 

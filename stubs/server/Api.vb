@@ -112,6 +112,15 @@ Module Api
                     ids.Add(New XElement("item", Activities.Count))
                 Next
                 Return New XElement("ActivityId", ids)
+            Case "InhaleDocument"
+                ' The document becomes a new name record, named after its file, noting its folder.
+                Dim record As New Specialized.NameValueCollection From {{"TYPE", "RECORD_TYPE_CANDIDATES"}, {"ID", CStr(1000 + Records.Count)},
+                    {"NAME", CStr(body.Element("File").Element("FileName"))}, {"FOLDER", CStr(body.Element("EmailFolderName"))}}
+                Records.Add(record)
+                Return {New XElement("InhaleResult", "SUCCESS"), New XElement("CandidateId", record("ID"))}
+            Case "CreateCandidateAttachment"
+                Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "ATTACHMENT"}, {"TYPE", "RECORD_TYPE_CANDIDATES"}, {"ID", CStr(body.Element("RecordId"))}, {"SUBJECT", CStr(body.Element("File").Element("FileName"))}})
+                Return New XElement("AttachmentId", Activities.Count)
             Case "GetUserSecurities", "GetUserSecuritiesV2"
                 Return New XElement("UserSecurities", Pairs(user("SECURITY"), "UserSecurity"))
             Case "GetUserPreferences"
