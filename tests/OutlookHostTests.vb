@@ -99,14 +99,15 @@ Public Class OutlookHostTests
         Assert.Contains(server.Requests(), Function(s) s.Contains("resetpassword"))
     End Sub
 
-    ' New mail from a record's address becomes an e-mail activity on it: the new-mail timer sends
-    ' the inbox crawler scanning, the mail is tagged and queued, the writer thread sends it.
+    ' Mail from and to a record's address becomes e-mail activities on it: the new-mail timer sends
+    ' the inbox and sent-items crawlers scanning, the mail is tagged and queued, the writer thread
+    ' sends it.
     <Fact>
-    Public Sub NewMailFromARecordBecomesItsActivity()
+    Public Sub MailFromAndToARecordBecomesItsActivities()
         server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com")
-        Host({"TESTDB tester secret"}, "newmail ann@example.com Offer letter", "wait 20")
-        Dim activity = Assert.Single(server.Activities())
-        Assert.Equal({"7", "Offer letter", "false"}, {activity("ID"), activity("SUBJECT"), activity("OUTGOING")})
+        Host({"TESTDB tester secret"}, "newmail ann@example.com Offer letter", "sendmail ann@example.com Your interview", "wait 20")
+        Dim activities = server.Activities().OrderBy(Function(a) a("OUTGOING")).Select(Function(a) a("ID") & " " & a("SUBJECT") & " " & a("OUTGOING"))
+        Assert.Equal({"7 Offer letter false", "7 Your interview true"}, activities)
     End Sub
 
     ' The selected mail: its sender is looked up (a known address opens its name record, another a

@@ -13,6 +13,7 @@ Imports Microsoft.Office.Interop.Outlook
 '''   AdxCommandBarDropDownDatabase 2   a pick in a drop-down list (from 1; a ribbon drop-down from 0)
 '''   select Inbox|Calendar|Contacts subject   selects the item with that subject in the explorer
 '''   newmail sender subject       a mail arrives in the Inbox; the add-in's new-mail timer ticks
+'''   sendmail recipient subject   a mail is sent (filed in Sent Items); the new-mail timer ticks
 '''   newcontact address full name a contact is added to Contacts
 '''   attach file                  the file is attached to the selected mail
 '''   attachments                  the selected mail's attachments are right-clicked
@@ -116,6 +117,12 @@ Module OutlookHost
                     contact.FullName = words(2)
                     contact.Subject = words(2)
                     contact.Move(outlook.Session.GetDefaultFolder(OlDefaultFolders.olFolderContacts))
+                Case "sendmail"
+                    Dim sent As MailItem = CType(outlook.CreateItem(OlItemType.olMailItem), MailItem)
+                    sent.Recipients.Add(words(1))
+                    sent.Subject = words(2)
+                    sent.Send()
+                    Tick(Control("NewMailTimer"))
                 Case "newmail"
                     Dim mail As MailItem = CType(outlook.CreateItem(OlItemType.olMailItem), MailItem)
                     mail.SenderEmailAddress = words(1)
