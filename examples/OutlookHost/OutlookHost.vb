@@ -41,6 +41,8 @@ Module OutlookHost
         host = New Form With {.Text = "Outlook", .ShowInTaskbar = False, .Opacity = 0}
         AddHandler host.Shown, Sub() Call New Thread(AddressOf ReadEvents) With {.IsBackground = True}.Start()
         System.Windows.Forms.Application.Run(host)
+        ' Outlook's process ends with its main window, whatever windows the add-in left open.
+        Environment.Exit(0)
     End Sub
 
     Private Sub ReadEvents()
