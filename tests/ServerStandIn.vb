@@ -38,8 +38,13 @@ Public Class ServerStandIn
         Admin("ADDUSER", fields)
     End Sub
 
+    ' An admin listing, one record a line as form fields.
+    Private Function Listing(ByVal action As String) As List(Of NameValueCollection)
+        Return Split(Admin(action), vbLf).Where(Function(l) l <> "").Select(Function(l) Web.HttpUtility.ParseQueryString(l)).ToList()
+    End Function
+
     Public Function Users() As List(Of NameValueCollection)
-        Return Split(Admin("USERS"), vbLf).Where(Function(l) l <> "").Select(Function(l) Web.HttpUtility.ParseQueryString(l)).ToList()
+        Return Listing("USERS")
     End Function
 
     ''' <summary>Adds a record from form fields (TYPE, ID, EMAIL).</summary>
@@ -48,11 +53,11 @@ Public Class ServerStandIn
     End Sub
 
     Public Function Activities() As List(Of NameValueCollection)
-        Return Split(Admin("ACTIVITIES"), vbLf).Where(Function(l) l <> "").Select(Function(l) Web.HttpUtility.ParseQueryString(l)).ToList()
+        Return Listing("ACTIVITIES")
     End Function
 
     Public Function Tasks() As List(Of NameValueCollection)
-        Return Split(Admin("TASKS"), vbLf).Where(Function(l) l <> "").Select(Function(l) Web.HttpUtility.ParseQueryString(l)).ToList()
+        Return Listing("TASKS")
     End Function
 
     Public Function Task(ByVal id As String) As NameValueCollection

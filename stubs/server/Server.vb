@@ -48,6 +48,16 @@ Module Server
         Loop
     End Sub
 
+    ' A record of the admin form's fields, with the next ID, added to records; returns its ID.
+    Private Function Add(ByVal records As List(Of Specialized.NameValueCollection), ByVal q As Specialized.NameValueCollection) As String
+        Dim record As New Specialized.NameValueCollection(q)
+        record.Remove("action")
+        record("ID") = CStr(NextId)
+        NextId += 1
+        records.Add(record)
+        Return record("ID")
+    End Function
+
     ' The query and a form body together, by name (case-insensitive); Nothing for an unknown page.
     Private Function Serve(ByVal request As HttpListenerRequest) As String
         Dim body As String = New StreamReader(request.InputStream, Encoding.UTF8).ReadToEnd()
@@ -133,19 +143,9 @@ Module Server
                 Api.Users.Add(user)
                 Return user("USER")
             Case "admin ADDTASK"
-                Dim task As New Specialized.NameValueCollection(q)
-                task.Remove("action")
-                task("ID") = CStr(NextId)
-                NextId += 1
-                Tasks.Add(task)
-                Return task("ID")
+                Return Add(Tasks, q)
             Case "admin ADDSCRIPT"
-                Dim script As New Specialized.NameValueCollection(q)
-                script.Remove("action")
-                script("ID") = CStr(NextId)
-                NextId += 1
-                Scripts.Add(script)
-                Return script("ID")
+                Return Add(Scripts, q)
             Case "admin SCRIPTS"
                 Return String.Join(vbLf, Scripts.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
             Case "admin TASKS"
