@@ -8,19 +8,25 @@ Imports Microsoft.Office.Interop.Outlook
 ''' Outlook's part for the add-in (011): over the Outlook and Add-in Express stand-ins it creates
 ''' SollaNix.AddinModule by its ProgId as the add-in loader does, hands it the Outlook application
 ''' and raises start-up. Then each line of standard input raises one event, and what the add-in did
-''' is printed (its open windows, the Login/Logout caption, the database chosen):
+''' is printed (its open windows, the mail being written, the Login/Logout caption, the database
+''' chosen). An item Outlook displays gets the add-in's inspector forms, as Add-in Express shows them:
 '''   Toolbar_Company              a click on a command-bar or ribbon button, by its name
 '''   AdxCommandBarDropDownDatabase 2   a pick in a drop-down list (from 1; a ribbon drop-down from 0)
 '''   select Inbox|Calendar|Contacts subject   selects the item with that subject in the explorer
+'''   header References: <c1@campaignkey>   a transport header of the next mail that arrives
 '''   newmail sender subject       a mail arrives in the Inbox; the add-in's new-mail timer ticks
 '''   sendmail recipient subject   a mail is sent (filed in Sent Items); the new-mail timer ticks
 '''   newcontact address full name a contact is added to Contacts
 '''   attach file                  the file is attached to the selected mail
 '''   attachments                  the selected mail's attachments are right-clicked
 '''   pane                         the explorer shows the add-in's pane
+'''   packet <action>MAIL</action>…  the pane's page hands the add-in a request, as its script
+'''                                does through the page's packet pane (the stand-in browser runs no script)
 '''   wait 15                      Outlook runs on for that many seconds
 '''   answer frm2fa tbCode=1 btnOK  fills in boxes of the newest open window of that type, clicks a button
-'''                                (with nothing after the window, closes it)
+'''                                (with nothing after the window, closes it); a message box's button by its
+'''                                caption (answer MessageBoxForm Yes), an input box's field by its type
+'''   doubleclick frmConfiguration tbCustomerId   double-clicks a control of the newest such window
 '''   Quit                         Outlook closes (also at the end of input)
 ''' An event that opens a modal window prints when the window shows; the next lines can answer it.
 ''' Each four arguments (server URL, database, user, password) are a connection, stored first as
@@ -31,6 +37,7 @@ Module OutlookHost
     Private addin As Object
     Private host As Form
     Private ReadOnly waiting As New Stack(Of IAsyncResult)
+    Private headers As String = ""
 
     <STAThread>
     Sub Main(ByVal args() As String)
@@ -81,14 +88,18 @@ Module OutlookHost
                 Case "started"
                     addin = CreateObject("SollaNix.AddinModule")
                     addin.HostApplication = outlook
+                    AddHandler outlook.Inspectors.NewInspector, Sub() ShowInspectorForms()
                     addin.RaiseAddinStartupComplete()
                 Case "answer"
-                    Dim window As Form = System.Windows.Forms.Application.OpenForms.Cast(Of Form).Last(Function(f) f.GetType().Name = words(1) AndAlso f.Visible)
+                    Dim window As Form = NewestWindow(words(1))
                     If words.Length < 3 Then window.Close()
                     For Each setting As String In If(words.Length < 3, {}, words(2).Split(" "c))
                         Dim c As Control = Control(setting.Split("="c)(0), window)
-                        If setting.Contains("=") Then c.Text = setting.Substring(setting.IndexOf("="c) + 1) Else CType(c, IButtonControl).PerformClick()
+                        If setting.Contains("=") Then c.Text = setting.Substring(setting.IndexOf("="c) + 1) Else GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
                     Next
+                Case "doubleclick"
+                    Dim window As Form = NewestWindow(words(1))
+                    GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Control(words(2), window), {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
                 Case "Quit"
                     Control("adxOutlookEvents").RaiseQuit()
                 Case "wait"
@@ -97,6 +108,10 @@ Module OutlookHost
                         System.Windows.Forms.Application.DoEvents()
                         Thread.Sleep(50)
                     Loop
+                Case "packet"
+                    addin.GetType().Assembly.GetType("SollaNix.Navigate_TALVINOR").GetMethod("Process_TALVINOR_Notification", {GetType(String)}).Invoke(Nothing, {line.Substring(7)})
+                Case "header"
+                    headers &= line.Substring(7) & vbCrLf
                 Case "pane"
                     Control("TALVINORMain").ShowForm()
                 Case "select"
@@ -129,6 +144,8 @@ Module OutlookHost
                     Dim mail As MailItem = CType(outlook.CreateItem(OlItemType.olMailItem), MailItem)
                     mail.SenderEmailAddress = words(1)
                     mail.Subject = words(2)
+                    If headers <> "" Then mail.PropertyAccessor.SetProperty("http://schemas.microsoft.com/mapi/proptag/0x007D001E", headers)
+                    headers = ""
                     mail.Move(outlook.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox))
                     Tick(Control("NewMailTimer"))
                 Case Else
@@ -158,8 +175,26 @@ Module OutlookHost
     Private Function Control(ByVal name As String, Optional ByVal owner As Object = Nothing) As Object
         owner = If(owner, addin)
         Dim p As PropertyInfo = owner.GetType().GetProperty(name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance)
-        If p Is Nothing Then Throw New ArgumentException("no such control: " & name)
-        Return p.GetValue(owner)
+        If p IsNot Nothing Then Return p.GetValue(owner)
+        ' A window's unnamed control (a message box's or input box's) by its caption or its type.
+        If TypeOf owner Is Control Then
+            For Each c As Control In CType(owner, Control).Controls
+                If c.Text.Replace("&", "") = name OrElse c.GetType().Name = name Then Return c
+            Next
+        End If
+        Throw New ArgumentException("no such control: " & name)
+    End Function
+
+    ''' <summary>An item window opened: the forms set to show in inspectors are shown in it.</summary>
+    Private Sub ShowInspectorForms()
+        For Each item As AddinExpress.OL.ADXOlFormsCollectionItem In Control("AdxOlFormsManager1").Items
+            If item.InspectorItemTypes <> AddinExpress.OL.ADXOlInspectorItemTypes.olNone Then item.ShowForm()
+        Next
+    End Sub
+
+    ''' <summary>The newest open window of that type.</summary>
+    Private Function NewestWindow(ByVal type As String) As Form
+        Return System.Windows.Forms.Application.OpenForms.Cast(Of Form).Last(Function(f) f.GetType().Name = type AndAlso f.Visible)
     End Function
 
     ''' <summary>The timer's interval has passed.</summary>
@@ -172,6 +207,12 @@ Module OutlookHost
         For Each f As Form In System.Windows.Forms.Application.OpenForms
             If f IsNot host AndAlso f.Visible Then windows.Add(f.GetType().Name & " """ & f.Text & """")
         Next
+        Dim shown As Object = outlook.ActiveInspector()?.CurrentItem
+        If TypeOf shown Is MailItem Then
+            windows.Add("mail """ & shown.Subject & """ to " & shown.To & " with [" & String.Join(" ", CType(shown.Attachments, Attachments).Cast(Of Attachment).Select(Function(a) a.FileName)) & "] bulk [" & shown.UserProperties.Find("PCRbulkrecipients")?.Value & "] " & shown.HTMLBody)
+        ElseIf TypeOf shown Is ContactItem Then
+            windows.Add("contact """ & shown.FullName & """ " & shown.Email1Address & " record " & shown.CustomerID)
+        End If
         Dim databases As ADXCommandBarDropDownList = Control("AdxCommandBarDropDownDatabase")
         Dim database As String = If(databases.ListIndex > 0, databases.Items(databases.ListIndex - 1), "(none)")
         Return "windows [" & String.Join(", ", windows) & "], " & Control("Toolbar_Logout").Caption & " button, database " & database

@@ -39,6 +39,12 @@ Public Class _Application
         Return Mailbox.ActiveInspector
     End Function
 
+    Public ReadOnly Property Inspectors As Inspectors
+        Get
+            Return Mailbox.InspectorList
+        End Get
+    End Property
+
     Public Function CreateItem(ItemType As OlItemType) As Object
         Select Case ItemType
             Case OlItemType.olMailItem : Return New MailItem
@@ -81,6 +87,7 @@ Public Class [NameSpace]
     Friend ReadOnly StoreList As New Stores
     Friend ReadOnly ExplorerList As New Explorers
     Friend ActiveInspector As Inspector
+    Friend ReadOnly InspectorList As New Inspectors
     Private ReadOnly categoryList As New Categories
 
     Public Sub New()
@@ -260,6 +267,15 @@ Public Class Inspector
     Public Sub Close(SaveMode As OlInspectorClose)
         If SaveMode = OlInspectorClose.olSave Then CallByName(CurrentItem, "Save", CallType.Method)
         If _Application.Mailbox.ActiveInspector Is Me Then _Application.Mailbox.ActiveInspector = Nothing
+    End Sub
+End Class
+
+''' <summary>The item windows: NewInspector fires when an item is displayed.</summary>
+Public Class Inspectors
+    Public Event NewInspector(Inspector As Inspector)
+
+    Friend Sub Opened(shown As Inspector)
+        RaiseEvent NewInspector(shown)
     End Sub
 End Class
 

@@ -114,6 +114,7 @@ Public MustInherit Class OutlookItem
 
     Public Sub Display(Optional Modal As Object = Nothing)
         _Application.Mailbox.ActiveInspector = New Inspector(Me)
+        _Application.Mailbox.InspectorList.Opened(_Application.Mailbox.ActiveInspector)
     End Sub
 
     Public Sub Close(SaveMode As OlInspectorClose)

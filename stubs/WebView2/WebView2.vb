@@ -86,11 +86,19 @@ End Namespace
 Namespace Microsoft.Web.WebView2.WinForms
     Public Class WebView2
         Inherits Control
+        Implements System.ComponentModel.ISupportInitialize
         Private core As Core.CoreWebView2
         Public Property CreationProperties As Core.CoreWebView2CreationProperties
         Public Property DefaultBackgroundColor As Color = Color.White
         Public Property ZoomFactor As Double = 1
         Public Event NavigationCompleted As EventHandler(Of Core.CoreWebView2NavigationCompletedEventArgs)
+
+        ' A form's designer brackets the control's settings with these; nothing waits on them.
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
 
         Public ReadOnly Property CoreWebView2 As Core.CoreWebView2
             Get

@@ -121,6 +121,38 @@ Module Api
             Case "CreateCandidateAttachment"
                 Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "ATTACHMENT"}, {"TYPE", "RECORD_TYPE_CANDIDATES"}, {"ID", CStr(body.Element("RecordId"))}, {"SUBJECT", CStr(body.Element("File").Element("FileName"))}})
                 Return New XElement("AttachmentId", Activities.Count)
+            Case "GetResume"
+                ' The name record's RESUME text as a file named after the record.
+                Dim record = Records.First(Function(r) r("ID") = CStr(body.Element("CandidateId")))
+                Return New XElement("File", New XElement("FileName", record("NAME") & " Resume.txt"), New XElement("FileData", Convert.ToBase64String(Encoding.UTF8.GetBytes(record("RESUME") & ""))), New XElement("FileDescription", "Resume"))
+            Case "GetSendoutTemplate", "GetPositionTemplate", "GetResumeRoutingTemplate", "GetFormLetter"
+                ' The template record (TYPE TEMPLATE) with the id asked for, else the one named
+                ' after the kind (SendoutTemplate, ...); {NAME} and {EMAIL} in its SUBJECT and BODY
+                ' take those of the first record of the id set.
+                Dim kind As String = Mid(op, 4)
+                Dim id As String = If(CStr(body.Element("FormLetterId")), CStr(body.Element("TemplateId")))
+                Dim template = Records.First(Function(r) r("TYPE") = "TEMPLATE" AndAlso r("ID") = If(id = "", kind, id))
+                Dim ids As XElement = body.Element("IdSet")
+                Dim target = Records.FirstOrDefault(Function(r) r("TYPE") <> "TEMPLATE" AndAlso {"CandidateId", "PositionId", "CompanyId", "SendoutId"}.Select(Function(n) CStr(ids.Element(n))).FirstOrDefault(Function(v) v <> "") = r("ID"))
+                Dim merge = Function(text As String) (text & "").Replace("{NAME}", target?("NAME")).Replace("{EMAIL}", target?("EMAIL"))
+                Return New XElement(kind, New XElement("Subject", merge(template("SUBJECT"))), New XElement("HtmlBody", merge(template("BODY"))), New XElement("Images"))
+            Case "OpenCandidateRecord", "OpenCompanyRecord"
+                ' The record asked for, its fields named in the request filled in from the record:
+                ' the ID, EMAIL, NAME (and first and last name from it), or a value of that name.
+                Dim record = Records.FirstOrDefault(Function(r) r("ID") = CStr(body.Element("RecordId")))
+                Dim filled As New XElement(body.Elements().ElementAt(2))
+                For Each f In filled.Descendants().Where(Function(e) e.Element("FieldName") IsNot Nothing)
+                    Dim names() As String = Split(record?("NAME") & " ", " ", 2)
+                    Select Case CStr(f.Element("FieldName"))
+                        Case Mid(op, 5, op.Length - 10) & "_Id" : f.SetElementValue("FieldValue", record?("ID") & "")
+                        Case "Email_Address" : f.SetElementValue("FieldValue", record?("EMAIL") & "")
+                        Case "Company_Name" : f.SetElementValue("FieldValue", record?("NAME") & "")
+                        Case "First_Name" : f.SetElementValue("FieldValue", names(0))
+                        Case "Last_Name" : f.SetElementValue("FieldValue", Trim(names(1)))
+                        Case Else : f.SetElementValue("FieldValue", record?(CStr(f.Element("FieldName"))) & "")
+                    End Select
+                Next
+                Return {New XElement("Return", record IsNot Nothing), filled}
             Case "GetUserSecurities", "GetUserSecuritiesV2"
                 Return New XElement("UserSecurities", Pairs(user("SECURITY"), "UserSecurity"))
             Case "GetUserPreferences"

@@ -1,9 +1,10 @@
 ' Stand-in for the recruiting server the controls call (alarm.exe, sched.exe, login.exe, ...): an
-' HTTP server on 127.0.0.1 at the port given on the command line, with its records in memory
+' HTTP server at the port given on the command line, with its records in memory
 ' (tasks with alarms; script records with an attachment, which scripts.exe sends and takes back;
 ' gsync.exe's contacts and events, in Gsync.vb; users of the SOAP service pcrbin/API.exe, Api.vb;
 ' osync.exe, the Outlook calendar sync, answers with the tasks).
-' license.exe always refuses.
+' license.exe always refuses; the licence host the add-in names reaches it as a proxy
+' (http_proxy=http://127.0.0.1:<port>), so the server answers any host name.
 ' Each page the controls call is one Case in Serve; admin adds records and reads them back.
 '   mono TestServer.exe <port>
 Imports System.Globalization
@@ -28,7 +29,7 @@ Module Server
 
     Sub Main(ByVal args() As String)
         Dim listener As New HttpListener
-        listener.Prefixes.Add("http://127.0.0.1:" & args(0) & "/")
+        listener.Prefixes.Add("http://*:" & args(0) & "/")
         listener.Start()
         Console.WriteLine("Listening on http://127.0.0.1:" & args(0) & "/")
         Do
@@ -121,6 +122,11 @@ Module Server
                                "</DUR><JUMPCODE>" & t("CD") & "</JUMPCODE><JUMPID>" & t("JMP") & "</JUMPID><JUMPCAID>" & t("CAID") & "</JUMPCAID><ROLLTYPE>" & t("ROLLTYPE") & "</ROLLTYPE><ROLLCODE>" & HttpUtility.HtmlEncode(t("ROLLNAME")) & "</ROLLCODE></ITEM" & n & ">")
                 Next
                 Return out.ToString()
+            Case "list.exe "
+                ' The database picker's page: the users' databases (the one asked for chosen), a
+                ' user and a password box, by the ids the picker reads.
+                Return "<html><body><select id=""db"">" & String.Concat(Api.Users.Select(Function(u) u("DB")).Distinct().Select(Function(d) "<option" & If(d = q("uid"), " selected", "") & ">" & d & "</option>")) &
+                       "</select><input id=""user""><input id=""pw"" type=""password""></body></html>"
             Case "login.exe "
                 If q("uid") = "endsessionclose" Then Return "<code>200 OK</code>"
             Case "resetpassword "
