@@ -3,7 +3,7 @@ Imports System.ServiceModel.Channels
 Imports Xunit
 
 ' 011's helpers: address splitting, the XML scanner, phone numbers, the disk queue and the gzip
-' encoding of the SOAP binding.
+' encoding of the SOAP binding, translation.
 Public Class AddinTests
 
     <Fact>
@@ -60,5 +60,14 @@ Public Class AddinTests
         Dim back As Message = encoder.ReadMessage(New MemoryStream(bytes), Integer.MaxValue, encoder.ContentType)
         Assert.Equal("urn:Logon", back.Headers.Action)
         Assert.Equal("hello", back.GetBody(Of String)())
+    End Sub
+
+    ' Without its translation table (xlate.mdb through Jet, not here) text passes through, its
+    ' markers dropped.
+    <Fact>
+    Public Sub TranslationPassesTextThroughWithoutItsTable()
+        SollaNix.XLation.Set_Language("fr-ca")
+        Assert.Equal("Bonjour Ann", SollaNix.XLation.XLate("Bonjour ~~Ann~~"))
+        SollaNix.XLation.Set_Language("en-us")
     End Sub
 End Class

@@ -30,6 +30,9 @@ Public Class OutlookHostTests
         Dim home As String = Path.Combine(Path.GetTempPath(), "outlookhost-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(home)
         psi.EnvironmentVariables("HOME") = home
+        ' The licence host the add-in names is reached through the server stand-in as its proxy.
+        psi.EnvironmentVariables("http_proxy") = server.Root
+        psi.EnvironmentVariables("no_proxy") = "127.0.0.1"
         Dim printed As New Dictionary(Of String, String)
         Using p As Process = Process.Start(psi)
             For Each e As String In events
@@ -61,7 +64,8 @@ Public Class OutlookHostTests
     Public Sub StartUpLogsOnEachConnectionAndQuitLogsOff()
         server.AddUser("DB=SECONDDB&USER=other&PASSWORD=secret")
         Dim r = Host({"TESTDB tester secret", "SECONDDB other secret"}, "AdxCommandBarDropDownDatabase 2", "AdxRibbonDropDown_Database 0", "Toolbar_Config", "AdxRibbonButton_Config",
-                     "answer frmConfiguration btnTestConnection", "answer MessageBoxForm", "answer frmConfiguration btnClose")
+                     "answer frmConfiguration btnTestConnection", "answer MessageBoxForm", "answer frmConfiguration btnLookupDB", "wait 2", "answer frmTALVINOR_DB_Selector btnCancel",
+                     "answer frmConfiguration btnClose")
         Assert.EndsWith("Logout button, database TESTDB", r("started"))
         Assert.Contains({"tester", "other"}, Function(u) Soap("Logon").Any(Function(s) s.Contains("<UserName>" & u & "</UserName>")))
         ' A pick in either database list makes that database current.
@@ -72,6 +76,9 @@ Public Class OutlookHostTests
         Assert.Equal(r("Toolbar_Config"), r("AdxRibbonButton_Config"))
         ' Its test logs on with what it holds and says how that went; Close saves and closes it.
         Assert.Contains("MessageBoxForm", r("answer frmConfiguration btnTestConnection"))
+        ' Its database picker loads the connection's database list.
+        Assert.Contains("frmTALVINOR_DB_Selector", r("answer frmConfiguration btnLookupDB"))
+        Assert.Contains("GET /pcrbin/list.exe?uid=TESTDB", server.Requests())
         Assert.StartsWith("windows [], Logout button", r("answer frmConfiguration btnClose"))
         ' The server base URL is written back, as the server had none.
         Assert.Contains("<item>" & server.Root & "/pcrbin</item>", Soap("SetConfigurations").First())
@@ -188,5 +195,62 @@ Public Class OutlookHostTests
         Assert.Equal("windows [frmDropdown ""Name Record""], Logout button, database TESTDB", r("AdxCommandBar_AttachmentsInhale"))
         Assert.Contains("frmDropdown ""Parse Resume""]", r("AdxCommandBar_AttachmentsADDR"))
         Assert.Contains("frmDropdown ""Select Name""]", r("AdxRibbonButton_AttachmentsAdd"))
+    End Sub
+
+    ' A campaign's reply (its token in References) is also written as the campaign's analytic; the
+    ' campaign's own mail (the same token in its Message-Id) is not.
+    <Fact>
+    Public Sub CampaignReplyBecomesItsAnalytic()
+        server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com")
+        Host({"TESTDB tester secret"}, "header References: <c42@campaignkey>", "newmail ann@example.com Re: Our offer",
+             "header Message-Id: <c43@campaignkey>", "header References: <c43@campaignkey>", "newmail ann@example.com Our newsletter", "wait 20")
+        Assert.Equal(2, server.Activities().Where(Function(a) a("KIND") = "EMAIL").Count())
+        Dim analytic = Assert.Single(server.Activities(), Function(a) a("KIND") = "CAMPAIGN")
+        Assert.Equal({"c42", "Re: Our offer"}, {analytic("ID"), analytic("SUBJECT")})
+    End Sub
+
+    ' Requests of the pane's page: a form letter merged for its candidate with the resume, a
+    ' position's mail from its template with the attachment picker in it, then picked recipients
+    ' and resumes into the open mail.
+    <Fact>
+    Public Sub PageRequestsComposeMailFromLettersTemplatesAndResumes()
+        server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com&NAME=Ann Alder&RESUME=Engineer")
+        server.AddRecord("TYPE=RECORD_TYPE_POSITIONS&ID=30&NAME=Engineer")
+        server.AddRecord("TYPE=TEMPLATE&ID=FL1&SUBJECT=Hello {NAME}&BODY=<html>Dear {NAME}</html>")
+        server.AddRecord("TYPE=TEMPLATE&ID=PositionTemplate&SUBJECT=Opening {NAME}&BODY=<html>Hiring</html>")
+        Dim letter = "packet <action>MAIL</action><caid>7</caid><email>ann@example.com</email><name>Ann Alder</name><form_letter candidate_id=""7"">FL1</form_letter><attachment1 filename=""RESUME"">[GET]</attachment1>"
+        Dim posting = "packet <action>POSMAIL</action><joid>30</joid>"
+        Dim recipients = "packet <action>INSERTRECIPIENTS</action><selected>CANDIDATE|7[]Ann Alder[]ann@example.com</selected>"
+        Dim resumes = "packet <action>INSERTATTACHMENTS</action><selected>RESUME|7</selected>"
+        Dim r = Host({"TESTDB tester secret"}, letter, posting, recipients, resumes)
+        Assert.Contains("mail ""Hello Ann Alder"" to Ann Alder <ann@example.com> with [Ann_Alder_Resume.txt] bulk [] <html>Dear Ann Alder</html>]", r(letter))
+        Assert.StartsWith("windows [frmEmbeddedDropdown ""Contact Attach List"", mail ""Opening Engineer"" to  with [] bulk [] <html>Hiring</html>]", r(posting))
+        Assert.Contains("with [] bulk [7|Ann Alder <ann@example.com>]", r(recipients))
+        Assert.Contains("with [Ann_Alder_Resume.txt] bulk [7|Ann Alder <ann@example.com>]", r(resumes))
+    End Sub
+
+    ' The page shows a record whose address an Outlook contact without a record has: the user picks
+    ' the direction, the record's fields go into that contact, which is shown tied to the record,
+    ' and the sync is noted on the record.
+    <Fact>
+    Public Sub PageContactMergesWithTheContactOfItsAddress()
+        server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com&NAME=Ann Alder")
+        Dim contact = "packet <action>CONTACT</action><record_id>7</record_id><email>ann@example.com</email><name>Ann Alder</name>"
+        Dim r = Host({"TESTDB tester secret"}, "newcontact ann@example.com Ann Outlook", contact, "answer frmMergeRecord btnCopyTALVINORToOutlook", "wait 15")
+        Assert.Contains("frmMergeRecord ""Record Conflict Resolution""", r(contact))
+        Assert.Contains("contact ""Ann Outlook"" ann@example.com record 7", r("wait 15"))
+        Dim activity = Assert.Single(server.Activities())
+        Assert.Equal({"PORTALSYNC", "7"}, {activity("KIND"), activity("ID")})
+        Assert.Contains("Last Name New value=""Alder""", activity("SUBJECT"))
+    End Sub
+
+    ' A serial number typed in the options form goes to the licence server, which refuses it; the
+    ' add-in then says the licence has expired.
+    <Fact>
+    Public Sub LicenceServerRefusesTheSerialNumber()
+        Dim r = Host({"TESTDB tester secret"}, "Toolbar_Config", "doubleclick frmConfiguration tbCustomerId", "answer MessageBoxForm Yes",
+                     "answer Form TextBox=SN-1234 OK", "wait 3", "answer MessageBoxForm OK", "answer frmConfiguration btnClose")
+        Assert.Contains(server.Requests(), Function(q) q.StartsWith("GET /PCRBIN/LICENSE.EXE?CID=SN-1234&LICTYPE=4&SEED="))
+        Assert.Contains("MessageBoxForm ""ERROR""", r("wait 3"))
     End Sub
 End Class
