@@ -8,7 +8,7 @@ Imports Microsoft.Office.Interop.Outlook
 ''' Outlook's part for the add-in (011): over the Outlook and Add-in Express stand-ins it creates
 ''' SollaNix.AddinModule by its ProgId as the add-in loader does, hands it the Outlook application
 ''' and raises start-up. Then each line of standard input raises one event, and what the add-in did
-''' is printed (its open windows, the mail being written, the Login/Logout caption, the database
+''' is printed (its open windows, the mail or contact Outlook shows, the Login/Logout caption, the database
 ''' chosen). An item Outlook displays gets the add-in's inspector forms, as Add-in Express shows them:
 '''   Toolbar_Company              a click on a command-bar or ribbon button, by its name
 '''   AdxCommandBarDropDownDatabase 2   a pick in a drop-down list (from 1; a ribbon drop-down from 0)
@@ -98,8 +98,7 @@ Module OutlookHost
                         If setting.Contains("=") Then c.Text = setting.Substring(setting.IndexOf("="c) + 1) Else GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
                     Next
                 Case "doubleclick"
-                    Dim window As Form = NewestWindow(words(1))
-                    GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Control(words(2), window), {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
+                    GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Control(words(2), NewestWindow(words(1))), {New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)})
                 Case "Quit"
                     Control("adxOutlookEvents").RaiseQuit()
                 Case "wait"
