@@ -49,10 +49,16 @@ Module Server
         Loop
     End Sub
 
-    ' A record of the admin form's fields, with the next ID, added to records; returns its ID.
-    Private Function Add(ByVal records As List(Of Specialized.NameValueCollection), ByVal q As Specialized.NameValueCollection) As String
+    ' The admin form's fields, without its action.
+    Private Function Fields(ByVal q As Specialized.NameValueCollection) As Specialized.NameValueCollection
         Dim record As New Specialized.NameValueCollection(q)
         record.Remove("action")
+        Return record
+    End Function
+
+    ' A record of the admin form's fields, with the next ID, added to records; returns its ID.
+    Private Function Add(ByVal records As List(Of Specialized.NameValueCollection), ByVal q As Specialized.NameValueCollection) As String
+        Dim record As Specialized.NameValueCollection = Fields(q)
         record("ID") = CStr(NextId)
         NextId += 1
         records.Add(record)
@@ -132,34 +138,35 @@ Module Server
             Case "resetpassword "
                 Return Api.ResetPassword(body)
             Case "admin ADDRECORD"
-                Dim record As New Specialized.NameValueCollection(q)
-                record.Remove("action")
-                Api.Records.Add(record)
-                Return record("ID")
+                Api.Records.Add(Fields(q))
+                Return q("ID")
             Case "admin ACTIVITIES"
-                Return String.Join(vbLf, Api.Activities.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
+                Return Listing(Api.Activities)
             Case "admin USERS"
-                Return String.Join(vbLf, Api.Users.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
+                Return Listing(Api.Users)
             Case "license.exe "
                 ' The licence server never grants a licence: the answer does not start with "1".
                 Return "0 No licence for this serial number"
             Case "admin ADDUSER"
-                Dim user As New Specialized.NameValueCollection(q)
-                user.Remove("action")
-                Api.Users.Add(user)
-                Return user("USER")
+                Api.Users.Add(Fields(q))
+                Return q("USER")
             Case "admin ADDTASK"
                 Return Add(Tasks, q)
             Case "admin ADDSCRIPT"
                 Return Add(Scripts, q)
             Case "admin SCRIPTS"
-                Return String.Join(vbLf, Scripts.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
+                Return Listing(Scripts)
             Case "admin TASKS"
-                Return String.Join(vbLf, Tasks.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
+                Return Listing(Tasks)
             Case "admin REQUESTS"
                 Return String.Join(vbLf, Requests)
         End Select
         Return Nothing
+    End Function
+
+    ' Records as admin listings them: one a line, as form fields.
+    Private Function Listing(ByVal records As List(Of Specialized.NameValueCollection)) As String
+        Return String.Join(vbLf, records.Select(Function(t) String.Join("&", t.AllKeys.Select(Function(k) k & "=" & HttpUtility.UrlEncode(t(k))))))
     End Function
 
     ' Deflates into a zlib stream at a level, or inflates one at level -1.
