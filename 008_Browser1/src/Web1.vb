@@ -10,9 +10,6 @@ Imports System.ComponentModel
 Public Class Web1
     Public Opener As Object
     Public NotifyHandle As IntPtr = 0
-    <DllImport("user32", EntryPoint:="PostMessageA", CharSet:=CharSet.Ansi, ExactSpelling:=True, SetLastError:=True)>
-    Private Shared Function PostMessage(ByVal hWnd As IntPtr, ByVal Msg As UInteger, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Boolean
-    End Function
     Public Const WM_USER As Integer = &H400
     Private dragElements As New List(Of HtmlElement)
     Private lastDocument As Object = Nothing

@@ -17,12 +17,6 @@ Public Class WebViewEdge
     Public Const WM_USER As Integer = &H400
 
     ''' <summary>
-    ''' PostMessage queues the message and returns at once, without waiting for the host.
-    ''' </summary>
-    Private Declare Function PostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As IntPtr,
-    ByVal Msg As UInteger, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As Boolean
-
-    ''' <summary>
     ''' The constructor blocks, pumping messages, until WebView2 initialization has finished or
     ''' failed.
     ''' </summary>
