@@ -5,7 +5,11 @@ Imports Xunit
 Public Class ControllerTests
     ' Runs the page host with Controlname and one call a line; returns one result a line.
     Friend Shared Function RunHost(ByVal controlname As String, ByVal ParamArray calls() As String) As String()
-        Dim dir As String = IO.Path.GetDirectoryName(New Uri(GetType(ControllerTests).Assembly.CodeBase).LocalPath)
+        Return RunHostIn(IO.Path.GetDirectoryName(New Uri(GetType(ControllerTests).Assembly.CodeBase).LocalPath), controlname, calls)
+    End Function
+
+    ' The same with the page host of the folder dir.
+    Friend Shared Function RunHostIn(ByVal dir As String, ByVal controlname As String, ByVal ParamArray calls() As String) As String()
         Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(dir, "PageHost.exe") & """ " & controlname) With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .WorkingDirectory = dir}
         Using p As Process = Process.Start(psi)

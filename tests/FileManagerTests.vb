@@ -11,7 +11,6 @@ Partial Public Class FileManagerTests
     Private controller As TALVINORController
     Private ReadOnly boxes As New List(Of String)
     Private answerer As Timer
-    Private answer As DialogResult = DialogResult.OK
 
     ' The page's form with the controller in it, made on the test's own thread.
     Private Sub Host()
@@ -26,7 +25,7 @@ Partial Public Class FileManagerTests
         AddHandler answerer.Tick, Sub()
                                       For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible).ToList()
                                           boxes.Add(box.Text & ": " & String.Join(",", box.Controls.OfType(Of Button).Select(Function(b) b.Text).OrderBy(Function(t) t)))
-                                          box.DialogResult = answer
+                                          box.DialogResult = DialogResult.OK
                                       Next
                                   End Sub
         answerer.Start()
@@ -59,15 +58,20 @@ Partial Public Class FileManagerTests
     End Sub
 
     <Fact>
-    Public Sub OpenAttachmentOpensTheFileThroughTheSpellHelper()
-        Host()
+    Public Sub OpenAttachmentOpensTheFileThroughTheSpellHelperBesideThePageHost()
+        ' The page host in its own build output (these tests bring the helper into theirs themselves).
+        Dim dir As String = AppContext.BaseDirectory.Replace(Path.Combine("tests", "bin"), Path.Combine("examples", "PageHost", "bin"))
         Dim log As String = Opened()
         Dim file As String = Path.Combine(Path.GetTempPath(), "cv-" & Guid.NewGuid().ToString("N") & ".txt")
         IO.File.WriteAllText(file, "curriculum")
-        answer = DialogResult.Yes
-        controller.OpenAttachment(EncodeBase64(file))
-        Assert.Equal({"Confirm: No,Yes"}, boxes)
-        Assert.True(WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(file), 15))
+        ' The user answers Yes (Enter) to the host's Confirm box.
+        Dim user As Process = Process.Start(New ProcessStartInfo("xdotool", "search --sync --name ^Confirm$ windowfocus --sync key Return") With {.UseShellExecute = False})
+        Try
+            Assert.Equal({"OK"}, ControllerTests.RunHostIn(dir, "FILE", "OpenAttachment|" & EncodeBase64(file)))
+            Assert.True(WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(file), 15))
+        Finally
+            If Not user.HasExited Then user.Kill()
+        End Try
     End Sub
 
     <Fact>
