@@ -36,6 +36,45 @@ Public Class SocketTests
         listener.Stop()
     End Sub
 
+    ' The example (examples/SocketScript) creates the socket by its ProgId as a page's script does.
+    <Fact>
+    Public Sub ScriptCreatesTheSocketByItsProgIdAndGetsTwoLinesBack()
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
+        Dim echo = Task.Run(Sub()
+                                Using peer As TcpClient = listener.AcceptTcpClient()
+                                    peer.GetStream().CopyTo(peer.GetStream())
+                                End Using
+                            End Sub)
+        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppContext.BaseDirectory, "SocketScript.exe") & """") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
+        Using script As Process = Process.Start(psi)
+            Dim run = Function(c As String) As String
+                          script.StandardInput.WriteLine(c)
+                          Return script.StandardOutput.ReadLine()
+                      End Function
+            Assert.Equal("OK", run("Connect|127.0.0.1|" & port))
+            For Each line As String In {"first line", "second line"}
+                Assert.Equal("OK", run("sendData|" & line))
+                ' The script asks until the echo has come.
+                Dim got As String = ""
+                Dim until As Date = Now.AddSeconds(10)
+                While got = "" AndAlso Now < until
+                    got = run("getData")
+                End While
+                Assert.Equal(line, got)
+            Next
+            Assert.Equal("7", run("state"))
+            Assert.Equal("OK", run("closeConnection"))
+            Assert.Equal("0", run("state"))
+            script.StandardInput.Close()
+            Assert.True(script.WaitForExit(10000))
+        End Using
+        echo.Wait()
+        listener.Stop()
+    End Sub
+
     <Fact>
     Public Sub RefusedConnectionSetsErrorState()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
