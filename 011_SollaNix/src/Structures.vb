@@ -70,6 +70,13 @@ Module Structures
     Public Structure CandidateActivity
         Dim UID As String
         Dim activity As PCRAPI.CandidateActivityWithMerge
+
+        ''' <summary>
+        ''' The queue's key: the connection, the record and the moment of the activity.
+        ''' </summary>
+        Public Overrides Function ToString() As String
+            Return UID & "_" & activity.Id & "_" & activity.ActivityDateTime.Ticks
+        End Function
     End Structure
 
     Public Enum ePOST_PROCESSING

@@ -397,7 +397,6 @@ End Class
 
 Public Class ContactItem
     Inherits OutlookItem
-    Private givenFullName As String
 
     Public Overrides ReadOnly Property [Class] As OlObjectClass
         Get
@@ -411,14 +410,21 @@ Public Class ContactItem
         End Get
     End Property
 
-    ''' <summary>The name as set, or else built from its parts.</summary>
+    ''' <summary>
+    ''' The name built from its parts; a name set is split into them as Outlook does: the first
+    ''' word is the first name, the last word the last name, any between the middle name.
+    ''' </summary>
     Public Property FullName As String
         Get
-            If Not String.IsNullOrEmpty(givenFullName) Then Return givenFullName
             Return String.Join(" ", {Title, FirstName, MiddleName, LastName, Suffix}.Where(Function(s) s <> ""))
         End Get
         Set(value As String)
-            givenFullName = value
+            Dim words() As String = (value & "").Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+            Title = ""
+            Suffix = ""
+            FirstName = If(words.Length > 0, words(0), "")
+            LastName = If(words.Length > 1, words(words.Length - 1), "")
+            MiddleName = If(words.Length > 2, String.Join(" ", words, 1, words.Length - 2), "")
         End Set
     End Property
 
