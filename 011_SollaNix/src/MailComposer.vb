@@ -638,7 +638,7 @@ Imports System.Runtime.Serialization
     Sub New(Optional mail_usage As Structures.eMAIL_USAGE = Structures.eMAIL_USAGE.NONE)
         Try
             Select Case mail_usage
-                Case Structures.eMAIL_USAGE.RESUMEROUTING, Structures.eMAIL_USAGE.POSMAIL, Structures.eMAIL_USAGE.PLACEMAIL
+                Case Structures.eMAIL_USAGE.RESUMEROUTING, Structures.eMAIL_USAGE.SMAIL, Structures.eMAIL_USAGE.POSMAIL, Structures.eMAIL_USAGE.PLACEMAIL
                     'displayed for all but the EMBEDDED NEW MAIL EMAILS (DON'T WANT CHANGES TO DRAFT WHILE WAITING FOR SEARCH/CLICK IN EMBO
                     Globals.AddinModule_Ref.TALVINORMailDropdown.InspectorItemTypes = CType(512, AddinExpress.OL.ADXOlInspectorItemTypes)
             End Select

@@ -550,7 +550,7 @@ Class TALVINOR_Dropdown_Handler
             ' prefix.
             If Left(link_template, 11) = "javascript:" Then
                 Navigation_type = NAVTYPE.JAVASCRIPT
-            ElseIf Left(link_template, 4) = "talvinor:" Then
+            ElseIf Left(link_template, 9) = "talvinor:" Then
                 Navigation_type = NAVTYPE.LAUNCHER
             Else
                 ' Relative templates are served from /pcrbin/ on the configured server URL.
