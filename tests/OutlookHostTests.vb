@@ -23,6 +23,11 @@ Public Class OutlookHostTests
     ' Runs the host as its user does, one event a line, and returns the line it printed for each.
     ' Each logon is "database user password" on the server stand-in.
     Private Function Host(ByVal logons() As String, ByVal ParamArray events() As String) As Dictionary(Of String, String)
+        Return Host(logons, Nothing, events)
+    End Function
+
+    ' As above; Outlook runs on after the events until done holds (or two minutes pass).
+    Private Function Host(ByVal logons() As String, ByVal done As Func(Of Boolean), ByVal ParamArray events() As String) As Dictionary(Of String, String)
         Dim dir As String = Path.GetDirectoryName(New Uri(GetType(OutlookHostTests).Assembly.CodeBase).LocalPath)
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(dir, "OutlookHost.exe") & """ " & String.Join(" ", logons.Select(Function(l) server.Root & " " & l))) With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .WorkingDirectory = dir}
@@ -35,10 +40,6 @@ Public Class OutlookHostTests
         psi.EnvironmentVariables("no_proxy") = "127.0.0.1"
         Dim printed As New Dictionary(Of String, String)
         Using p As Process = Process.Start(psi)
-            For Each e As String In events
-                p.StandardInput.WriteLine(e)
-            Next
-            p.StandardInput.Close()
             ' The helper programs the add-in starts share the output, so reading stops at Quit.
             Dim reading As Task = Task.Run(Sub()
                                                Dim line As String = p.StandardOutput.ReadLine()
@@ -49,6 +50,11 @@ Public Class OutlookHostTests
                                                    line = p.StandardOutput.ReadLine()
                                                Loop
                                            End Sub)
+            For Each e As String In events
+                p.StandardInput.WriteLine(e)
+            Next
+            If done IsNot Nothing Then WaitFor(done, 120)
+            p.StandardInput.Close()
             reading.Wait(180000)
             If Not p.WaitForExit(10000) Then p.Kill()
         End Using
@@ -118,15 +124,18 @@ Public Class OutlookHostTests
     End Sub
 
     ' The selected mail: its sender is looked up (a known address opens its name record, another a
-    ' new one), and its body goes to resume parsing.
+    ' new one), and its body goes to resume parsing, that is to the PCRecruiter Loader.
     <Fact>
     Public Sub SelectedMailIsLookedUpAndParsed()
         server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com")
         Dim r = Host({"TESTDB tester secret"}, "newmail ann@example.com Hello", "select Inbox Hello", "Toolbar_Indicator",
-                     "newmail bob@example.com Hi", "select Inbox Hi", "AdxRibbonButton_Indicator", "AdxCommandBarButton_ADDREmailText", "answer frmDropdown")
+                     "newmail bob@example.com Hi", "select Inbox Hi", "AdxRibbonButton_Indicator", "AdxCommandBarButton_ADDREmailText", "answer MessageBoxForm OK")
         Assert.StartsWith("windows [frmDropdown ""Name Record""]", r("Toolbar_Indicator"))
         Assert.Contains("frmDropdown ""Create Name Record""", r("AdxRibbonButton_Indicator"))
-        Assert.Contains("frmDropdown ""Parse Resume""]", r("AdxCommandBarButton_ADDREmailText"))
+        ' A current server (version 9) has the PCRecruiter Loader parse it, which is not installed
+        ' here: the add-in says so rather than opening an empty window.
+        Assert.EndsWith("MessageBoxForm ""SollaNix""], Logout button, database TESTDB", r("AdxCommandBarButton_ADDREmailText"))
+        Assert.DoesNotContain("Parse Resume", r("AdxCommandBarButton_ADDREmailText"))
     End Sub
 
     ' The calendar sync brings the user's task into Outlook; the calendar buttons open its record,
@@ -144,15 +153,19 @@ Public Class OutlookHostTests
         Assert.Contains("frmDropdown ""Create Activity""]", r("AdxRibbonButton_CalendarCreateActivity"))
     End Sub
 
-    ' Synchronizing a contact the server does not know creates its name record, and the activity
-    ' thread notes the sync on it.
+    ' Synchronizing contacts the server does not know creates their name records, named as the
+    ' contacts, and the activity thread notes each sync on its record.
     <Fact>
-    Public Sub ContactSyncCreatesTheNameRecord()
+    Public Sub ContactSyncCreatesTheNameRecords()
         server.AddUser("DB=TESTDB&USER=writer&PASSWORD=pw&SECURITY=Data_Transfer%3D1")
-        Host({"TESTDB writer pw"}, "newcontact bob@example.com Bob Brown", "select Contacts Bob Brown", "AdxCommandBar_ContactsSynchronize", "wait 20")
-        Assert.Contains("<FieldName>Email_Address</FieldName><FieldValue>bob@example.com</FieldValue>", Soap("CreateCandidateRecord").Single())
-        Dim activity = Assert.Single(server.Activities())
-        Assert.Equal({"PORTALSYNC", "1000"}, {activity("KIND"), activity("ID")})
+        Dim names() As String = {"Bob Brown", "Cy Cole", "Di Dunn"}
+        Host({"TESTDB writer pw"}, Function() server.Activities().Count >= 3,
+             names.SelectMany(Function(n) {"newcontact " & n.Split(" "c)(0) & "@example.com " & n, "select Contacts " & n, "AdxCommandBar_ContactsSynchronize"}).ToArray())
+        Dim created = Soap("CreateCandidateRecord")
+        Assert.Contains("<FieldName>Email_Address</FieldName><FieldValue>Bob@example.com</FieldValue>", created(0))
+        Assert.Contains("<FieldName>First_Name</FieldName><FieldValue>Bob</FieldValue>", created(0))
+        Assert.Contains("<FieldName>Last_Name</FieldName><FieldValue>Brown</FieldValue>", created(0))
+        Assert.Equal({"PORTALSYNC 1000", "PORTALSYNC 1001", "PORTALSYNC 1002"}, server.Activities().Select(Function(a) a("KIND") & " " & a("ID")).OrderBy(Function(a) a))
     End Sub
 
     ' With the pane shown, Help and Learning Center open their windows, as Notices does without it,
@@ -181,19 +194,20 @@ Public Class OutlookHostTests
     End Sub
 
     ' The selected mail's attachments, right-clicked: Inhale makes a name record of each and opens
-    ' it, Parse Resume sends each to resume parsing, Import Attachment asks for the name record.
+    ' it, Parse Resume sends each to resume parsing (the PCRecruiter Loader, not here), Import
+    ' Attachment asks for the name record.
     <Fact>
     Public Sub AttachmentButtonsTakeTheRightClickedAttachments()
         Dim cv As String = Path.Combine(Path.GetTempPath(), "cv-" & Guid.NewGuid().ToString("N") & ".txt")
         File.WriteAllText(cv, "Ann Alder, recruiter")
         Dim r = Host({"TESTDB tester secret"}, "newmail ann@example.com CV", "select Inbox CV", "attach " & cv, "attachments",
-                     "AdxCommandBar_AttachmentsInhale", "AdxCommandBar_AttachmentsADDR", "answer frmDropdown", "AdxRibbonButton_AttachmentsAdd", "answer frmDropdown")
+                     "AdxCommandBar_AttachmentsInhale", "AdxCommandBar_AttachmentsADDR", "answer MessageBoxForm OK", "AdxRibbonButton_AttachmentsAdd", "answer frmDropdown")
         File.Delete(cv)
         Dim inhale As String = Soap("InhaleDocument").Single()
         Assert.Contains("<FileName>" & Path.GetFileName(cv) & "</FileName>", inhale)
         Assert.Contains("<EmailFolderName>Inbox</EmailFolderName>", inhale)
         Assert.Equal("windows [frmDropdown ""Name Record""], Logout button, database TESTDB", r("AdxCommandBar_AttachmentsInhale"))
-        Assert.Contains("frmDropdown ""Parse Resume""]", r("AdxCommandBar_AttachmentsADDR"))
+        Assert.EndsWith("MessageBoxForm ""SollaNix""], Logout button, database TESTDB", r("AdxCommandBar_AttachmentsADDR"))
         Assert.Contains("frmDropdown ""Select Name""]", r("AdxRibbonButton_AttachmentsAdd"))
     End Sub
 
@@ -238,10 +252,49 @@ Public Class OutlookHostTests
         Dim contact = "packet <action>CONTACT</action><record_id>7</record_id><email>ann@example.com</email><name>Ann Alder</name>"
         Dim r = Host({"TESTDB tester secret"}, "newcontact ann@example.com Ann Outlook", contact, "answer frmMergeRecord btnCopyTALVINORToOutlook", "wait 15")
         Assert.Contains("frmMergeRecord ""Record Conflict Resolution""", r(contact))
-        Assert.Contains("contact ""Ann Outlook"" ann@example.com record 7", r("wait 15"))
+        Assert.Contains("contact ""Ann Alder"" ann@example.com record 7", r("wait 15"))
         Dim activity = Assert.Single(server.Activities())
         Assert.Equal({"PORTALSYNC", "7"}, {activity("KIND"), activity("ID")})
         Assert.Contains("Last Name New value=""Alder""", activity("SUBJECT"))
+    End Sub
+
+    ' The other way, the Outlook contact's fields are written into the record of its address (not
+    ' into a new record), and the sync is noted on that record.
+    <Fact>
+    Public Sub PageContactCopiedToItsRecordWritesThatRecord()
+        server.AddUser("DB=TESTDB&USER=admin&PASSWORD=pw&SECURITY=Data_Transfer%3D2%3BAdministrator%3D1")
+        server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com&NAME=Ann Alder")
+        Host({"TESTDB admin pw"}, Function() server.Activities().Count > 0, "newcontact ann@example.com Ann Outlook",
+             "packet <action>CONTACT</action><record_id>7</record_id><email>ann@example.com</email><name>Ann Alder</name>", "answer frmMergeRecord btnCopyOutlookToTALVINOR")
+        Dim written As String = Soap("CreateCandidateRecord").Single()
+        Assert.Contains("<FieldName>Candidate_Id</FieldName><FieldValue>7</FieldValue>", written)
+        Assert.Contains("<FieldName>Last_Name</FieldName><FieldValue>Outlook</FieldValue>", written)
+        Dim activity = Assert.Single(server.Activities())
+        Assert.Equal({"PORTALSYNC", "7"}, {activity("KIND"), activity("ID")})
+    End Sub
+
+    ' The page's mails that take parts from the server: a sendout's mail from its template with the
+    ' sendout's attachment picker; a summary with the header added; a blinded mail with its
+    ' confidential id and blinded resume; then a profile attachment picked into it.
+    <Fact>
+    Public Sub PageMailsTakeTheirPartsFromTheServer()
+        server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com&NAME=Ann Alder&RESUME=Engineer")
+        server.AddRecord("TYPE=RECORD_TYPE_SENDOUTS&ID=50&NAME=Ann Alder")
+        server.AddRecord("TYPE=TEMPLATE&ID=SendoutTemplate&SUBJECT=Sendout {NAME}&BODY=<html>Meet {NAME}</html>")
+        server.AddRecord("TYPE=TEMPLATE&ID=Header&BODY=ACME ")
+        server.AddRecord("TYPE=ATTACHMENT&ID=55&NAME=Profile.txt&DATA=" & Uri.EscapeDataString(Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("Ann's profile"))))
+        Dim sendout = "packet <action>SMAIL</action><caid>7</caid><seid>50</seid><email>ann@example.com</email><name>Ann Alder</name>"
+        Dim summary = "packet <action>MAIL</action><caid>7</caid><email>ann@example.com</email><subject>Summary</subject><headerfooter>HF</headerfooter><attachment1 filename=""Summary.txt"">Ann Alder, engineer</attachment1>"
+        Dim blinded = "packet <action>MAIL</action><caid>7</caid><email>ann@example.com</email><subject>Blinded</subject><type>BLINDED</type><attachment1 filename=""RESUME"">[GET]</attachment1>"
+        Dim profile = "packet <action>INSERTATTACHMENTS</action><selected>PROFILE|55</selected>"
+        Dim r = Host({"TESTDB tester secret"}, sendout, summary, blinded, profile)
+        Assert.StartsWith("windows [frmEmbeddedDropdown ""Candidate Attach List"", mail ""Sendout Ann Alder"" to Ann Alder <ann@example.com> with [] bulk [] <html>Meet Ann Alder</html>]", r(sendout))
+        Assert.Contains("<DocumentData>" & Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("Ann Alder, engineer")) & "</DocumentData><AddHeader>true</AddHeader>", Soap("AddHeaderFooter").Single())
+        Assert.Contains("mail ""Summary"" to ann@example.com with [Summary.txt]", r(summary))
+        Dim id As String = Regex.Match(r(blinded), "Confidential Id: (\w+)\]").Groups(1).Value
+        Assert.Contains("mail ""Blinded"" to ann@example.com with [Ann_Alder_Resume.txt] bulk [] Confidential Id: " & id & "]", r(blinded))
+        Assert.Contains("<Blinded>true</Blinded>", Soap("GetResume").Single())
+        Assert.Contains("with [Ann_Alder_Resume.txt Profile.txt] bulk [] Confidential Id: " & id & "]", r(profile))
     End Sub
 
     ' A serial number typed in the options form goes to the licence server, which refuses it; the

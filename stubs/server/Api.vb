@@ -75,7 +75,8 @@ Module Api
                 For i As Integer = 0 To Math.Min(names.Count, values.Count) - 1
                     Configurations(db & "|" & names(i).Value) = values(i).Value
                 Next
-                Return New XElement("Return", "true")
+                ' The contract's result is an Integer: the number of configurations written.
+                Return New XElement("Return", Math.Min(names.Count, values.Count))
             Case "CreateEmailActivities"
                 ' One activity on the record named, or else on each record whose address is among
                 ' the mail's addresses; the count written.
@@ -90,20 +91,31 @@ Module Api
                 Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "CAMPAIGN"}, {"ID", CStr(body.Element("CampaignId"))}, {"SUBJECT", CStr(body.Element("Subject"))}})
                 Return New XElement("Return", 1)
             Case "SearchCandidateRecords", "SearchCompanyRecords", "SearchPositionRecords"
-                ' The records of that type whose fields the query names hold the quoted values
-                ' (Email_Address and FText are the record's EMAIL, Company_Name its NAME).
-                Dim type As String = "RECORD_TYPE_" & UCase(Mid(op, 7, op.Length - 13)).Replace("COMPANY", "COMPANIE") & "S"
-                Dim wanted = RegularExpressions.Regex.Matches(CStr(body.Element("Query")), "(\w+)\s*=\s*'((?:[^']|'')*)'").Cast(Of RegularExpressions.Match)() _
-                    .Select(Function(m) (Field:=If(m.Groups(1).Value = "Company_Name", "NAME", "EMAIL"), Value:=m.Groups(2).Value.Replace("''", "'"))).ToList()
-                Return New XElement("RecordId", Records.Where(Function(r) r("TYPE") = type AndAlso wanted.Any(Function(w) String.Equals(r(w.Field), w.Value, StringComparison.OrdinalIgnoreCase))).Select(Function(r) New XElement("item", r("ID"))))
+                Return New XElement("RecordId", Found("RECORD_TYPE_" & UCase(Mid(op, 7, op.Length - 13)).Replace("COMPANY", "COMPANIE") & "S", CStr(body.Element("Query"))).Select(Function(r) New XElement("item", r("ID"))))
+            Case "SearchCandidateRecordsEx"
+                ' The count found, and the records of the page asked for, each with the fields of
+                ' the request's record filled in.
+                Dim matches = Found("RECORD_TYPE_CANDIDATES", CStr(body.Element("Query")))
+                Dim size As Integer = CInt(body.Element("ItemsPerPage")), template As XElement = body.Element("CandidateRecords")?.Elements().FirstOrDefault()
+                Return {New XElement("TotalFound", matches.Count), New XElement("CandidateRecords", matches.Skip((Math.Max(1, CInt(body.Element("Page"))) - 1) * size).Take(size).Select(Function(r) Filled(r, If(template, New XElement("CandidateRecord")), "Candidate_Id")))}
             Case "CreateCandidateRecord", "CreateCompanyRecord"
-                ' A record from the fields sent: EMAIL is Email_Address, NAME Company_Name or the
-                ' first and last name.
-                Dim fields = body.Descendants().Where(Function(e) e.Element("FieldName") IsNot Nothing).ToList()
+                ' The record that Candidate_Id (Company_Id) names, or else a new one, takes the
+                ' fields sent (UNDEFINED ones are left as they are), each by its name; EMAIL is
+                ' Email_Address, NAME Company_Name or the first and last name.
+                Dim fields = body.Descendants().Where(Function(e) e.Element("FieldName") IsNot Nothing AndAlso CStr(e.Element("FieldName")) <> "UNDEFINED").ToList()
                 Dim field = Function(name As String) CStr(fields.FirstOrDefault(Function(e) CStr(e.Element("FieldName")) = name)?.Element("FieldValue"))
-                Dim record As New Specialized.NameValueCollection From {{"TYPE", If(op = "CreateCandidateRecord", "RECORD_TYPE_CANDIDATES", "RECORD_TYPE_COMPANIES")}, {"ID", CStr(1000 + Records.Count)},
-                    {"EMAIL", field("Email_Address")}, {"NAME", If(op = "CreateCandidateRecord", Trim(field("First_Name") & " " & field("Last_Name")), field("Company_Name"))}}
-                Records.Add(record)
+                Dim type As String = If(op = "CreateCandidateRecord", "RECORD_TYPE_CANDIDATES", "RECORD_TYPE_COMPANIES")
+                Dim record = Records.FirstOrDefault(Function(r) r("TYPE") = type AndAlso r("ID") = field(Mid(op, 7, op.Length - 12) & "_Id"))
+                If record Is Nothing Then
+                    record = New Specialized.NameValueCollection From {{"TYPE", type}, {"ID", CStr(1000 + Records.Count)}}
+                    Records.Add(record)
+                End If
+                For Each f In fields.Where(Function(e) Not CStr(e.Element("FieldName")).EndsWith("_Id"))
+                    record(CStr(f.Element("FieldName"))) = CStr(f.Element("FieldValue"))
+                Next
+                Dim names() As String = Split(record("NAME") & " ", " ", 2)
+                record("EMAIL") = If(field("Email_Address"), record("EMAIL"))
+                record("NAME") = If(op = "CreateCandidateRecord", Trim(If(field("First_Name"), names(0)) & " " & If(field("Last_Name"), Trim(names(1)))), If(field("Company_Name"), record("NAME")))
                 Return New XElement("RecordId", record("ID"))
             Case "CreateCandidateActivitiesWithMerge"
                 Dim ids As New List(Of XElement)
@@ -118,9 +130,38 @@ Module Api
                     {"NAME", CStr(body.Element("File").Element("FileName"))}, {"FOLDER", CStr(body.Element("EmailFolderName"))}}
                 Records.Add(record)
                 Return {New XElement("InhaleResult", "SUCCESS"), New XElement("CandidateId", record("ID"))}
-            Case "CreateCandidateAttachment"
-                Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "ATTACHMENT"}, {"TYPE", "RECORD_TYPE_CANDIDATES"}, {"ID", CStr(body.Element("RecordId"))}, {"SUBJECT", CStr(body.Element("File").Element("FileName"))}})
-                Return New XElement("AttachmentId", Activities.Count)
+            Case "CreateCandidateAttachment", "CreateCompanyAttachment", "CreatePositionAttachment", "CreateGlobalAttachment"
+                ' The file is kept as an attachment record (TYPE ATTACHMENT: NAME, DATA as base64,
+                ' the record's type and id, none for a global one), noted as an activity on it.
+                Dim file As XElement = body.Element("File")
+                Dim type As String = If(op = "CreateGlobalAttachment", "", "RECORD_TYPE_" & UCase(Mid(op, 7, op.Length - 16)).Replace("COMPANY", "COMPANIE") & "S")
+                Dim attachment As New Specialized.NameValueCollection From {{"TYPE", "ATTACHMENT"}, {"ID", CStr(1000 + Records.Count)}, {"NAME", CStr(file.Element("FileName"))}, {"DATA", CStr(file.Element("FileData"))},
+                    {"DESCRIPTION", CStr(file.Element("FileDescription"))}, {"RECORDTYPE", type}, {"RECORDID", CStr(body.Element("RecordId"))}}
+                Records.Add(attachment)
+                Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "ATTACHMENT"}, {"TYPE", type}, {"ID", CStr(body.Element("RecordId"))}, {"SUBJECT", attachment("NAME")}})
+                Return New XElement("AttachmentId", attachment("ID"))
+            Case "GetAttachment"
+                Dim attachment = Records.First(Function(r) r("TYPE") = "ATTACHMENT" AndAlso r("ID") = CStr(body.Element("AttachmentId")))
+                Return New XElement("File", New XElement("FileName", attachment("NAME")), New XElement("FileData", attachment("DATA")), New XElement("FileDescription", attachment("DESCRIPTION")))
+            Case "CreateResume"
+                ' The file's text becomes the name record's resume (GetResume's), noted as an
+                ' activity on it.
+                Dim record = Records.FirstOrDefault(Function(r) r("TYPE") = "RECORD_TYPE_CANDIDATES" AndAlso r("ID") = CStr(body.Element("CandidateId")))
+                If record Is Nothing Then Return {New XElement("Return", False), New XElement("ResultInfo", "No name record " & CStr(body.Element("CandidateId")))}
+                record("RESUME") = Encoding.UTF8.GetString(Convert.FromBase64String(CStr(body.Element("File").Element("FileData"))))
+                Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "RESUME"}, {"TYPE", record("TYPE")}, {"ID", record("ID")}, {"SUBJECT", CStr(body.Element("File").Element("FileName"))}})
+                Return {New XElement("Return", True), New XElement("ResultInfo", "Success")}
+            Case "AddHeaderFooter"
+                ' The document between the BODY of the TEMPLATE records Header and Footer, each
+                ' as asked.
+                Dim part = Function(id As String, asked As String) If(CStr(body.Element(asked)) = "true", Records.FirstOrDefault(Function(r) r("TYPE") = "TEMPLATE" AndAlso r("ID") = id)?("BODY"), "") & ""
+                Dim document As String = Encoding.UTF8.GetString(Convert.FromBase64String(CStr(body.Element("DocumentData"))))
+                Return New XElement("Return", Convert.ToBase64String(Encoding.UTF8.GetBytes(part("Header", "AddHeader") & document & part("Footer", "AddFooter"))))
+            Case "CreateConfidentialId"
+                ' The name record's confidential id, made once and kept on it.
+                Dim record = Records.First(Function(r) r("TYPE") = "RECORD_TYPE_CANDIDATES" AndAlso r("ID") = CStr(body.Element("CandidateId")))
+                If record("CONFIDENTIALID") = "" Then record("CONFIDENTIALID") = "C" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpper()
+                Return New XElement("Return", record("CONFIDENTIALID"))
             Case "GetResume"
                 ' The name record's RESUME text as a file named after the record.
                 Dim record = Records.First(Function(r) r("ID") = CStr(body.Element("CandidateId")))
@@ -140,19 +181,43 @@ Module Api
                 ' The record asked for, its fields named in the request filled in from the record:
                 ' the ID, EMAIL, NAME (and first and last name from it), or a value of that name.
                 Dim record = Records.FirstOrDefault(Function(r) r("ID") = CStr(body.Element("RecordId")))
-                Dim filled As New XElement(body.Elements().ElementAt(2))
-                For Each f In filled.Descendants().Where(Function(e) e.Element("FieldName") IsNot Nothing)
-                    Dim names() As String = Split(record?("NAME") & " ", " ", 2)
-                    Select Case CStr(f.Element("FieldName"))
-                        Case Mid(op, 5, op.Length - 10) & "_Id" : f.SetElementValue("FieldValue", record?("ID") & "")
-                        Case "Email_Address" : f.SetElementValue("FieldValue", record?("EMAIL") & "")
-                        Case "Company_Name" : f.SetElementValue("FieldValue", record?("NAME") & "")
-                        Case "First_Name" : f.SetElementValue("FieldValue", names(0))
-                        Case "Last_Name" : f.SetElementValue("FieldValue", Trim(names(1)))
-                        Case Else : f.SetElementValue("FieldValue", record?(CStr(f.Element("FieldName"))) & "")
-                    End Select
+                Return {New XElement("Return", record IsNot Nothing), Filled(record, body.Elements().ElementAt(2), Mid(op, 5, op.Length - 10) & "_Id")}
+            Case "CreateCandidateActivities", "CreateCompanyActivities", "CreatePositionActivities"
+                ' Each activity on its record of that type, one named by an address (IdType
+                ' EMAIL_ADDRESS) on each record with that address; their ids.
+                Dim type As String = "RECORD_TYPE_" & UCase(Mid(op, 7, op.Length - 16)).Replace("COMPANY", "COMPANIE") & "S"
+                Dim ids As New List(Of XElement)
+                For Each a In body.Elements().ElementAt(1).Elements()
+                    Dim targets = If(CStr(a.Element("IdType")) = "EMAIL_ADDRESS", Records.Where(Function(r) r("TYPE") = type AndAlso String.Equals(r("EMAIL"), CStr(a.Element("Id")), StringComparison.OrdinalIgnoreCase)).Select(Function(r) r("ID")).ToList(), {CStr(a.Element("Id"))}.ToList())
+                    For Each id In targets
+                        Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", CStr(a.Element("ActivityType"))}, {"TYPE", type}, {"ID", id}, {"SUBJECT", CStr(a.Element("ActivityText"))}})
+                        ids.Add(New XElement("item", Activities.Count))
+                    Next
                 Next
-                Return {New XElement("Return", record IsNot Nothing), filled}
+                Return New XElement("ActivityId", ids)
+            Case "CreateInterviewRecord"
+                ' An interview record of the fields sent, each by its name.
+                Dim record As New Specialized.NameValueCollection From {{"TYPE", "RECORD_TYPE_INTERVIEWS"}, {"ID", CStr(1000 + Records.Count)}}
+                For Each f In body.Descendants().Where(Function(e) e.Element("FieldName") IsNot Nothing)
+                    record(CStr(f.Element("FieldName"))) = CStr(f.Element("FieldValue"))
+                Next
+                Records.Add(record)
+                Return New XElement("RecordId", record("ID"))
+            Case "AddCandidateRollupRecords"
+                ' The names join the rollup list (TYPE ROLLUP, ID its code, MEMBERS its names), one
+                ' made only when asked; the number that joined, and the list's code.
+                Dim code As String = CStr(body.Element("RollupCode"))
+                Dim rollup = Records.FirstOrDefault(Function(r) r("TYPE") = "ROLLUP" AndAlso r("ID") = code)
+                If rollup Is Nothing AndAlso CStr(body.Element("CreateIfNotExists")) = "true" Then
+                    code = If(code = "", CStr(1000 + Records.Count), code)
+                    rollup = New Specialized.NameValueCollection From {{"TYPE", "ROLLUP"}, {"ID", code}, {"NAME", CStr(body.Element("RollupDescription"))}}
+                    Records.Add(rollup)
+                End If
+                If rollup Is Nothing Then Throw New Exception("404: No rollup list " & code)
+                Dim members As New List(Of String)(Split(rollup("MEMBERS") & "", ",").Where(Function(m) m <> ""))
+                Dim joined = body.Element("RecordId").Elements().Select(Function(e) e.Value).Where(Function(id) Not members.Contains(id)).Distinct().ToList()
+                rollup("MEMBERS") = String.Join(",", members.Concat(joined))
+                Return {New XElement("Return", joined.Count), New XElement("RollupCode", code)}
             Case "GetUserSecurities", "GetUserSecuritiesV2"
                 Return New XElement("UserSecurities", Pairs(user("SECURITY"), "UserSecurity"))
             Case "GetUserPreferences"
@@ -175,10 +240,12 @@ Module Api
         Dim id As String = "S" & NextSession
         NextSession += 1
         Sessions(id) = user
-        ' In the contract's order: the members before SessionId, the new session, the rest.
-        Dim before() As String = {"UserName", "DatabaseId", "Usage", "LanguageId"}
-        Return cred.Elements().Where(Function(e) before.Contains(e.Name.LocalName)).Concat({New XElement("SessionId", id)}) _
-            .Concat(cred.Elements().Where(Function(e) Not before.Contains(e.Name.LocalName) AndAlso e.Name <> "Password" AndAlso e.Name <> "SessionId"))
+        ' The members sent with the new session and, as a current server answers, version 9; in
+        ' the contract's order, without the password.
+        cred.SetElementValue("SessionId", id)
+        cred.SetElementValue("TALVINORVersion", "9")
+        Dim order() As String = {"UserName", "DatabaseId", "Usage", "LanguageId", "SessionId", "LogonTime", "PasswordExpiresInDays", "TALVINORVersion", "ControlsVersion", "ControlsVersion46", "TwoFactorMethod", "TwoFactorCode"}
+        Return order.Select(Function(n) cred.Element(n)).Where(Function(e) e IsNot Nothing)
     End Function
 
     ''' <summary>
@@ -193,6 +260,32 @@ Module Api
         user.Remove("TOKEN")
         user.Remove("EXPIRED")
         Return "<root><success>true</success></root>"
+    End Function
+
+    ' The records of that type whose fields the query names hold the quoted values
+    ' (Email_Address and FText are the record's EMAIL, Company_Name its NAME).
+    Private Function Found(ByVal type As String, ByVal query As String) As List(Of Specialized.NameValueCollection)
+        Dim wanted = RegularExpressions.Regex.Matches(query & "", "(\w+)\s*=\s*'((?:[^']|'')*)'").Cast(Of RegularExpressions.Match)() _
+            .Select(Function(m) (Field:=If(m.Groups(1).Value = "Company_Name", "NAME", "EMAIL"), Value:=m.Groups(2).Value.Replace("''", "'"))).ToList()
+        Return Records.Where(Function(r) r("TYPE") = type AndAlso wanted.Any(Function(w) String.Equals(r(w.Field), w.Value, StringComparison.OrdinalIgnoreCase))).ToList()
+    End Function
+
+    ' A copy of a record element of the request with its fields filled in from the record: the
+    ' ID (idField), EMAIL, NAME (and first and last name from it), or a value of that name.
+    Private Function Filled(ByVal record As Specialized.NameValueCollection, ByVal fields As XElement, ByVal idField As String) As XElement
+        Dim copy As New XElement(fields)
+        Dim names() As String = Split(record?("NAME") & " ", " ", 2)
+        For Each f In copy.Descendants().Where(Function(e) e.Element("FieldName") IsNot Nothing)
+            Select Case CStr(f.Element("FieldName"))
+                Case idField : f.SetElementValue("FieldValue", record?("ID") & "")
+                Case "Email_Address" : f.SetElementValue("FieldValue", record?("EMAIL") & "")
+                Case "Company_Name" : f.SetElementValue("FieldValue", record?("NAME") & "")
+                Case "First_Name" : f.SetElementValue("FieldValue", names(0))
+                Case "Last_Name" : f.SetElementValue("FieldValue", Trim(names(1)))
+                Case Else : f.SetElementValue("FieldValue", record?(CStr(f.Element("FieldName"))) & "")
+            End Select
+        Next
+        Return copy
     End Function
 
     Private Function Lookup(ByVal key As String) As String
