@@ -45,6 +45,10 @@ Module OutlookHost
         For i As Integer = 0 To args.Length - 4 Step 4
             StoreConnection(If(i = 0, "", CStr(i \ 4)), args(i), args(i + 1), args(i + 2), args(i + 3))
         Next
+        ' No WinForms synchronization context on the UI thread: Mono's web requests finish through
+        ' it, so a SOAP answer that comes late waited for the UI thread, which waited in the
+        ' add-in's call for that answer until the call timed out (.NET's requests do not use it).
+        WindowsFormsSynchronizationContext.AutoInstall = False
         host = New Form With {.Text = "Outlook", .ShowInTaskbar = False, .Opacity = 0}
         AddHandler host.Shown, Sub() Call New Thread(AddressOf ReadEvents) With {.IsBackground = True}.Start()
         System.Windows.Forms.Application.Run(host)
