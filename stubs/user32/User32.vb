@@ -240,9 +240,12 @@ Public Module User32
             child.Location = Point.Empty
             holder.Controls.Add(child)
             holder.Show()
-        Else
-            If TypeOf child Is Form Then CType(child, Form).TopLevel = False
+        ElseIf TypeOf child Is Form Then
+            CType(child, Form).TopLevel = False
             child.Parent = parent
+        Else
+            ' As on Windows only the window moves: .NET's Parent, and with it Visible, stay.
+            GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("SetParent", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {hWndChild, hWndNewParent})
         End If
         Return old
     End Function
