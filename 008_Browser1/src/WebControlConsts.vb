@@ -31,5 +31,24 @@ Public Module WebControlConsts
         eDocument_Title_set_arg1 = 110
         eBody_GetAttribute_arg1 = 120
         eBody_SetAttribute_arg1_arg2 = 130
+
+        ' The commands the Outlook add-in (011) sends to its pane, as 009 numbers them.
+        ADXFRAMES_FINDPANE = 200
+        ADXFRAMES_GETPANE = 210
+        ADXFRAMES_HIDEPANE = 220
+        ADXFRAMES_RESPONDPANE = 230
+        ADXFRAMES_SETFRAME = 240
+        ADXFRAMES_SETPANE = 250
+        BROWSE_EXECUTE_JAVASCRIPT_IFRAMES = 260
+        EXECUTE = 270
+        FRAME_CURRENT = 280
+        NotificationQueue = 290
+        Parameter1 = 300
+        ProcessingInstruction = 310
+        WEBCOMMAND_GETCURRENTEVENT = 320
+        WEBCOMMAND_REGISTEREVENT = 330
+        WEBCOMMAND_RUNJAVASCRIPT = 340
+        eSET_HTML_NO_REFRESH = 350
+        reload_current_active_frame = 360
     End Enum
 End Module

@@ -171,7 +171,7 @@ Public Class WebViewEdge
 
             Select Case saction
 
-                Case eFRAMES_PROCESSING.eDocument_Navigate_Frame
+                Case eFRAMES_PROCESSING.eDocument_Navigate_Frame, eFRAMES_PROCESSING.ADXFRAMES_SETPANE, eFRAMES_PROCESSING.FRAME_CURRENT
 
                     EdgeBrowser.Stop()
 
@@ -206,7 +206,8 @@ Public Class WebViewEdge
                     End If
 
                 Case eFRAMES_PROCESSING.eDocument_DomDocument_InvokeScript_arg1,
-                     eFRAMES_PROCESSING.eDocument_DomDocument_InvokeScript_arg1_with_Return
+                     eFRAMES_PROCESSING.eDocument_DomDocument_InvokeScript_arg1_with_Return,
+                     eFRAMES_PROCESSING.EXECUTE, eFRAMES_PROCESSING.eSET_HTML_NO_REFRESH, eFRAMES_PROCESSING.reload_current_active_frame
 
                     If arg1 IsNot Nothing Then
                         ' arg1 is a function name called with no arguments. For example, "refresh"
@@ -221,23 +222,33 @@ Public Class WebViewEdge
                         tempobj.data_return = unescapeJSON(AwaitSync(EdgeBrowser.CoreWebView2.ExecuteScriptAsync(arg1.ToString())))
                     End If
 
-                Case eFRAMES_PROCESSING.eDocument_Write_arg1
+                Case eFRAMES_PROCESSING.ADXFRAMES_FINDPANE
+
+                    ' What the page left in the frame named arg1, read as the frame is written above.
+                    tempobj.data_return = unescapeJSON(AwaitSync(EdgeBrowser.CoreWebView2.ExecuteScriptAsync("window.frames['" & arg1.ToString.Replace("'", "\'") & "'].document.body.innerHTML;")))
+
+                Case eFRAMES_PROCESSING.BROWSE_EXECUTE_JAVASCRIPT_IFRAMES
+
+                    ' The script runs in the page and again in each of its frames.
+                    AwaitSync(EdgeBrowser.CoreWebView2.ExecuteScriptAsync("(function(s) { window.eval(s); for (var i = 0; i < window.frames.length; i++) { try { window.frames[i].eval(s); } catch (e) { } } })('" & arg1.ToString.Replace("'", "\'") & "');"))
+
+                Case eFRAMES_PROCESSING.eDocument_Write_arg1, eFRAMES_PROCESSING.WEBCOMMAND_RUNJAVASCRIPT
 
                     If arg1 IsNot Nothing Then
                         EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.write('" & arg1.ToString.Replace("'", "\'") & "')")
                     End If
 
-                Case eFRAMES_PROCESSING.eDocument_DomDocument_frames_arg1_document_body_innerHtml_arg2
+                Case eFRAMES_PROCESSING.eDocument_DomDocument_frames_arg1_document_body_innerHtml_arg2, eFRAMES_PROCESSING.ADXFRAMES_HIDEPANE, eFRAMES_PROCESSING.Parameter1
 
                     EdgeBrowser.CoreWebView2.ExecuteScriptAsync("window.frames['" & arg1.ToString.Replace("'", "\'") & "'].document.body.innerHTML = " & If(arg2 Is Nothing, "null", "'" & arg2.ToString.Replace("'", "\'") & "'") & ";")
 
-                Case eFRAMES_PROCESSING.eDocument_DomDocument_frames_arg1_document_location_href_set_arg2
+                Case eFRAMES_PROCESSING.eDocument_DomDocument_frames_arg1_document_location_href_set_arg2, eFRAMES_PROCESSING.ADXFRAMES_SETFRAME
 
                     If arg1 IsNot Nothing Then
                         EdgeBrowser.CoreWebView2.ExecuteScriptAsync("window.frames['" & arg1.ToString.Replace("'", "\'") & "'].document.location.href = " & If(arg2 Is Nothing, "null", "'" & arg2.ToString.Replace("'", "\'") & "'") & ";")
                     End If
 
-                Case eFRAMES_PROCESSING.eDocument_DomDocument_frames_arg1_document_location_href_get
+                Case eFRAMES_PROCESSING.eDocument_DomDocument_frames_arg1_document_location_href_get, eFRAMES_PROCESSING.ADXFRAMES_GETPANE
 
                     If arg1 IsNot Nothing Then
                         tempobj.data_return = unescapeJSON(AwaitSync(EdgeBrowser.CoreWebView2.ExecuteScriptAsync("window.frames['" & arg1.ToString.Replace("'", "\'") & "'].document.location.href;")))
@@ -261,7 +272,7 @@ Public Class WebViewEdge
                         "null",
                         "'" & arg2.ToString.Replace("'", "\'") & "'") & ";")
 
-                Case eFRAMES_PROCESSING.eDocument_Title_set_arg1
+                Case eFRAMES_PROCESSING.eDocument_Title_set_arg1, eFRAMES_PROCESSING.ADXFRAMES_RESPONDPANE, eFRAMES_PROCESSING.NotificationQueue
 
                     ' The current title is compared first, so setting an unchanged title does not
                     ' trip the title observer and post a change message. CStr turns Nothing into
@@ -272,7 +283,7 @@ Public Class WebViewEdge
                             "'" & arg1.ToString.Replace("'", "\'") & "'") & ";")
                     End If
 
-                Case eFRAMES_PROCESSING.eDocument_Title_get
+                Case eFRAMES_PROCESSING.eDocument_Title_get, eFRAMES_PROCESSING.WEBCOMMAND_GETCURRENTEVENT, eFRAMES_PROCESSING.ProcessingInstruction
 
                     tempobj.data_return = unescapeJSON(AwaitSync(EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.title;")))
                     Debug_Log("GetTitle=" & tempobj.data_return)
@@ -285,7 +296,7 @@ Public Class WebViewEdge
                         tempobj.data_return = unescapeJSON(AwaitSync(EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.body.getAttribute('" & arg1.ToString.Replace("'", "\'") & "');")))
                     End If
 
-                Case eFRAMES_PROCESSING.eBody_SetAttribute_arg1_arg2
+                Case eFRAMES_PROCESSING.eBody_SetAttribute_arg1_arg2, eFRAMES_PROCESSING.WEBCOMMAND_REGISTEREVENT
 
                     EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.body.setAttribute('" & arg1.ToString.Replace("'", "\'") & "', " & If(arg2 Is Nothing, "null", "'" & arg2.ToString.Replace("'", "\'") & "'") & ");")
 

@@ -34,8 +34,7 @@ Public Module WebControlConsts
         FireListingFilter = 140
         NavigateParentFrame = 150
 
-        ' The commands the Outlook add-in (011) sends to its pane; the browser side has no
-        ' handler for them yet.
+        ' The commands the Outlook add-in (011) sends to its pane.
         ADXFRAMES_FINDPANE = 200
         ADXFRAMES_GETPANE = 210
         ADXFRAMES_HIDEPANE = 220
