@@ -19,7 +19,6 @@ Imports Microsoft.Office.Interop.Outlook
 '''   newcontact address full name a contact is added to Contacts
 '''   attach file                  the file is attached to the selected mail
 '''   attachments                  the selected mail's attachments are right-clicked
-'''   pane                         the explorer shows the add-in's pane
 '''   packet <action>MAIL</action>…  the pane's page hands the add-in a request, as its script
 '''                                does through the page's packet pane (the stand-in browser runs no script)
 '''   wait 15                      Outlook runs on for that many seconds
@@ -61,6 +60,8 @@ Module OutlookHost
         Loop
         Run("Quit")
         host.Invoke(Sub() host.Close())
+        ' A window the add-in keeps open (it cancels its closing) does not keep Outlook's process.
+        Environment.Exit(0)
     End Sub
 
     ''' <summary>
@@ -90,6 +91,10 @@ Module OutlookHost
                     addin.HostApplication = outlook
                     AddHandler outlook.Inspectors.NewInspector, Sub() ShowInspectorForms()
                     addin.RaiseAddinStartupComplete()
+                    ' Outlook opens on its explorer, which shows the forms set to show in explorers.
+                    For Each item As AddinExpress.OL.ADXOlFormsCollectionItem In Control("AdxOlFormsManager1").Items
+                        If item.ExplorerItemTypes <> AddinExpress.OL.ADXOlExplorerItemTypes.olNone Then item.ShowForm()
+                    Next
                 Case "answer"
                     Dim window As Form = NewestWindow(words(1))
                     If words.Length < 3 Then window.Close()
@@ -111,8 +116,6 @@ Module OutlookHost
                     addin.GetType().Assembly.GetType("SollaNix.Navigate_TALVINOR").GetMethod("Process_TALVINOR_Notification", {GetType(String)}).Invoke(Nothing, {line.Substring(7)})
                 Case "header"
                     headers &= line.Substring(7) & vbCrLf
-                Case "pane"
-                    Control("TALVINORMain").ShowForm()
                 Case "select"
                     Dim folder As Folder = outlook.Session.GetDefaultFolder(CType([Enum].Parse(GetType(OlDefaultFolders), "olFolder" & words(1)), OlDefaultFolders))
                     Dim explorer As Explorer = outlook.ActiveExplorer()
