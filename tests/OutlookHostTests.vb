@@ -60,6 +60,11 @@ Public Class OutlookHostTests
         Return server.Requests().Where(Function(r) r.StartsWith("SOAP urn:" & action & " ")).ToArray()
     End Function
 
+    ' How often a window's browser asked the server for that page (its path and query's start).
+    Private Function Requested(ByVal page As String) As Integer
+        Return server.Requests().Count(Function(r) r.StartsWith("GET /pcrbin/" & page))
+    End Function
+
     <Fact>
     Public Sub StartUpLogsOnEachConnectionAndQuitLogsOff()
         server.AddUser("DB=SECONDDB&USER=other&PASSWORD=secret")
@@ -72,14 +77,14 @@ Public Class OutlookHostTests
         Assert.EndsWith("database SECONDDB", r("AdxCommandBarDropDownDatabase 2"))
         Assert.EndsWith("database TESTDB", r("AdxRibbonDropDown_Database 0"))
         ' Config opens the options form, and once only.
-        Assert.StartsWith("windows [frmConfiguration ", r("Toolbar_Config"))
+        Assert.Contains("Portal"", frmConfiguration ", r("Toolbar_Config"))
         Assert.Equal(r("Toolbar_Config"), r("AdxRibbonButton_Config"))
         ' Its test logs on with what it holds and says how that went; Close saves and closes it.
         Assert.Contains("MessageBoxForm", r("answer frmConfiguration btnTestConnection"))
         ' Its database picker loads the connection's database list.
         Assert.Contains("frmTALVINOR_DB_Selector", r("answer frmConfiguration btnLookupDB"))
         Assert.Contains("GET /pcrbin/list.exe?uid=TESTDB", server.Requests())
-        Assert.StartsWith("windows [], Logout button", r("answer frmConfiguration btnClose"))
+        Assert.Contains("Portal""], Logout button", r("answer frmConfiguration btnClose"))
         ' The server base URL is written back, as the server had none.
         Assert.Contains("<item>" & server.Root & "/pcrbin</item>", Soap("SetConfigurations").First())
         ' Quit logs off every session but the options form's test logon.
@@ -124,7 +129,8 @@ Public Class OutlookHostTests
         server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com")
         Dim r = Host({"TESTDB tester secret"}, "newmail ann@example.com Hello", "select Inbox Hello", "Toolbar_Indicator",
                      "newmail bob@example.com Hi", "select Inbox Hi", "AdxRibbonButton_Indicator", "AdxCommandBarButton_ADDREmailText", "answer frmDropdown")
-        Assert.StartsWith("windows [frmDropdown ""Name Record""]", r("Toolbar_Indicator"))
+        Assert.Contains("Portal"", frmDropdown ""Name Record""]", r("Toolbar_Indicator"))
+        Assert.Equal(1, Requested("editna.exe?i=&nameGUID=7&"))
         Assert.Contains("frmDropdown ""Create Name Record""", r("AdxRibbonButton_Indicator"))
         Assert.Contains("frmDropdown ""Parse Resume""]", r("AdxCommandBarButton_ADDREmailText"))
     End Sub
@@ -133,15 +139,17 @@ Public Class OutlookHostTests
     ' its candidate, its rollup, its activities and a new activity.
     <Fact>
     Public Sub CalendarButtonsOpenTheSyncedTasksRecords()
-        server.AddTask("USER=tester&DB=TESTDB&DUE=2026-12-16T10:00:00&DUR=30&SUB=Interview+Ann&BODY=Room+2&CD=N&JMP=7&CAID=7&ROLLTYPE=N&ROLLNAME=Shortlist")
+        server.AddTask("USER=tester&DB=TESTDB&DUE=2026-12-16T10:00:00&DUR=30&SUB=Interview+Ann&BODY=Room+2&CD=N&JMP=7&CAID=7&ROLLTYPE=NAMES&ROLLNAME=Shortlist")
         Dim r = Host({"TESTDB tester secret"}, "wait 15", "select Calendar Interview Ann", "AdxCommandBarCalendarJumpToRecord1", "AdxCommandBarCalendarJumpToRecord2",
                      "AdxCommandBarCalendarJumpToRollup", "AdxCommandBarCalendarViewActivities", "AdxRibbonButton_CalendarCreateActivity")
         Assert.Contains(server.Requests(), Function(q) q.StartsWith("POST /pcrbin/osync.exe"))
         Dim pickers = Function(e As String) Regex.Matches(r(e), "frmDropdown """).Count
-        Assert.Equal("windows [frmDropdown ""Name Record""], Logout button, database TESTDB", r("AdxCommandBarCalendarJumpToRecord1"))
+        Assert.EndsWith("Portal"", frmDropdown ""Name Record""], Logout button, database TESTDB", r("AdxCommandBarCalendarJumpToRecord1"))
         Assert.Equal({2, 3}, {pickers("AdxCommandBarCalendarJumpToRecord2"), pickers("AdxCommandBarCalendarJumpToRollup")})
         Assert.Contains("frmDropdown ""View Activities""]", r("AdxCommandBarCalendarViewActivities"))
         Assert.Contains("frmDropdown ""Create Activity""]", r("AdxRibbonButton_CalendarCreateActivity"))
+        ' Each window asked the server for its page.
+        Assert.Equal({2, 1, 1, 1}, {Requested("editna.exe?i=&nameGUID=7&"), Requested("hot.exe?i1="), Requested("nameact.exe?i=&i=7&i=&i=NAME&"), Requested("nameact.exe?i=&i=7&i=&i=&i=&i=NEWACT&")})
     End Sub
 
     ' Synchronizing a contact the server does not know creates its name record, and the activity
@@ -155,12 +163,12 @@ Public Class OutlookHostTests
         Assert.Equal({"PORTALSYNC", "1000"}, {activity("KIND"), activity("ID")})
     End Sub
 
-    ' With the pane shown, Help and Learning Center open their windows, as Notices does without it,
+    ' With the pane shown at start-up, Help and Learning Center open their windows, as Notices does,
     ' each once; Quit closes the pane.
     <Fact>
     Public Sub HelpNoticesAndLearningCenterOpenTheirWindows()
-        Dim r = Host({"TESTDB tester secret"}, "pane", "wait 5", "Toolbar_Help", "AdxRibbonButton_LearningCenter", "AdxRibbonButton_Notices", "AdxRibbonButton_Help")
-        Assert.Contains("frmPCRecruiter ""PCRecruiter Portal""", r("pane"))
+        Dim r = Host({"TESTDB tester secret"}, "wait 5", "Toolbar_Help", "AdxRibbonButton_LearningCenter", "AdxRibbonButton_Notices", "AdxRibbonButton_Help")
+        Assert.Contains("frmPCRecruiter ""PCRecruiter Portal""", r("started"))
         Assert.EndsWith("frmDropdown ""PCRecruiter Help""], Logout button, database TESTDB", r("Toolbar_Help"))
         Assert.EndsWith("frmDropdown ""New Features""], Logout button, database TESTDB", r("AdxRibbonButton_LearningCenter"))
         Assert.EndsWith("frmDropdown ""PCRecruiter Notices""], Logout button, database TESTDB", r("AdxRibbonButton_Notices"))
@@ -172,7 +180,7 @@ Public Class OutlookHostTests
     ' button logs on again before it changes the pane's page.
     <Fact>
     Public Sub ToolbarNavigatesThePaneAndLogsOutAndIn()
-        Dim r = Host({"TESTDB tester secret"}, "pane", "wait 5", "Toolbar_Logout", "Toolbar_Company")
+        Dim r = Host({"TESTDB tester secret"}, "wait 5", "Toolbar_Logout", "Toolbar_Company")
         Assert.Contains(server.Requests(), Function(q) q.StartsWith("GET /pcrbin/Outlook.asp?user=tester&l=%2fpcrbin%2fwelcome.exe"))
         Assert.Contains("GET /pcrimg/header.gif", server.Requests())
         Assert.EndsWith("Login button, database *LOGGED OUT* - TESTDB", r("Toolbar_Logout"))
@@ -181,20 +189,21 @@ Public Class OutlookHostTests
     End Sub
 
     ' The selected mail's attachments, right-clicked: Inhale makes a name record of each and opens
-    ' it, Parse Resume sends each to resume parsing, Import Attachment asks for the name record.
+    ' it, Import Attachment asks for the name record, Parse Resume sends each to resume parsing.
     <Fact>
     Public Sub AttachmentButtonsTakeTheRightClickedAttachments()
         Dim cv As String = Path.Combine(Path.GetTempPath(), "cv-" & Guid.NewGuid().ToString("N") & ".txt")
         File.WriteAllText(cv, "Ann Alder, recruiter")
         Dim r = Host({"TESTDB tester secret"}, "newmail ann@example.com CV", "select Inbox CV", "attach " & cv, "attachments",
-                     "AdxCommandBar_AttachmentsInhale", "AdxCommandBar_AttachmentsADDR", "answer frmDropdown", "AdxRibbonButton_AttachmentsAdd", "answer frmDropdown")
+                     "AdxCommandBar_AttachmentsInhale", "AdxRibbonButton_AttachmentsAdd", "wait 2", "answer frmDropdown", "AdxCommandBar_AttachmentsADDR", "answer frmDropdown")
         File.Delete(cv)
         Dim inhale As String = Soap("InhaleDocument").Single()
         Assert.Contains("<FileName>" & Path.GetFileName(cv) & "</FileName>", inhale)
         Assert.Contains("<EmailFolderName>Inbox</EmailFolderName>", inhale)
-        Assert.Equal("windows [frmDropdown ""Name Record""], Logout button, database TESTDB", r("AdxCommandBar_AttachmentsInhale"))
+        Assert.EndsWith("Portal"", frmDropdown ""Name Record""], Logout button, database TESTDB", r("AdxCommandBar_AttachmentsInhale"))
         Assert.Contains("frmDropdown ""Parse Resume""]", r("AdxCommandBar_AttachmentsADDR"))
         Assert.Contains("frmDropdown ""Select Name""]", r("AdxRibbonButton_AttachmentsAdd"))
+        Assert.Equal({1, 1}, {Requested("editna.exe?i=&nameGUID="), Requested("dropdown.exe?action=NAM&")})
     End Sub
 
     ' A campaign's reply (its token in References) is also written as the campaign's analytic; the
@@ -224,7 +233,7 @@ Public Class OutlookHostTests
         Dim resumes = "packet <action>INSERTATTACHMENTS</action><selected>RESUME|7</selected>"
         Dim r = Host({"TESTDB tester secret"}, letter, posting, recipients, resumes)
         Assert.Contains("mail ""Hello Ann Alder"" to Ann Alder <ann@example.com> with [Ann_Alder_Resume.txt] bulk [] <html>Dear Ann Alder</html>]", r(letter))
-        Assert.StartsWith("windows [frmEmbeddedDropdown ""Contact Attach List"", mail ""Opening Engineer"" to  with [] bulk [] <html>Hiring</html>]", r(posting))
+        Assert.Contains("Portal"", frmEmbeddedDropdown ""Contact Attach List"", mail ""Opening Engineer"" to  with [] bulk [] <html>Hiring</html>]", r(posting))
         Assert.Contains("with [] bulk [7|Ann Alder <ann@example.com>]", r(recipients))
         Assert.Contains("with [Ann_Alder_Resume.txt] bulk [7|Ann Alder <ann@example.com>]", r(resumes))
     End Sub
