@@ -189,13 +189,13 @@ Public Class OutlookHostTests
     End Sub
 
     ' The selected mail's attachments, right-clicked: Inhale makes a name record of each and opens
-    ' it, Import Attachment asks for the name record, Parse Resume sends each to resume parsing.
+    ' it, Parse Resume sends each to resume parsing, Import Attachment asks for the name record.
     <Fact>
     Public Sub AttachmentButtonsTakeTheRightClickedAttachments()
         Dim cv As String = Path.Combine(Path.GetTempPath(), "cv-" & Guid.NewGuid().ToString("N") & ".txt")
         File.WriteAllText(cv, "Ann Alder, recruiter")
         Dim r = Host({"TESTDB tester secret"}, "newmail ann@example.com CV", "select Inbox CV", "attach " & cv, "attachments",
-                     "AdxCommandBar_AttachmentsInhale", "AdxRibbonButton_AttachmentsAdd", "wait 2", "answer frmDropdown", "AdxCommandBar_AttachmentsADDR", "answer frmDropdown")
+                     "AdxCommandBar_AttachmentsInhale", "AdxCommandBar_AttachmentsADDR", "answer frmDropdown", "AdxRibbonButton_AttachmentsAdd", "wait 2", "answer frmDropdown")
         File.Delete(cv)
         Dim inhale As String = Soap("InhaleDocument").Single()
         Assert.Contains("<FileName>" & Path.GetFileName(cv) & "</FileName>", inhale)

@@ -115,6 +115,7 @@ Public Module User32
         SyncLock owners
             owners.TryGetValue(hwnd.ToInt64, port)
         End SyncLock
+        Dim cached As Boolean = port <> 0
         If port = 0 Then
             For Each entry As String In Directory.GetFiles(Folder)
                 Dim p As Integer
@@ -132,7 +133,14 @@ Public Module User32
                 owners(hwnd.ToInt64) = port
             End SyncLock
         End If
-        Return Exchange(port, request, timeout)
+        Dim answer As String = Exchange(port, request, timeout)
+        ' The X server gives a new client the ids of one that has gone, so a handle can come back
+        ' in another process: when the owner found before no longer holds it, it is looked for again.
+        If cached AndAlso (answer Is Nothing OrElse answer = If(request.StartsWith("SEND"), "", "0")) Then
+            SyncLock owners : owners.Remove(hwnd.ToInt64) : End SyncLock
+            Return Ask(hwnd, request, timeout)
+        End If
+        Return answer
     End Function
 
     Private Function Exchange(ByVal port As Integer, ByVal request As String, ByVal timeout As Integer) As String
