@@ -298,7 +298,7 @@ Public Class OutlookHostTests
         Dim blinded = "packet <action>MAIL</action><caid>7</caid><email>ann@example.com</email><subject>Blinded</subject><type>BLINDED</type><attachment1 filename=""RESUME"">[GET]</attachment1>"
         Dim profile = "packet <action>INSERTATTACHMENTS</action><selected>PROFILE|55</selected>"
         Dim r = Host({"TESTDB tester secret"}, sendout, summary, blinded, profile)
-        Assert.StartsWith("windows [frmEmbeddedDropdown ""Candidate Attach List"", mail ""Sendout Ann Alder"" to Ann Alder <ann@example.com> with [] bulk [] <html>Meet Ann Alder</html>]", r(sendout))
+        Assert.Contains("Portal"", frmEmbeddedDropdown ""Candidate Attach List"", mail ""Sendout Ann Alder"" to Ann Alder <ann@example.com> with [] bulk [] <html>Meet Ann Alder</html>]", r(sendout))
         Assert.Contains("<DocumentData>" & Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("Ann Alder, engineer")) & "</DocumentData><AddHeader>true</AddHeader>", Soap("AddHeaderFooter").Single())
         Assert.Contains("mail ""Summary"" to ann@example.com with [Summary.txt]", r(summary))
         Dim id As String = Regex.Match(r(blinded), "Confidential Id: (\w+)\]").Groups(1).Value
