@@ -5,10 +5,7 @@ Imports Xunit
 Public Class ControllerTests
     ' Runs the page host with Controlname and one call a line; returns one result a line.
     Friend Shared Function RunHost(ByVal controlname As String, ByVal ParamArray calls() As String) As String()
-        Dim dir As String = IO.Path.GetDirectoryName(New Uri(GetType(ControllerTests).Assembly.CodeBase).LocalPath)
-        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(dir, "PageHost.exe") & """ " & controlname) With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .WorkingDirectory = dir}
-        Using p As Process = Process.Start(psi)
+        Using p As Process = StartHost(controlname)
             For Each c As String In calls
                 p.StandardInput.WriteLine(c)
             Next
@@ -19,6 +16,63 @@ Public Class ControllerTests
             Return lines.Substring(0, Math.Max(lines.Length - 1, 0)).Split(ChrW(10))
         End Using
     End Function
+
+    Private Shared Function StartHost(ByVal controlname As String) As Process
+        Dim dir As String = IO.Path.GetDirectoryName(New Uri(GetType(ControllerTests).Assembly.CodeBase).LocalPath)
+        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(dir, "PageHost.exe") & """ " & controlname) With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .WorkingDirectory = dir}
+        Return Process.Start(psi)
+    End Function
+
+    ' The page host kept open: one call at a time, its result read as it comes; the "event <code>"
+    ' lines its notify window prints meanwhile are kept in Events.
+    Private Class OpenPage
+        Implements IDisposable
+        Private ReadOnly host As Process
+        Private ReadOnly results As New Concurrent.BlockingCollection(Of String)
+        Public ReadOnly Events As New Concurrent.ConcurrentQueue(Of String)
+
+        Public Sub New(ByVal controlname As String)
+            host = StartHost(controlname)
+            AddHandler host.OutputDataReceived, Sub(s, e)
+                                                    If e.Data Is Nothing Then Return
+                                                    If e.Data.StartsWith("event ") Then Events.Enqueue(e.Data) Else results.Add(e.Data)
+                                                End Sub
+            host.BeginOutputReadLine()
+        End Sub
+
+        Public Function Run(ByVal line As String) As String
+            host.StandardInput.WriteLine(line)
+            Dim result As String = Nothing
+            results.TryTake(result, 60000)
+            Return result
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            host.Kill()
+            host.Dispose()
+        End Sub
+    End Class
+
+    ' Top-left corners on the screen ("x,y"): of the window hwnd, or of each top-level window.
+    Private Shared Function Corners(Optional ByVal hwnd As String = Nothing) As String()
+        Using p As Process = Process.Start(New ProcessStartInfo("xwininfo", If(hwnd Is Nothing, "-root -children", "-id " & hwnd)) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim out As String = p.StandardOutput.ReadToEnd()
+            If hwnd IsNot Nothing Then Return {Text.RegularExpressions.Regex.Replace(out, "(?s).*Absolute upper-left X: +(-?\d+).*Absolute upper-left Y: +(-?\d+).*", "$1,$2")}
+            Return Text.RegularExpressions.Regex.Matches(out, "^ +0x.* \+(-?\d+)\+(-?\d+)$", Text.RegularExpressions.RegexOptions.Multiline).Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value & "," & m.Groups(2).Value).ToArray()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub RtfEditorMovesWithTheController()
+        Using page As New OpenPage("RTF")
+            Dim hwnd As String = page.Run("GetHandle")
+            Dim before As String = Corners(hwnd)(0)
+            page.Run("SetLocation|200|150")
+            ' The editor of the helper's process shows in a top-level window over the controller.
+            Assert.True(WaitFor(Function() Corners(hwnd)(0) <> before AndAlso Corners().Contains(Corners(hwnd)(0)), 60), Corners(hwnd)(0) & " not in " & Join(Corners()))
+        End Using
+    End Sub
 
     <Fact>
     Public Sub HelperHostsRtfControlAndEndsWithTheController()

@@ -224,7 +224,8 @@ Public Module User32
     End Function
 
     ' A window of this process moves into its new parent. A window of another process can't hold
-    ' it, so it is shown in a borderless window of its own over the parent's client area.
+    ' it, so it is shown in a borderless window of its own over the parent's client area, and
+    ' follows that area as it moves, as a child window moves with its parent.
     Public Function SetParent(ByVal hWndChild As IntPtr, ByVal hWndNewParent As IntPtr) As IntPtr
         Dim child As Control = Local(hWndChild)
         If child Is Nothing Then Return IntPtr.Zero
@@ -240,6 +241,19 @@ Public Module User32
             child.Location = Point.Empty
             holder.Controls.Add(child)
             holder.Show()
+            Dim follow As New Thread(Sub()
+                                         Do Until holder.IsDisposed
+                                             Thread.Sleep(100)
+                                             Dim p() As String = Split(Ask(hWndNewParent, "RECT " & hWndNewParent.ToInt64) & "", " ")
+                                             Dim at As Point = If(p.Length < 4, holder.Location, New Point(CInt(p(0)), CInt(p(1))))
+                                             Try
+                                                 If at <> holder.Location Then holder.Invoke(Sub() holder.Location = at)
+                                             Catch
+                                             End Try
+                                         Loop
+                                     End Sub)
+            follow.IsBackground = True
+            follow.Start()
         Else
             If TypeOf child Is Form Then CType(child, Form).TopLevel = False
             child.Parent = parent
