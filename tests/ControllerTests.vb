@@ -64,6 +64,18 @@ Public Class ControllerTests
     End Function
 
     <Fact>
+    Public Sub KilledBrowserHelperIsRestartedByTheNextNavigate()
+        Using server As New ServerStandIn, page As New OpenPage("BROWSER")
+            Dim helper As Process = Process.GetProcessById(CInt(page.Run("ProcId")))
+            helper.Kill()
+            helper.WaitForExit()
+            Assert.Equal("OK", page.Run("Navigate|" & server.Root & "/pcrbin/list.exe?after=kill"))
+            Assert.True(WaitFor(Function() server.Requests().Any(Function(r) r.Contains("list.exe?after=kill")), 60))
+            Assert.NotEqual(CStr(helper.Id), page.Run("ProcId"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RtfEditorMovesWithTheController()
         Using page As New OpenPage("RTF")
             Dim hwnd As String = page.Run("GetHandle")

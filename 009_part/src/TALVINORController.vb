@@ -938,9 +938,11 @@ Public Class TALVINORController
         Dim dataobj As SerialObject
         Dim pr As Process
         Try
-            ' GetProcessById throws when no process has this id. That is taken to mean the browser
-            ' helper has exited, and it is restarted before NAVIGATE is sent to the new one.
+            ' GetProcessById throws when no process has this id, or (on Mono) returns the exited
+            ' helper. Either means the browser helper has exited, and it is restarted before
+            ' NAVIGATE is sent to the new one.
             pr = Process.GetProcessById(ProcId)
+            If pr.HasExited Then Reinitialize_Browser()
 
         Catch
             Reinitialize_Browser()
@@ -1003,8 +1005,10 @@ Public Class TALVINORController
         Try
             ' When the helper has exited, the browser is restarted and error 90 "Browser
             ' Reinitialized" is raised to the caller. The requested command is not sent, so the
-            ' caller has to repeat it.
+            ' caller has to repeat it. On Mono GetProcessById returns an exited helper instead of
+            ' throwing.
             pr = Process.GetProcessById(ProcId)
+            If pr.HasExited Then Throw New InvalidOperationException("Browser helper has exited")
 
         Catch
             Reinitialize_Browser()

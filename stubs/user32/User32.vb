@@ -108,12 +108,12 @@ Public Module User32
         End Try
     End Function
 
-    ' Asks the process that owns hwnd, found once among the listening processes.
+    ' Asks the process that owns hwnd, found among the listening processes and remembered.
     Private Function Ask(ByVal hwnd As IntPtr, ByVal request As String, Optional ByVal timeout As Integer = 5000) As String
         EnsureListening()
-        Dim port As Integer
+        Dim port As Integer, known As Boolean
         SyncLock owners
-            owners.TryGetValue(hwnd.ToInt64, port)
+            known = owners.TryGetValue(hwnd.ToInt64, port)
         End SyncLock
         If port = 0 Then
             For Each entry As String In Directory.GetFiles(Folder)
@@ -132,7 +132,13 @@ Public Module User32
                 owners(hwnd.ToInt64) = port
             End SyncLock
         End If
-        Return Exchange(port, request, timeout)
+        Dim reply As String = Exchange(port, request, timeout)
+        ' A process that has ended refuses, and X gives its window ids to later processes: a
+        ' remembered owner that refused (and was forgotten) is looked for again.
+        SyncLock owners
+            known = known AndAlso Not owners.ContainsKey(hwnd.ToInt64)
+        End SyncLock
+        Return If(known, Ask(hwnd, request, timeout), reply)
     End Function
 
     Private Function Exchange(ByVal port As Integer, ByVal request As String, ByVal timeout As Integer) As String
@@ -153,6 +159,11 @@ Public Module User32
                 Return If(reply.IsCompleted, reply.Result, Nothing)
             End Using
         Catch
+            SyncLock owners
+                For Each gone As Long In owners.Where(Function(o) o.Value = port).Select(Function(o) o.Key).ToList()
+                    owners.Remove(gone)
+                Next
+            End SyncLock
             Return Nothing
         End Try
     End Function
