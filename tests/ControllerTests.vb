@@ -64,6 +64,17 @@ Public Class ControllerTests
     End Function
 
     <Fact>
+    Public Sub BrowserEventsReachTheWindowThePageHandsIn()
+        Using server As New ServerStandIn, page As New OpenPage("BROWSER")
+            Dim hwnd As String = page.Run("GetHandle")
+            Assert.Matches("^[0-9]+$", hwnd)
+            Assert.Equal("OK", page.Run("SetNotifyHandle|" & hwnd))
+            page.Run("Navigate|" & server.Root & "/pcrbin/list.exe")
+            Assert.True(WaitFor(Function() page.Events.Contains("event 1024"), 60), Join(page.Events.ToArray()))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub KilledBrowserHelperIsRestartedByTheNextNavigate()
         Using server As New ServerStandIn, page As New OpenPage("BROWSER")
             Dim helper As Process = Process.GetProcessById(CInt(page.Run("ProcId")))

@@ -4,7 +4,7 @@ Namespace Global
     ''' <summary>
     ''' One message between the controller and the helper program, and the argument of every
     ''' control's Dispatch_Message. Serialize_Data_XML writes it as XML in which each argument
-    ''' keeps its type, so numbers, handles and text come back as they were sent.
+    ''' keeps its type, so numbers and text come back as they were sent (a handle as its number).
     ''' </summary>
     Public Class SerialObject
         Public h_eventid As String
@@ -36,7 +36,8 @@ Namespace Global
                     el.SetAttribute("type", "Byte[]")
                     el.InnerText = Convert.ToBase64String(CType(v, Byte()))
                 ElseIf TypeOf v Is IntPtr Then
-                    el.SetAttribute("type", "IntPtr")
+                    ' A handle arrives as its number, which the receiving control reads with CLng.
+                    el.SetAttribute("type", "Int64")
                     el.InnerText = CType(v, IntPtr).ToInt64.ToString(Globalization.CultureInfo.InvariantCulture)
                 ElseIf TypeOf v Is Date Then
                     el.SetAttribute("type", "DateTime")
@@ -72,7 +73,6 @@ Namespace Global
                 If el Is Nothing OrElse el.GetAttribute("null") = "1" Then Continue For
                 Select Case el.GetAttribute("type")
                     Case "Byte[]" : values(i) = Convert.FromBase64String(el.InnerText)
-                    Case "IntPtr" : values(i) = New IntPtr(Long.Parse(el.InnerText, Globalization.CultureInfo.InvariantCulture))
                     Case "DateTime" : values(i) = Date.Parse(el.InnerText, Nothing, Globalization.DateTimeStyles.RoundtripKind)
                     Case "String", "" : values(i) = el.InnerText
                     Case Else : values(i) = Convert.ChangeType(el.InnerText, Type.GetType("System." & el.GetAttribute("type")), Globalization.CultureInfo.InvariantCulture)

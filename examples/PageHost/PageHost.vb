@@ -10,6 +10,16 @@ Module PageHost
     Private page As Form
     Private controller As TALVINORController
 
+    ' The controller as the page holds it; its window, handed to SetNotifyHandle, prints each event the
+    ' browser posts it (WM_USER, lParam an eEVENT_PROCESSING code) as "event <code>".
+    Private Class PageController
+        Inherits TALVINORController
+        Protected Overrides Sub WndProc(ByRef m As Message)
+            If m.Msg = &H400 Then Console.WriteLine("event " & m.LParam.ToInt64())
+            MyBase.WndProc(m)
+        End Sub
+    End Class
+
     <STAThread>
     Sub Main(ByVal args() As String)
         page = New Form With {.Text = "Page", .Width = 800, .Height = 600}
@@ -19,7 +29,7 @@ Module PageHost
 
     Private Sub Start(ByVal args() As String)
         ' The form is already shown, so the controller is visible as it is added.
-        controller = New TALVINORController
+        controller = New PageController
         page.Controls.Add(controller)
         If args.Length > 0 Then controller.Controlname = args(0)
         Dim reader As New Thread(AddressOf ReadCommands)
@@ -51,6 +61,8 @@ Module PageHost
             Dim member() As Reflection.MemberInfo = controller.GetType().GetMember(parts(0), Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase)
             Dim kind As CallType = If(args.Length = 0 AndAlso member.Length > 0 AndAlso member(0).MemberType <> Reflection.MemberTypes.Method, CallType.Get, CallType.Method)
             Dim result As Object = CallByName(controller, parts(0), kind, args)
+            ' A window handle is printed as its number, which a page hands back (SetNotifyHandle|<number>).
+            If TypeOf result Is IntPtr Then Return CStr(CType(result, IntPtr).ToInt64())
             Return If(result Is Nothing, "OK", CStr(result))
         Catch ex As Exception
             Return "ERROR: " & If(ex.InnerException, ex).Message
