@@ -24,7 +24,11 @@ Module PageHost
     Sub Main(ByVal args() As String)
         page = New Form With {.Text = "Page", .Width = 800, .Height = 600}
         AddHandler page.Shown, Sub() Start(args)
-        Application.Run(page)
+        ' The loop ends once the page is disposed: the controller's last messages to its helper pump
+        ' the queue as the page closes, and would take a quit posted earlier with them.
+        AddHandler page.Disposed, Sub() Application.ExitThread()
+        page.Show()
+        Application.Run()
     End Sub
 
     Private Sub Start(ByVal args() As String)
