@@ -79,7 +79,8 @@ Public Class ControllerTests
         Using server As New ServerStandIn, page As New OpenPage("BROWSER")
             Dim helper As Process = Process.GetProcessById(CInt(page.Run("ProcId")))
             helper.Kill()
-            helper.WaitForExit()
+            ' Gone once the page host, its parent, has reaped it (before that it is a zombie).
+            Assert.True(WaitFor(Function() Not IO.Directory.Exists("/proc/" & helper.Id), 60))
             Assert.Equal("OK", page.Run("Navigate|" & server.Root & "/pcrbin/list.exe?after=kill"))
             Assert.True(WaitFor(Function() server.Requests().Any(Function(r) r.Contains("list.exe?after=kill")), 60))
             Assert.NotEqual(CStr(helper.Id), page.Run("ProcId"))
