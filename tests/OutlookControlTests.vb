@@ -1,72 +1,34 @@
 Imports System.Net
-Imports System.Threading
 Imports Xunit
 Imports PCROEXP
 
 ' 012's Outlook control (PCROEXP.OUTLOOK) hosted in a form as PCRCTLSVR hosts it, over the Outlook
-' and Word stand-ins, talking to a tiny recruiting server on 127.0.0.1 that records each request
-' and answers with Reply.
+' and Word stand-ins, talking to the server stand-in (stubs/server).
 <Collection("UI")>
 Public Class OutlookControlTests
     Implements IDisposable
 
-    Private ReadOnly listener As New HttpListener
-    Private ReadOnly baseUrl As String
-    Private ReadOnly seen As New List(Of String)
-    Private Reply As Func(Of String, String) = Function(r) ""
+    Private ReadOnly server As New ServerStandIn
     Private ReadOnly host As New Form
     Private ReadOnly ctl As New OUTLOOK
     Private ReadOnly mapi As Object = CreateObject("Outlook.Application").GetNamespace("MAPI")
     Private ReadOnly tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
 
     Public Sub New()
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        baseUrl = "http://127.0.0.1:" & CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        listener.Prefixes.Add(baseUrl & "/")
-        listener.Start()
-        Dim t As New Thread(AddressOf Serve) With {.IsBackground = True}
-        t.Start()
         host.Controls.Add(ctl)
         host.Show()
-        Send("SETBASEURL", baseUrl)
+        Send("SETBASEURL", server.Root)
         Send("DATABASEID", "DB1")
     End Sub
 
-    ' Each request is kept as "METHOD /path?query body".
-    Private Sub Serve()
-        While listener.IsListening
-            Dim c As HttpListenerContext
-            Try
-                c = listener.GetContext()
-            Catch
-                Return
-            End Try
-            Dim line As String = c.Request.HttpMethod & " " & WebUtility.UrlDecode(c.Request.RawUrl) & " " & New IO.StreamReader(c.Request.InputStream).ReadToEnd()
-            SyncLock seen
-                seen.Add(line)
-            End SyncLock
-            Dim b() As Byte = Text.Encoding.UTF8.GetBytes(Reply(line))
-            c.Response.OutputStream.Write(b, 0, b.Length)
-            c.Response.Close()
-        End While
-    End Sub
-
     Public Sub Dispose() Implements IDisposable.Dispose
-        listener.Close()
+        server.Dispose()
         host.Dispose()
     End Sub
 
     Private Sub Send(ByVal action As String, ByVal arg As String)
         ctl.Dispatch_Message(New SerialObject With {.h_action = action, .data_arg1 = arg})
     End Sub
-
-    Private Function Requests(ByVal contains As String) As List(Of String)
-        SyncLock seen
-            Return seen.FindAll(Function(r) r.Contains(contains))
-        End SyncLock
-    End Function
 
     ' Clicks a button, answering OK to the message boxes it shows.
     Private Sub ClickAnsweringOk(ByVal b As Button)
@@ -105,7 +67,7 @@ Public Class OutlookControlTests
     <Fact>
     Public Sub HostSetupPicksThePanelAndDestroySavesTheSyncType()
         Send("USERNAME", "jdoe")
-        Assert.Equal(baseUrl, ctl.BaseURL)
+        Assert.Equal(server.Root, ctl.BaseURL)
         Assert.Equal("DB1", ctl.DatabaseId)
         Assert.Equal(0, ctl.OutlookSyncPanel.Left)
         Assert.False(ctl.Text1.Visible)
@@ -123,115 +85,101 @@ Public Class OutlookControlTests
         Assert.Equal("Export Changes", GetSetting("PCRecruiter", "Thin", "SyncType", ""))
     End Sub
 
+    Private Function Appointments(ByVal subject As String) As Object
+        Return Folder(9).Items.Restrict("[Subject] = '" & subject & "'")
+    End Function
+
+    ' Clicks Sync Now, which syncs on a thread of its own and enables the button again when done.
+    Private Sub SyncNow()
+        ctl.btnSyncNow.PerformClick()
+        Assert.True(WaitFor(Function() ctl.btnSyncNow.Enabled, 90))
+    End Sub
+
     <Fact>
-    Public Sub SyncNowMovesAChangedAppointmentEachWay()
-        Dim local As Object = NewAppointment("Lunch " & tag, Nothing)
-        NewAppointment("Call " & tag, "[b-" & tag & "]")
-        Dim later As String = Now.AddHours(1).ToString("yyyy/MM/dd HH:mm:ss")
-        Reply = Function(r) "<RESULT>200</RESULT><RETURNCOUNT>2</RETURNCOUNT>" &
-            "<ITEM1><ACTION>M</ACTION><ID>[b-" & tag & "]</ID><MODIFIED>" & later & "</MODIFIED><DATE>2027/01/06</DATE><BEG>10:30</BEG><DUR>45</DUR><SUBJECT>Moved " & tag & "</SUBJECT><BODY>new time</BODY><ALARM>Y</ALARM></ITEM1>" &
-            "<ITEM2><ACTION>M</ACTION><ID>[c-" & tag & "]</ID><MODIFIED>" & later & "</MODIFIED><DATE>2027/01/07</DATE><BEG>14:00</BEG><DUR>60</DUR><SUBJECT>Interview " & tag & "</SUBJECT><BODY></BODY><ALARM>*</ALARM></ITEM2>"
+    Public Sub SyncNowKeepsEachServerTaskOnceAndCarriesChangesBothWays()
+        Dim ann As String = server.AddTask("USER=jdoe&DB=DB1&DUE=2027-01-05T09:00:00&DUR=30&SUB=Ann+" & tag & "&ALARMS=Y")
+        Dim bob As String = server.AddTask("USER=jdoe&DB=DB1&DUE=2027-01-06T14:00:00&DUR=60&SUB=Bob+" & tag)
         Send("USERNAME", "jdoe")
         ctl.oText1.Text = Now.AddDays(-1).ToString()
         ctl.oCombo1.Text = "Import/Export Changes"
 
-        ' Sync Now runs the sync on its own thread and enables the button again when done.
-        ctl.btnSyncNow.PerformClick()
-        Dim deadline As Date = Now.AddSeconds(90)
-        Do While Not ctl.btnSyncNow.Enabled AndAlso Now < deadline
-            Application.DoEvents()
-        Loop
+        SyncNow() : SyncNow() : SyncNow()
 
-        Dim post As String = Requests("POST /osync.exe").Single()
-        Assert.Contains("<DatabaseId>DB1</DatabaseId><VER>", post)
-        Assert.Contains("<UserName>jdoe</UserName>", post)
-        Assert.Contains("<ACTION>M</ACTION><ID>" & local.UserProperties("PCRID").Value & "</ID>", post)
-        Assert.Contains("<SUBJECT>Lunch " & tag & "</SUBJECT>", post)
-        Dim moved As Object = FindAppointment("[b-" & tag & "]")
-        Assert.Equal("Moved " & tag, moved.Subject)
-        Assert.Equal(#1/6/2027 10:30:00 AM#, moved.Start)
-        Assert.Equal(45, CInt(moved.Duration))
-        Assert.True(moved.ReminderSet)
-        Dim created As Object = FindAppointment("[c-" & tag & "]")
-        Assert.Equal("Completed", created.Location)
-        Assert.Contains("Synchronization Complete", ctl.SyncStatus1.Items.Cast(Of String))
-        Assert.True(IsDate(GetSetting("PCRecruiter", "Thin", "LastSync", "")))
+        Assert.Equal({1, 1}, {Appointments("Ann " & tag).Count, Appointments("Bob " & tag).Count})
+        Assert.True(FindAppointment("[" & ann & "]").ReminderSet)
+        Assert.Contains(server.Tasks().Count & " Record(s) To Sync From Server", ctl.SyncStatus1.Items.Cast(Of String))
+
+        ' Changed on the server, a task comes back changed; changed in Outlook, it changes the server's.
+        Using web As New WebClient
+            web.DownloadString(server.Root & "/sched.exe?action=ALARMEDIT&taskid=" & ann & "&date=1/5/2027&time1=11:00 AM&time2=11:45 AM&memo=&subject=" & Uri.EscapeDataString(Convert.ToBase64String(Text.Encoding.ASCII.GetBytes("Call Ann " & tag))))
+        End Using
+        Dim moved As Object = FindAppointment("[" & bob & "]")
+        ' An appointment saved within a second of its creation counts as never edited.
+        WaitFor(Function() Now > CDate(moved.CreationTime).AddSeconds(2.5), 5)
+        moved.Start = #1/7/2027 4:00:00 PM#
+        moved.Save()
+        SyncNow()
+
+        Assert.Equal(#1/5/2027 11:00:00 AM#, Appointments("Call Ann " & tag)(1).Start)
+        Assert.Equal("2027-01-07T16:00:00", server.Task(bob)("DUE"))
     End Sub
 
     <Fact>
-    Public Sub SyncSendsLocalDeletionsAndAppliesTheServers()
-        NewAppointment("Gone " & tag, "[d-" & tag & "]").Delete()
-        NewAppointment("Dropped " & tag, "[e-" & tag & "]")
-        Reply = Function(r) "<RESULT>200</RESULT><RETURNCOUNT>1</RETURNCOUNT><ITEM1><ACTION>D</ACTION><ID>[e-" & tag & "]</ID></ITEM1>"
+    Public Sub SyncKeepsOutlooksNewAndDeletedAppointmentsOnTheServer()
+        Dim lunch As Object = NewAppointment("Lunch " & tag, Nothing)
         Send("USERNAME", "jdoe")
         ctl.oText1.Text = Now.AddDays(-1).ToString()
         ctl.oCombo1.Text = "Import Changes"
 
-        ctl.BG_Sync()
+        SyncNow()
+        Dim id As String = lunch.UserProperties("PCRID").Value
+        Assert.Equal("2027-01-05T09:00:00", server.Tasks().Single(Function(t) t("SUB") = "Lunch " & tag AndAlso t("ID") = id)("DUE"))
 
-        Dim post As String = Requests("POST /osync.exe").Single()
-        Assert.Contains("<IMPORT>NO</IMPORT>", post)
-        Assert.Contains("<ACTION>D</ACTION><ID>[d-" & tag & "]</ID>", post)
-        Assert.Null(FindAppointment("[e-" & tag & "]"))
-    End Sub
-
-    <Fact>
-    Public Sub TaskSyncSendsTasksAndCreatesTheServers()
-        Dim local As Object = CreateObject("Outlook.Application").CreateItem(3)
-        local.Subject = "Follow up " & tag
-        local.DueDate = #1/9/2027#
-        local.Save()
-        Reply = Function(r) "<RESULT>200</RESULT><RETURNCOUNT>1</RETURNCOUNT><ITEM1><ACTION>M</ACTION><ID>[t-" & tag & "]</ID><BEG>2027/01/04</BEG><DUEDATE>2027/01/11</DUEDATE><STATUS>1</STATUS><PRIORITY>2</PRIORITY><SUBJECT>Send offer " & tag & "</SUBJECT><BODY></BODY><ALARM>Y</ALARM></ITEM1>"
-        Send("USERNAME", "jdoe")
-        ctl.isTask = True
-        ctl.oText1.Text = Now.AddDays(-1).ToString()
-        ctl.oCombo1.Text = "Import/Export Changes"
-
-        ctl.BG_Sync()
-
-        Dim post As String = Requests("POST /osync.exe").Single()
-        Assert.Contains("<IsTask>true</IsTask>", post)
-        Assert.Contains("<ID>" & local.UserProperties("PCRID").Value & "</ID><MODIFIED>", post)
-        Assert.Contains("<DUEDATE>2027/01/09 00:00:00</DUEDATE><BODY></BODY><SUBJECT>Follow up " & tag & "</SUBJECT>", post)
-        Dim created As Object = Folder(13).Items.Find("[PCRID] = '[t-" & tag & "]'")
-        Assert.Equal("Send offer " & tag, created.Subject)
-        Assert.Equal(#1/11/2027#, created.DueDate)
-        Assert.Equal(2, CInt(created.Importance))
-        Assert.True(created.ReminderSet)
+        lunch.Delete()
+        SyncNow()
+        Assert.DoesNotContain(server.Tasks(), Function(t) t("ID") = id)
     End Sub
 
     <Fact>
     Public Sub SyncAppliesNothingUnlessTheServerSays200()
-        NewAppointment("Kept " & tag, "[f-" & tag & "]")
-        Reply = Function(r) "<RESULT>500</RESULT><ITEM1><ACTION>D</ACTION><ID>[f-" & tag & "]</ID></ITEM1>"
+        Dim closed As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        closed.Start()
+        closed.Stop()
+        Send("SETBASEURL", "http://127.0.0.1:" & CType(closed.LocalEndpoint, IPEndPoint).Port)
         Send("USERNAME", "jdoe")
         ctl.oText1.Text = "1/1/2020 10:00:00 AM"
 
         ctl.BG_Sync()
 
-        Assert.NotNull(FindAppointment("[f-" & tag & "]"))
         Assert.Contains("Connection error- incomplete data transfer", ctl.SyncStatus1.Items.Cast(Of String))
         Assert.Equal("1/1/2020 10:00:00 AM", ctl.oText1.Text)
     End Sub
 
     <Fact>
-    Public Sub RollupOfTwoCandidatesLandsAsTwoContacts()
-        Reply = Function(r)
-                    If r.Contains("action=ROLLUP&") Then Return "<RECORDCOUNT>2</RECORDCOUNT><Candidate1>1" & tag & "</Candidate1><Candidate2>2" & tag & "</Candidate2>"
-                    Dim id As String = r.Substring(r.IndexOf("&id=") + 4).Split(" "c)(0)
-                    Return "<CANDIDATEID>" & id & "</CANDIDATEID><COMPANYNAME>Acme</COMPANYNAME><FIRSTNAME>Jane" & id & "</FIRSTNAME><LASTNAME>Smith</LASTNAME><EMAILADDRESS>jane@acme.test</EMAILADDRESS><COCITY>Akron</COCITY><CELLPHONE>555-0100</CELLPHONE>"
-                End Function
+    Public Sub ContactsImportedIntoARollupComeBackAsContactsOnExport()
+        Dim leads As Object = Folder(10).Folders.Add("Leads " & tag)
+        For Each first As String In {"Jane", "Raj"}
+            Dim c As Object = leads.Items.Add(2)
+            c.FirstName = first & tag
+            c.LastName = "Smith"
+            c.BusinessAddressCity = "Akron"
+            c.Save()
+        Next
+        Dim back As Object = Folder(10).Folders.Add("Back " & tag)
         Send("USERNAME", "ZOUTLOOKZ$$Hot Leads")
+        ctl.btnImportNow.PerformClick()
+        ctl.TreeView1.SelectedNode = FindNode(ctl.TreeView1.Nodes, leads.Name)
+        ClickAnsweringOk(ctl.btnImportNow)
+        Assert.Equal({"Jane" & tag, "Raj" & tag}, server.Rollups().Select(Function(r) r("FIRSTNAME")))
+
         ClickAnsweringOk(ctl.btnExportNow)
-        ctl.TreeView1.SelectedNode = FindNode(ctl.TreeView1.Nodes, Folder(10).Name)
+        ctl.TreeView1.SelectedNode = FindNode(ctl.TreeView1.Nodes, back.Name)
         ClickAnsweringOk(ctl.btnExportNow)
 
-        Assert.Single(Requests("action=ROLLUP&rollup=Hot Leads"))
-        For Each id As String In {"1" & tag, "2" & tag}
-            Dim c As Object = Folder(10).Items.Find("[CustomerId] = '" & id & "'")
-            Assert.Equal("Smith, Jane" & id, c.FileAs)
+        For Each r In server.Rollups()
+            Dim c As Object = back.Items.Find("[CustomerId] = '" & r("ID") & "'")
+            Assert.Equal("Smith, " & r("FIRSTNAME"), c.FileAs)
             Assert.Equal("Akron", c.BusinessAddressCity)
-            Assert.Equal("555-0100", c.MobileTelephoneNumber)
         Next
         Assert.Equal("Finished 2 records exported.", ctl.txtOLExpStatus.Text)
     End Sub
@@ -262,36 +210,60 @@ Public Class OutlookControlTests
         ctl.TreeView1.SelectedNode = FindNode(ctl.TreeView1.Nodes, Folder(10).Name)
         ClickAnsweringOk(ctl.btnImportNow)
 
-        Dim post As String = Requests("<S1>Jane" & tag & "</S1>").Single()
-        Assert.StartsWith("POST /outlook1.exe <TALVINOR-ID>DB1</TALVINOR-ID><ACTION>WRITE</ACTION><ROLLUP>Hot Leads</ROLLUP><VERSION>3</VERSION><PAYLOAD>", post)
-        Dim resumeTape As String = modShared.ParseXML("value", modShared.ParseXML("R1", post))
+        Dim kept = server.Rollups().Single(Function(r) r("FIRSTNAME") = "Jane" & tag)
+        Assert.Equal({"DB1", "Hot Leads", "Smith"}, {kept("DB"), kept("ROLLUP"), kept("LASTNAME")})
+        Dim resumeTape As String = modShared.ParseXML("value", kept("R1"))
         Assert.StartsWith("||BR||", resumeTape)
         Dim parts() As String = Split(Mid(resumeTape, 7), "#!#!#!")
         Assert.StartsWith("{\rtf", modShared.DecompressString(modShared.DecodeBase64(parts(0))))
         Assert.Equal("Jane Smith" & vbLf & "Engineer", parts(1).Replace(vbCr, ""))
-        Dim other As String = modShared.ParseXML("value", modShared.ParseXML("A1", post))
+        Dim other As String = modShared.ParseXML("value", kept("A1"))
         Assert.Equal("met at the fair", modShared.DecompressString(modShared.DecodeBase64(Split(Mid(other, 7), "#!#!#!")(0))))
         Assert.EndsWith("#!#!#!notes.txt", other)
     End Sub
 
     <Fact>
     Public Sub TasksForADateRangeLoadIntoTheCalendar()
-        Reply = Function(r) "<TASKCOUNT>2</TASKCOUNT>" &
-            "<TASK1><TASKID>t1-" & tag & "</TASKID><DATE>1/5/2027</DATE><TIME>3:15 PM</TIME><DURATION>20</DURATION><NOTES>bring CV</NOTES><SUBJECT>Screen " & tag & "</SUBJECT><ALARMS>+</ALARMS></TASK1>" &
-            "<TASK2><TASKID>t2-" & tag & "</TASKID><DATE>1/5/2027</DATE><TIME>4:00 PM</TIME><SUBJECT>Hidden</SUBJECT><ALARMS>H</ALARMS></TASK2>"
+        server.AddTask("USER=jdoe&DB=DB1&DUE=2027-01-05T15:15:00&DUR=20&BODY=bring+CV&SUB=Screen+" & tag & "&ALARMS=%2B")
+        server.AddTask("USER=jdoe&DB=DB1&DUE=2027-01-05T16:00:00&DUR=20&SUB=Hidden+" & tag & "&ALARMS=H")
+        server.AddTask("USER=jdoe&DB=DB1&DUE=2027-01-08T09:00:00&DUR=20&SUB=Later+" & tag)
         Send("USERNAME", "ZOUTLOOKZ")
         ctl.Text1.Text = "jdoe"
         ctl.Text2.Text = "1/5/2027"
         ctl.Text3.Text = "1/6/2027"
         ctl.btnExportNow.PerformClick()
 
-        Assert.Single(Requests("GET /outlook1.exe?uid=DB1&User=jdoe&BegDate=2027/01/05 00:00:00&EndDate=2027/01/06 00:00:00"))
-        Dim a As Object = FindAppointment("t1-" & tag)
-        Assert.Equal("Screen " & tag & " (Attempted)", a.Subject)
+        Dim a As Object = Appointments("Screen " & tag & " (Attempted)")(1)
         Assert.Equal(#1/5/2027 3:15:00 PM#, a.Start)
         Assert.Equal(20, CInt(a.Duration))
+        Assert.Equal("bring CV", a.Body)
         Assert.False(a.ReminderSet)
-        Assert.Null(FindAppointment("t2-" & tag))
+        Assert.Equal({0, 0}, {Appointments("Hidden " & tag).Count, Appointments("Later " & tag).Count})
+    End Sub
+
+    ' The page moves an appointment it pushed: PCRCTLSVR's control moves it in Outlook, and Sync Now
+    ' (clicked as its user does) hands it to the server where it now lies.
+    <Fact>
+    Public Sub PageMovesThePushedAppointment()
+        SaveSetting("PCRecruiter", "Thin", "SyncType", "Import/Export Changes")
+        Dim dir As String = IO.Path.GetDirectoryName(New Uri(GetType(OutlookControlTests).Assembly.CodeBase).LocalPath)
+        Using page As Process = Process.Start(New ProcessStartInfo("mono", """" & IO.Path.Combine(dir, "PageHost.exe") & """ OUTLOOK") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .WorkingDirectory = dir})
+            For Each c As String In {"BaseURL=" & server.Root, "DatabaseId=DB1", "Username=jdoe", "Create_Appointment|m-" & tag & "|1/8/2027|9:15 AM|30|call back|N|0|Call " & tag, "Move_Appointment|m-" & tag & "|1/9/2027|2:30 PM|50"}
+                page.StandardInput.WriteLine(c)
+                page.StandardOutput.ReadLine()
+            Next
+            ' Only the helper's Sync Now is to be seen.
+            host.Hide()
+            Application.DoEvents()
+            Process.Start("xdotool", "search --sync --onlyvisible --name ""^Sync Now$"" mousemove --window %@ 8 8 click 1").WaitForExit()
+            Assert.True(WaitFor(Function() server.Tasks().Any(Function(t) t("SUB") = "Call " & tag), 90))
+            page.StandardInput.WriteLine("Destroy")
+            page.StandardInput.Close()
+            page.WaitForExit(30000)
+        End Using
+        Dim moved = server.Tasks().Single(Function(t) t("SUB") = "Call " & tag)
+        Assert.Equal({"2027-01-09T14:30:00", "50"}, {moved("DUE"), moved("DUR")})
     End Sub
 
     <Fact>

@@ -60,6 +60,11 @@ Public Class ServerStandIn
         Return Listing("TASKS")
     End Function
 
+    ''' <summary>The records outlook1.exe keeps in rollups (DB, ROLLUP, ID, the contact's tags, R1…/A1… attachments).</summary>
+    Public Function Rollups() As List(Of NameValueCollection)
+        Return Listing("ROLLUPS")
+    End Function
+
     Public Function Task(ByVal id As String) As NameValueCollection
         Return Tasks().FirstOrDefault(Function(t) t("ID") = id)
     End Function

@@ -806,6 +806,8 @@ Public Class TALVINORController
                                "<TASKTIME>" & TaskTime & "</TASKTIME>" & _
                                "<TASKDURATION>" & TaskDuration & "</TASKDURATION>"
 
+        ipc.SendData("MOVEAPPOINTMENT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False)
+
     End Function
 
     Public Function Remove_Alarm(ByRef TaskId As String) As Boolean

@@ -365,6 +365,9 @@ Err_Save_Doc:
     ''' This public method actually executes the sync function
     '''</summary>
     Public Sub BG_Sync()
+        ' The sync shows its progress in the controls, which only their own thread may touch (Mono's
+        ' windows break otherwise): the thread hands it to them, and its DoEvents keep them painted.
+        If InvokeRequired Then Invoke(New MethodInvoker(AddressOf BG_Sync)) : Exit Sub
         RunSync(oText1.Text, oCombo1.Text, oLabel1)
         btnSyncNow.Enabled = True
     End Sub

@@ -2,7 +2,7 @@
 ' HTTP server at the port given on the command line, with its records in memory
 ' (tasks with alarms; script records with an attachment, which scripts.exe sends and takes back;
 ' gsync.exe's contacts and events, in Gsync.vb; users of the SOAP service pcrbin/API.exe, Api.vb;
-' osync.exe, the Outlook calendar sync, answers with the tasks).
+' osync.exe and outlook1.exe, the Outlook control's sync, rollups and tasks by date, OutlookControl.vb).
 ' license.exe always refuses; the licence host the add-in names reaches it as a proxy
 ' (http_proxy=http://127.0.0.1:<port>), so the server answers any host name.
 ' Each page the controls call is one Case in Serve; admin adds records and reads them back.
@@ -17,7 +17,8 @@ Module Server
     ''' <summary>
     ''' A task with an alarm: due at Due, for USER in database DB. The other fields are the tags
     ''' alarm.exe lists (T2, DUR, SUB, BODY, CD, JMP, ROLLTYPE, ROLLNAME; CAID, the candidate of a
-    ''' sendout, for osync.exe), kept as text.
+    ''' sendout, ALARMS, its alarm code (Y, * completed, + attempted, H hidden), and MODIFIED, its last
+    ''' change, for osync.exe and outlook1.exe), kept as text.
     ''' </summary>
     Private ReadOnly Tasks As New List(Of Specialized.NameValueCollection)
     Private ReadOnly Requests As New List(Of String)
@@ -90,6 +91,7 @@ Module Server
                 ' Memo and subject come as base64 of their code page 1252 bytes.
                 task("BODY") = Cp1252.GetString(Convert.FromBase64String(q("memo")))
                 task("SUB") = Cp1252.GetString(Convert.FromBase64String(q("subject")))
+                task("MODIFIED") = OutlookControl.Stamp(Now)
                 Return "<status>Changes Were Saved.</status>"
             Case "sched.exe UPDATESNOOZE"
                 Dim task = Find(q("taskid"))
@@ -97,6 +99,7 @@ Module Server
                 ' delay is the OLE date that lies the snooze span before 1/1/1980.
                 Dim span As TimeSpan = #1/1/1980# - Date.FromOADate(Double.Parse(q("delay"), CultureInfo.InvariantCulture))
                 task("DUE") = Now.Add(span).ToString("s")
+                task("MODIFIED") = OutlookControl.Stamp(Now)
                 Return "<status>Snoozed until " & Now.Add(span).ToString("g", US) & "</status>"
             Case "scripts.exe "
                 Select Case UCase(q("i3"))
@@ -115,19 +118,9 @@ Module Server
             Case "gsync.exe " & UCase(q("action")), "admin ADDCONTACT", "admin ADDEVENT", "admin GSYNC"
                 Return Gsync.Serve(page, q)
             Case "osync.exe "
-                ' The Outlook calendar sync: the posted Outlook changes are noted with the request;
-                ' the reply lists the user's tasks in that database as new or changed items.
-                Dim sync As XElement = XElement.Parse("<SYNC>" & body & "</SYNC>")
-                Dim out As New StringBuilder("<RESULT>200</RESULT>")
-                Dim n As Integer = 0
-                For Each t In Tasks.Where(Function(x) x("USER") = CStr(sync.Element("UserName")) AndAlso x("DB") = CStr(sync.Element("DatabaseId")))
-                    Dim due As Date = Date.Parse(t("DUE"), CultureInfo.InvariantCulture)
-                    n += 1
-                    out.Append("<ITEM" & n & "><ACTION>M</ACTION><ID>" & t("ID") & "</ID><SUBJECT>" & HttpUtility.HtmlEncode(t("SUB")) & "</SUBJECT><BODY>" & HttpUtility.HtmlEncode(t("BODY")) &
-                               "</BODY><DATE>" & due.ToString("yyyy/M/d", CultureInfo.InvariantCulture) & "</DATE><BEG>" & due.ToString("HH:mm:ss", CultureInfo.InvariantCulture) & "</BEG><DUR>" & t("DUR") &
-                               "</DUR><JUMPCODE>" & t("CD") & "</JUMPCODE><JUMPID>" & t("JMP") & "</JUMPID><JUMPCAID>" & t("CAID") & "</JUMPCAID><ROLLTYPE>" & t("ROLLTYPE") & "</ROLLTYPE><ROLLCODE>" & HttpUtility.HtmlEncode(t("ROLLNAME")) & "</ROLLCODE></ITEM" & n & ">")
-                Next
-                Return out.ToString()
+                Return OutlookControl.Sync(body, Tasks)
+            Case "outlook1.exe " & UCase(q("action"))
+                Return OutlookControl.Outlook1(q, body, Tasks)
             Case "list.exe "
                 ' The database picker's page: the users' databases (the one asked for chosen), a
                 ' user and a password box, by the ids the picker reads.
@@ -151,6 +144,7 @@ Module Server
                 Api.Users.Add(Fields(q))
                 Return q("USER")
             Case "admin ADDTASK"
+                If q("MODIFIED") Is Nothing Then q("MODIFIED") = OutlookControl.Stamp(Now)
                 Return Add(Tasks, q)
             Case "admin ADDSCRIPT"
                 Return Add(Scripts, q)
@@ -158,6 +152,8 @@ Module Server
                 Return Listing(Scripts)
             Case "admin TASKS"
                 Return Listing(Tasks)
+            Case "admin ROLLUPS"
+                Return Listing(OutlookControl.Rollups)
             Case "admin REQUESTS"
                 Return String.Join(vbLf, Requests)
         End Select
