@@ -123,7 +123,7 @@ Public Class OutlookHostTests
     <Fact>
     Public Sub MailFromAndToARecordBecomesItsActivities()
         server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com")
-        Host({"TESTDB tester secret"}, "newmail ann@example.com Offer letter", "sendmail ann@example.com Your interview", "wait 20")
+        Host({"TESTDB tester secret"}, Function() server.Activities().Count >= 2, "newmail ann@example.com Offer letter", "sendmail ann@example.com Your interview")
         Dim activities = server.Activities().OrderBy(Function(a) a("OUTGOING")).Select(Function(a) a("ID") & " " & a("SUBJECT") & " " & a("OUTGOING"))
         Assert.Equal({"7 Offer letter false", "7 Your interview true"}, activities)
     End Sub
@@ -150,7 +150,7 @@ Public Class OutlookHostTests
     Public Sub CalendarButtonsOpenTheSyncedTasksRecords()
         server.AddTask("USER=tester&DB=TESTDB&DUE=2026-12-16T10:00:00&DUR=30&SUB=Interview+Ann&BODY=Room+2&CD=N&JMP=7&CAID=7&ROLLTYPE=NAMES&ROLLNAME=Shortlist")
         Dim pages() As String = {"editna.exe?i=&nameGUID=7&", "hot.exe?i1=", "nameact.exe?i=&i=7&i=&i=NAME&", "nameact.exe?i=&i=7&i=&i=&i=&i=NEWACT&"}
-        Dim r = Host({"TESTDB tester secret"}, Function() Requested(pages(0)) >= 2 AndAlso pages.All(Function(p) Requested(p) > 0), "wait 15", "select Calendar Interview Ann", "AdxCommandBarCalendarJumpToRecord1", "AdxCommandBarCalendarJumpToRecord2",
+        Dim r = Host({"TESTDB tester secret"}, Function() Requested(pages(0)) >= 2 AndAlso pages.All(Function(p) Requested(p) > 0), "select Calendar Interview Ann", "AdxCommandBarCalendarJumpToRecord1", "AdxCommandBarCalendarJumpToRecord2",
                      "AdxCommandBarCalendarJumpToRollup", "AdxCommandBarCalendarViewActivities", "AdxRibbonButton_CalendarCreateActivity")
         Assert.Contains(server.Requests(), Function(q) q.StartsWith("POST /pcrbin/osync.exe"))
         Dim pickers = Function(e As String) Regex.Matches(r(e), "frmDropdown """).Count
@@ -226,8 +226,9 @@ Public Class OutlookHostTests
     <Fact>
     Public Sub CampaignReplyBecomesItsAnalytic()
         server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com")
-        Host({"TESTDB tester secret"}, "header References: <c42@campaignkey>", "newmail ann@example.com Re: Our offer",
-             "header Message-Id: <c43@campaignkey>", "header References: <c43@campaignkey>", "newmail ann@example.com Our newsletter", "wait 20")
+        Dim written As Func(Of Boolean) = Function() server.Activities().Where(Function(a) a("KIND") = "EMAIL").Count() >= 2 AndAlso server.Activities().Any(Function(a) a("KIND") = "CAMPAIGN")
+        Host({"TESTDB tester secret"}, written, "header References: <c42@campaignkey>", "newmail ann@example.com Re: Our offer",
+             "header Message-Id: <c43@campaignkey>", "header References: <c43@campaignkey>", "newmail ann@example.com Our newsletter")
         Assert.Equal(2, server.Activities().Where(Function(a) a("KIND") = "EMAIL").Count())
         Dim analytic = Assert.Single(server.Activities(), Function(a) a("KIND") = "CAMPAIGN")
         Assert.Equal({"c42", "Re: Our offer"}, {analytic("ID"), analytic("SUBJECT")})
@@ -260,7 +261,7 @@ Public Class OutlookHostTests
     Public Sub PageContactMergesWithTheContactOfItsAddress()
         server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com&NAME=Ann Alder")
         Dim contact = "packet <action>CONTACT</action><record_id>7</record_id><email>ann@example.com</email><name>Ann Alder</name>"
-        Dim r = Host({"TESTDB tester secret"}, "newcontact ann@example.com Ann Outlook", contact, "answer frmMergeRecord btnCopyTALVINORToOutlook", "wait 15")
+        Dim r = Host({"TESTDB tester secret"}, Function() server.Activities().Any(), "newcontact ann@example.com Ann Outlook", contact, "answer frmMergeRecord btnCopyTALVINORToOutlook", "wait 15")
         Assert.Contains("frmMergeRecord ""Record Conflict Resolution""", r(contact))
         Assert.Contains("contact ""Ann Alder"" ann@example.com record 7", r("wait 15"))
         Dim activity = Assert.Single(server.Activities())

@@ -12,7 +12,7 @@ Imports Microsoft.Office.Interop.Outlook
 ''' chosen). An item Outlook displays gets the add-in's inspector forms, as Add-in Express shows them:
 '''   Toolbar_Company              a click on a command-bar or ribbon button, by its name
 '''   AdxCommandBarDropDownDatabase 2   a pick in a drop-down list (from 1; a ribbon drop-down from 0)
-'''   select Inbox|Calendar|Contacts subject   selects the item with that subject in the explorer
+'''   select Inbox|Calendar|Contacts subject   selects the item with that subject in the explorer (waits for it to come)
 '''   header References: <c1@campaignkey>   a transport header of the next mail that arrives
 '''   newmail sender subject       a mail arrives in the Inbox; the add-in's new-mail timer ticks
 '''   sendmail recipient subject   a mail is sent (filed in Sent Items); the new-mail timer ticks
@@ -59,6 +59,12 @@ Module OutlookHost
         Run("started")
         Dim line As String = Console.ReadLine()
         Do While line IsNot Nothing AndAlso line.Trim() <> "Quit"
+            Dim words() As String = line.Trim().Split(New Char() {" "c}, 3)
+            ' An item still to come (a sync brings it) is waited for, two minutes at most, as a user waits to see it.
+            Dim deadline As Date = Now.AddMinutes(2)
+            Do While words(0) = "select" AndAlso Now < deadline AndAlso host.Invoke(Function() Item(words)) Is Nothing
+                Thread.Sleep(200)
+            Loop
             If line.Trim() <> "" Then Run(line.Trim())
             line = Console.ReadLine()
         Loop
@@ -85,6 +91,12 @@ Module OutlookHost
             End If
         Loop
     End Sub
+
+    ' The item of "select Folder subject".
+    Private Function Item(ByVal words() As String) As Object
+        Dim folder As Folder = outlook.Session.GetDefaultFolder(CType([Enum].Parse(GetType(OlDefaultFolders), "olFolder" & words(1)), OlDefaultFolders))
+        Return folder.Items.Find("[Subject] = '" & words(2) & "'")
+    End Function
 
     Private Function Raise(ByVal line As String) As String
         Try
@@ -121,10 +133,9 @@ Module OutlookHost
                 Case "header"
                     headers &= line.Substring(7) & vbCrLf
                 Case "select"
-                    Dim folder As Folder = outlook.Session.GetDefaultFolder(CType([Enum].Parse(GetType(OlDefaultFolders), "olFolder" & words(1)), OlDefaultFolders))
                     Dim explorer As Explorer = outlook.ActiveExplorer()
                     explorer.ClearSelection()
-                    explorer.AddToSelection(folder.Items.Find("[Subject] = '" & words(2) & "'"))
+                    explorer.AddToSelection(Item(words))
                 Case "attach"
                     For Each item As Object In outlook.ActiveExplorer().Selection
                         item.Attachments.Add(words(1))
