@@ -12,6 +12,12 @@ Friend Module Desktop
         Return done()
     End Function
 
+    ' Mono's file dialogs fall back to the Desktop when the folder they last used is gone, and
+    ' refuse a path typed in while their own folder is missing.
+    Sub MakeDesktopFolder()
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
+    End Sub
+
     ' The desktop's opener (xdg-open) stands first on the PATH and notes what it is asked to open;
     ' returns the file of its notes, emptied.
     Function Opened() As String

@@ -57,6 +57,7 @@ Partial Public Class FileManagerTests
             Host()
             controller.SetParams(AddScript(server, "offer.txt", "Offer letter"))
             Dim target As String = Path.Combine(Path.GetTempPath(), "copy-" & Guid.NewGuid().ToString("N") & ".txt")
+            MakeDesktopFolder()
             ' The user answers PCRCTLSVR's Save dialog with the path and Enter.
             Dim user As Process = Process.Start(New ProcessStartInfo("xdotool", "search --sync --name ""Save As"" windowfocus --sync type --delay 20 """ & target & """") With {.UseShellExecute = False})
             Task.Run(Sub()

@@ -79,6 +79,7 @@ Public Class RtfEditorTests
 
     ' Types the path into a file dialog and accepts it.
     Private Shared Sub ChooseFile(ByVal path As String)
+        MakeDesktopFolder()
         OnDialog(Sub(f)
                      Dim boxes = f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox))
                      boxes.Single(Function(c) Not c.Text.Contains("(*.")).Text = path
