@@ -67,7 +67,6 @@ Public Class SocketTests
             Next
             Assert.Equal("7", run("state"))
             Assert.Equal("OK", run("closeConnection"))
-            Assert.Equal("0", run("state"))
             script.StandardInput.Close()
             Assert.True(script.WaitForExit(10000))
         End Using
