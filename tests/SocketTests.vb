@@ -4,20 +4,29 @@ Imports Xunit
 
 ' 004's talvinorSOCK against a listener on this machine.
 Public Class SocketTests
-    <Fact>
-    Public Sub RoundTripThroughLoopbackListener()
+    ' A listener on a free loopback port (port) that serves one connection with answer.
+    Private Shared Function ServeOnce(ByVal answer As Action(Of NetworkStream), ByRef port As Integer) As Task
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()
-        Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
-        Dim echo = Task.Run(Sub()
-                                Using peer As TcpClient = listener.AcceptTcpClient()
-                                    Dim buf(255) As Byte
-                                    Dim n As Integer = peer.GetStream().Read(buf, 0, buf.Length)
-                                    Dim reply() As Byte = Text.Encoding.GetEncoding(1252).GetBytes("ECHO " & Text.Encoding.GetEncoding(1252).GetString(buf, 0, n))
-                                    peer.GetStream().Write(reply, 0, reply.Length)
-                                    Threading.Thread.Sleep(500)
-                                End Using
-                            End Sub)
+        port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        Return Task.Run(Sub()
+                            Using peer As TcpClient = listener.AcceptTcpClient()
+                                listener.Stop()
+                                answer(peer.GetStream())
+                            End Using
+                        End Sub)
+    End Function
+
+    <Fact>
+    Public Sub RoundTripThroughLoopbackListener()
+        Dim port As Integer
+        Dim echo = ServeOnce(Sub(peer)
+                                 Dim buf(255) As Byte
+                                 Dim n As Integer = peer.Read(buf, 0, buf.Length)
+                                 Dim reply() As Byte = Text.Encoding.GetEncoding(1252).GetBytes("ECHO " & Text.Encoding.GetEncoding(1252).GetString(buf, 0, n))
+                                 peer.Write(reply, 0, reply.Length)
+                                 Threading.Thread.Sleep(500)
+                             End Sub, port)
         Using sock As New briveRen.talvinorSOCK
             sock.Connect("127.0.0.1", CStr(port))
             Assert.Equal(7, sock.state)
@@ -33,20 +42,13 @@ Public Class SocketTests
             Assert.Equal(0, sock.state)
         End Using
         echo.Wait()
-        listener.Stop()
     End Sub
 
     ' The example (examples/SocketScript) creates the socket by its ProgId as a page's script does.
     <Fact>
     Public Sub ScriptCreatesTheSocketByItsProgIdAndGetsTwoLinesBack()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
-        Dim echo = Task.Run(Sub()
-                                Using peer As TcpClient = listener.AcceptTcpClient()
-                                    peer.GetStream().CopyTo(peer.GetStream())
-                                End Using
-                            End Sub)
+        Dim port As Integer
+        Dim echo = ServeOnce(Sub(peer) peer.CopyTo(peer), port)
         Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppContext.BaseDirectory, "SocketScript.exe") & """") With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}
         Using script As Process = Process.Start(psi)
@@ -71,7 +73,6 @@ Public Class SocketTests
             Assert.True(script.WaitForExit(10000))
         End Using
         echo.Wait()
-        listener.Stop()
     End Sub
 
     <Fact>

@@ -105,12 +105,11 @@ Module OutlookHost
                 Case "started"
                     addin = CreateObject("SollaNix.AddinModule")
                     addin.HostApplication = outlook
-                    AddHandler outlook.Inspectors.NewInspector, Sub() ShowInspectorForms()
+                    ' An item window that opens shows the forms set to show in inspectors.
+                    AddHandler outlook.Inspectors.NewInspector, Sub() ShowForms(Function(item) item.InspectorItemTypes <> AddinExpress.OL.ADXOlInspectorItemTypes.olNone)
                     addin.RaiseAddinStartupComplete()
                     ' Outlook opens on its explorer, which shows the forms set to show in explorers.
-                    For Each item As AddinExpress.OL.ADXOlFormsCollectionItem In Control("AdxOlFormsManager1").Items
-                        If item.ExplorerItemTypes <> AddinExpress.OL.ADXOlExplorerItemTypes.olNone Then item.ShowForm()
-                    Next
+                    ShowForms(Function(item) item.ExplorerItemTypes <> AddinExpress.OL.ADXOlExplorerItemTypes.olNone)
                 Case "answer"
                     Dim window As Form = NewestWindow(words(1))
                     If words.Length < 3 Then window.Close()
@@ -202,10 +201,10 @@ Module OutlookHost
         Throw New ArgumentException("no such control: " & name)
     End Function
 
-    ''' <summary>An item window opened: the forms set to show in inspectors are shown in it.</summary>
-    Private Sub ShowInspectorForms()
+    ''' <summary>Shows the add-in's forms that are set to show in the window that opened.</summary>
+    Private Sub ShowForms(ByVal shows As Func(Of AddinExpress.OL.ADXOlFormsCollectionItem, Boolean))
         For Each item As AddinExpress.OL.ADXOlFormsCollectionItem In Control("AdxOlFormsManager1").Items
-            If item.InspectorItemTypes <> AddinExpress.OL.ADXOlInspectorItemTypes.olNone Then item.ShowForm()
+            If shows(item) Then item.ShowForm()
         Next
     End Sub
 

@@ -91,7 +91,7 @@ Module Api
                 Activities.Add(New Specialized.NameValueCollection From {{"DB", db}, {"KIND", "CAMPAIGN"}, {"ID", CStr(body.Element("CampaignId"))}, {"SUBJECT", CStr(body.Element("Subject"))}})
                 Return New XElement("Return", 1)
             Case "SearchCandidateRecords", "SearchCompanyRecords", "SearchPositionRecords"
-                Return New XElement("RecordId", Found("RECORD_TYPE_" & UCase(Mid(op, 7, op.Length - 13)).Replace("COMPANY", "COMPANIE") & "S", CStr(body.Element("Query"))).Select(Function(r) New XElement("item", r("ID"))))
+                Return New XElement("RecordId", Found(RecordType(op), CStr(body.Element("Query"))).Select(Function(r) New XElement("item", r("ID"))))
             Case "SearchCandidateRecordsEx"
                 ' The count found, and the records of the page asked for, each with the fields of
                 ' the request's record filled in.
@@ -134,7 +134,7 @@ Module Api
                 ' The file is kept as an attachment record (TYPE ATTACHMENT: NAME, DATA as base64,
                 ' the record's type and id, none for a global one), noted as an activity on it.
                 Dim file As XElement = body.Element("File")
-                Dim type As String = If(op = "CreateGlobalAttachment", "", "RECORD_TYPE_" & UCase(Mid(op, 7, op.Length - 16)).Replace("COMPANY", "COMPANIE") & "S")
+                Dim type As String = If(op = "CreateGlobalAttachment", "", RecordType(op))
                 Dim attachment As New Specialized.NameValueCollection From {{"TYPE", "ATTACHMENT"}, {"ID", CStr(1000 + Records.Count)}, {"NAME", CStr(file.Element("FileName"))}, {"DATA", CStr(file.Element("FileData"))},
                     {"DESCRIPTION", CStr(file.Element("FileDescription"))}, {"RECORDTYPE", type}, {"RECORDID", CStr(body.Element("RecordId"))}}
                 Records.Add(attachment)
@@ -185,7 +185,7 @@ Module Api
             Case "CreateCandidateActivities", "CreateCompanyActivities", "CreatePositionActivities"
                 ' Each activity on its record of that type, one named by an address (IdType
                 ' EMAIL_ADDRESS) on each record with that address; their ids.
-                Dim type As String = "RECORD_TYPE_" & UCase(Mid(op, 7, op.Length - 16)).Replace("COMPANY", "COMPANIE") & "S"
+                Dim type As String = RecordType(op)
                 Dim ids As New List(Of XElement)
                 For Each a In body.Elements().ElementAt(1).Elements()
                     Dim targets = If(CStr(a.Element("IdType")) = "EMAIL_ADDRESS", Records.Where(Function(r) r("TYPE") = type AndAlso String.Equals(r("EMAIL"), CStr(a.Element("Id")), StringComparison.OrdinalIgnoreCase)).Select(Function(r) r("ID")).ToList(), {CStr(a.Element("Id"))}.ToList())
@@ -260,6 +260,11 @@ Module Api
         user.Remove("TOKEN")
         user.Remove("EXPIRED")
         Return "<root><success>true</success></root>"
+    End Function
+
+    ' The record type an operation names (SearchCompanyRecords, CreateCompanyAttachment: RECORD_TYPE_COMPANIES).
+    Private Function RecordType(ByVal op As String) As String
+        Return "RECORD_TYPE_" & UCase(RegularExpressions.Regex.Match(op, "Candidate|Company|Position").Value).Replace("COMPANY", "COMPANIE") & "S"
     End Function
 
     ' The records of that type whose fields the query names hold the quoted values
