@@ -11,6 +11,8 @@ Public Class OutlookHostTests
     Implements IDisposable
 
     Private ReadOnly server As New ServerStandIn
+    ' A home of its own: the stored connections, the add-in's folder and its scan marks.
+    Private ReadOnly home As String = Path.Combine(Path.GetTempPath(), "outlookhost-" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
         server.AddUser("DB=TESTDB&USER=tester&PASSWORD=secret&SECURITY=Data_Transfer%3D2")
@@ -18,6 +20,7 @@ Public Class OutlookHostTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         server.Dispose()
+        If Directory.Exists(home) Then Directory.Delete(home, True)
     End Sub
 
     ' Runs the host as its user does, one event a line, and returns the line it printed for each.
@@ -31,8 +34,6 @@ Public Class OutlookHostTests
         Dim dir As String = Path.GetDirectoryName(New Uri(GetType(OutlookHostTests).Assembly.CodeBase).LocalPath)
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(dir, "OutlookHost.exe") & """ " & String.Join(" ", logons.Select(Function(l) server.Root & " " & l))) With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .WorkingDirectory = dir}
-        ' A home of its own: the stored connections, the add-in's folder and its scan marks.
-        Dim home As String = Path.Combine(Path.GetTempPath(), "outlookhost-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(home)
         psi.EnvironmentVariables("HOME") = home
         ' The licence host the add-in names is reached through the server stand-in as its proxy.
@@ -56,9 +57,11 @@ Public Class OutlookHostTests
             If done IsNot Nothing Then WaitFor(done, 120)
             p.StandardInput.Close()
             reading.Wait(180000)
-            If Not p.WaitForExit(10000) Then p.Kill()
+            ' Outlook's process ends after Quit, whatever windows the add-in keeps open.
+            Dim ended As Boolean = p.WaitForExit(60000)
+            If Not ended Then p.Kill()
+            Assert.True(ended, "Outlook's host did not end after Quit")
         End Using
-        Directory.Delete(home, True)
         Return printed
     End Function
 
@@ -306,6 +309,31 @@ Public Class OutlookHostTests
         Assert.Contains("mail ""Blinded"" to ann@example.com with [Ann_Alder_Resume.txt] bulk [] Confidential Id: " & id & "]", r(blinded))
         Assert.Contains("<Blinded>true</Blinded>", Soap("GetResume").Single())
         Assert.Contains("with [Ann_Alder_Resume.txt Profile.txt] bulk [] Confidential Id: " & id & "]", r(profile))
+    End Sub
+
+    ' Each mail window the page opens gets its own attachment picker, which loads its own list.
+    <Fact>
+    Public Sub EachPageMailWindowLoadsItsOwnAttachmentPicker()
+        server.AddRecord("TYPE=RECORD_TYPE_CANDIDATES&ID=7&EMAIL=ann@example.com&NAME=Ann Alder")
+        server.AddRecord("TYPE=RECORD_TYPE_SENDOUTS&ID=50&NAME=Ann Alder")
+        server.AddRecord("TYPE=RECORD_TYPE_POSITIONS&ID=30&NAME=Engineer")
+        For Each template As String In {"SendoutTemplate", "PositionTemplate", "ResumeRoutingTemplate"}
+            server.AddRecord("TYPE=TEMPLATE&ID=" & template & "&SUBJECT=" & template & "&BODY=<html>{NAME}</html>")
+        Next
+        Dim pickers As Func(Of String, Integer) = Function(mailtype) Requested("bulkres.exe?action=OUTLOOKATTACHLIST&mailtype=" & mailtype & "&")
+        Dim routing As String = "<joid>30</joid><recordset>SENDPAGE</recordset><GUIDS>7,</GUIDS>"
+        Dim r = Host({"TESTDB tester secret"}, Function() pickers("BULKRES") >= 2, "packet <action>SMAIL</action><caid>7</caid><seid>50</seid>",
+                     "packet <action>POSMAIL</action><joid>30</joid>", "packet <action>EMLROUTING</action>" & routing, "packet <action>BULKRES</action>" & routing)
+        Assert.Equal({1, 1, 2}, {pickers("SMAIL"), pickers("POSMAIL"), pickers("BULKRES")})
+        Assert.Equal(4, Regex.Matches(r("packet <action>BULKRES</action>" & routing), "frmEmbeddedDropdown").Count)
+    End Sub
+
+    ' A name saved in the options form just before Quit is stored, though a picker stays open
+    ' (Quit still ends Outlook); the next start logs on to it.
+    <Fact>
+    Public Sub OptionsSavedJustBeforeQuitAreThereAtTheNextStart()
+        Host({"TESTDB tester secret"}, "wait 5", "Toolbar_Help", "Toolbar_Config", "answer frmConfiguration tbName=MainDB btnClose")
+        Assert.EndsWith("Logout button, database MainDB", Host({})("started"))
     End Sub
 
     ' A serial number typed in the options form goes to the licence server, which refuses it; the

@@ -36,6 +36,7 @@ Module OutlookHost
     Private addin As Object
     Private host As Form
     Private ReadOnly waiting As New Stack(Of IAsyncResult)
+    Private ReadOnly ending As New Object
     Private headers As String = ""
 
     <STAThread>
@@ -52,7 +53,17 @@ Module OutlookHost
         AddHandler host.Shown, Sub() Call New Thread(AddressOf ReadEvents) With {.IsBackground = True}.Start()
         System.Windows.Forms.Application.Run(host)
         ' Outlook's process ends with its main window, whatever windows the add-in left open.
-        Environment.Exit(0)
+        EndProcess()
+    End Sub
+
+    ''' <summary>
+    ''' Ends the process, once: while one thread's exit writes out the registry keys the add-in
+    ''' changed, a second thread's exit must not end the process under it.
+    ''' </summary>
+    Private Sub EndProcess()
+        SyncLock ending
+            Environment.Exit(0)
+        End SyncLock
     End Sub
 
     Private Sub ReadEvents()
@@ -71,7 +82,7 @@ Module OutlookHost
         Run("Quit")
         host.Invoke(Sub() host.Close())
         ' A window the add-in keeps open (it cancels its closing) does not keep Outlook's process.
-        Environment.Exit(0)
+        EndProcess()
     End Sub
 
     ''' <summary>
@@ -105,8 +116,8 @@ Module OutlookHost
                 Case "started"
                     addin = CreateObject("SollaNix.AddinModule")
                     addin.HostApplication = outlook
-                    ' An item window that opens shows the forms set to show in inspectors.
-                    AddHandler outlook.Inspectors.NewInspector, Sub() ShowForms(Function(item) item.InspectorItemTypes <> AddinExpress.OL.ADXOlInspectorItemTypes.olNone)
+                    ' An item window that opens shows its own forms of those set to show in inspectors.
+                    AddHandler outlook.Inspectors.NewInspector, Sub(window) ShowForms(Function(item) item.InspectorItemTypes <> AddinExpress.OL.ADXOlInspectorItemTypes.olNone, window)
                     addin.RaiseAddinStartupComplete()
                     ' Outlook opens on its explorer, which shows the forms set to show in explorers.
                     ShowForms(Function(item) item.ExplorerItemTypes <> AddinExpress.OL.ADXOlExplorerItemTypes.olNone)
@@ -202,9 +213,9 @@ Module OutlookHost
     End Function
 
     ''' <summary>Shows the add-in's forms that are set to show in the window that opened.</summary>
-    Private Sub ShowForms(ByVal shows As Func(Of AddinExpress.OL.ADXOlFormsCollectionItem, Boolean))
+    Private Sub ShowForms(ByVal shows As Func(Of AddinExpress.OL.ADXOlFormsCollectionItem, Boolean), Optional ByVal window As Inspector = Nothing)
         For Each item As AddinExpress.OL.ADXOlFormsCollectionItem In Control("AdxOlFormsManager1").Items
-            If shows(item) Then item.ShowForm()
+            If shows(item) Then item.ShowForm(window)
         Next
     End Sub
 

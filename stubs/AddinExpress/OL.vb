@@ -1,7 +1,7 @@
 ' Stand-in for Add-in Express's AddinExpress.OL (forms embedded in Outlook's explorer and
 ' inspector windows), with only the members SollaNix (011) uses. A host program plays Outlook's
-' part: ShowForm creates the item's form from FormClassName and shows it, and the form's Raise
-' methods fire its events as Outlook would.
+' part: ShowForm creates the item's form for a window from FormClassName and shows it, and the
+' form's Raise methods fire its events as Outlook would.
 Imports System.ComponentModel
 Imports System.Windows.Forms
 
@@ -51,7 +51,9 @@ Namespace AddinExpress.OL
     Public Class ADXOlFormsCollectionItem
         Inherits Component
 
-        Private current As ADXOlForm
+        ' One form for each Outlook window that showed it; the window shown last is the current one.
+        Private ReadOnly forms As New Dictionary(Of Object, ADXOlForm)
+        Private window As Object = Me
 
         Public Sub New(container As IContainer)
             container.Add(Me)
@@ -69,13 +71,15 @@ Namespace AddinExpress.OL
 
         ''' <summary>The form shown for the current window, or Nothing.</summary>
         Public Function GetCurrentForm() As ADXOlForm
-            If current IsNot Nothing AndAlso current.IsDisposed Then current = Nothing
+            Dim current As ADXOlForm = Nothing
+            If forms.TryGetValue(window, current) AndAlso current.IsDisposed Then forms.Remove(window) : current = Nothing
             Return current
         End Function
 
-        ''' <summary>Host side: the window opens, so the form is created (once) and shown.</summary>
-        Public Function ShowForm() As ADXOlForm
+        ''' <summary>Host side: the window (an inspector; Nothing for the explorer) opens, so its own form is created (once) and shown.</summary>
+        Public Function ShowForm(Optional ByVal window As Object = Nothing) As ADXOlForm
             If Not Enabled Then Return Nothing
+            Me.window = If(window, Me)
             If GetCurrentForm() Is Nothing Then
                 Dim formType As Type = Nothing
                 For Each a In AppDomain.CurrentDomain.GetAssemblies()
@@ -83,8 +87,9 @@ Namespace AddinExpress.OL
                     If formType IsNot Nothing Then Exit For
                 Next
                 If formType Is Nothing Then Throw New TypeLoadException(FormClassName)
-                current = CType(Activator.CreateInstance(formType), ADXOlForm)
+                forms(Me.window) = CType(Activator.CreateInstance(formType), ADXOlForm)
             End If
+            Dim current As ADXOlForm = forms(Me.window)
             current.RaiseADXBeforeFormShow()
             current.Show()
             Return current
@@ -92,7 +97,8 @@ Namespace AddinExpress.OL
 
         ''' <summary>Host side: the window closes or switches away, so the form is hidden.</summary>
         Public Sub HideForm()
-            If GetCurrentForm() Is Nothing Then Return
+            Dim current As ADXOlForm = GetCurrentForm()
+            If current Is Nothing Then Return
             current.Hide()
             current.RaiseADXAfterFormHide()
         End Sub

@@ -53,7 +53,12 @@ Public Module User32
             Dim client As TcpClient = listener.AcceptTcpClient()
             Dim t As New Thread(Sub() Serve(client))
             t.IsBackground = True
-            t.Start()
+            Try
+                t.Start()
+            Catch ex As SystemException
+                ' The process is ending and starts no more threads (Mono's exit would fail on it).
+                Exit Do
+            End Try
         Loop
     End Sub
 
