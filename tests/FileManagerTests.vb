@@ -64,13 +64,21 @@ Partial Public Class FileManagerTests
         Dim log As String = Opened()
         Dim file As String = Path.Combine(Path.GetTempPath(), "cv-" & Guid.NewGuid().ToString("N") & ".txt")
         IO.File.WriteAllText(file, "curriculum")
-        ' The user answers Yes (Enter) to the host's Confirm box.
-        Dim user As Process = Process.Start(New ProcessStartInfo("xdotool", "search --sync --name ^Confirm$ windowfocus --sync key Return") With {.UseShellExecute = False})
+        ' The user answers Yes (Enter) to the host's Confirm box, again while it is still shown (on a
+        ' busy machine a key can come before the box takes it).
+        Dim answered As Boolean = False
+        Dim user As Task = Task.Run(Sub()
+                                        Do Until answered
+                                            Process.Start("xdotool", "search --onlyvisible --name ^Confirm$ windowfocus --sync key Return").WaitForExit()
+                                            Threading.Thread.Sleep(500)
+                                        Loop
+                                    End Sub)
         Try
             Assert.Equal({"OK"}, ControllerTests.RunHostIn(dir, "FILE", "OpenAttachment|" & EncodeBase64(file)))
             Assert.True(WaitFor(Function() IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(file), 15))
         Finally
-            If Not user.HasExited Then user.Kill()
+            answered = True
+            user.Wait()
         End Try
     End Sub
 
