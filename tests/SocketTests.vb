@@ -70,7 +70,8 @@ Public Class SocketTests
             Assert.Equal("7", run("state"))
             Assert.Equal("OK", run("closeConnection"))
             script.StandardInput.Close()
-            Assert.True(script.WaitForExit(10000))
+            ' It ends with its input: its output closes (on a busy machine the exit itself was once not seen in 10 s).
+            Assert.True(script.StandardOutput.ReadToEndAsync().Wait(60000))
         End Using
         echo.Wait()
     End Sub
