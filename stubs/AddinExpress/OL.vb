@@ -80,16 +80,17 @@ Namespace AddinExpress.OL
         Public Function ShowForm(Optional ByVal window As Object = Nothing) As ADXOlForm
             If Not Enabled Then Return Nothing
             Me.window = If(window, Me)
-            If GetCurrentForm() Is Nothing Then
+            Dim current As ADXOlForm = GetCurrentForm()
+            If current Is Nothing Then
                 Dim formType As Type = Nothing
                 For Each a In AppDomain.CurrentDomain.GetAssemblies()
                     formType = a.GetType(FormClassName)
                     If formType IsNot Nothing Then Exit For
                 Next
                 If formType Is Nothing Then Throw New TypeLoadException(FormClassName)
-                forms(Me.window) = CType(Activator.CreateInstance(formType), ADXOlForm)
+                current = CType(Activator.CreateInstance(formType), ADXOlForm)
+                forms(Me.window) = current
             End If
-            Dim current As ADXOlForm = forms(Me.window)
             current.RaiseADXBeforeFormShow()
             current.Show()
             Return current
