@@ -237,7 +237,7 @@ errorhandler:
     Public Sub CreateIcon()
         On Error GoTo ErrorHandler
         NotifyIcon1.Visible = True
-        NotifyIcon1.Icon = Icon.FromHandle(CType(Picture1.Image, Bitmap).GetHicon())
+        If NotifyIcon1.Icon Is Nothing Then NotifyIcon1.Icon = Icon.FromHandle(CType(Picture1.Image, Bitmap).GetHicon())
         Exit Sub
 ErrorHandler:
         Error_Log("Error CreateIcon(): " & Err.Description)
@@ -344,10 +344,11 @@ ErrorHandler:
                 a = Mid(PhNumber, u, 1)
                 If IsNumeric(a) Then R = R & a
             Next
-            ' Only the first 10 digits are the number; any further digits are the extension.
-            ' "555-123-4567 x89" gives "5551234567" and "89".
-            Dim b1 As String = Microsoft.VisualBasic.Left(R, 10)
-            ext = Mid(R, 11)
+            ' Only the first 10 digits (11 with a leading "1") are the number; any further digits
+            ' are the extension. "555-123-4567 x89" gives "5551234567" and "89".
+            Dim n As Integer = If(Microsoft.VisualBasic.Left(R, 1) = "1", 11, 10)
+            Dim b1 As String = Microsoft.VisualBasic.Left(R, n)
+            ext = Mid(R, n + 1)
             R = b1
             If Val(Dial(4)) = 1 Then B = "" Else B = "1"
             ' A number in the TAPI1 area code loses that code unless TAPI3 is set to always dial
@@ -389,6 +390,7 @@ ErrorHandler:
         Try
             ' Quotes in the URL are encoded as %22 so the argument stays a single quoted string.
             Shell("iexplore.exe """ & Replace(surl, """", "%22") & """", AppWinStyle.NormalFocus)
+            openurl = True
         Catch ex As Exception
             MsgBox("Error Opening URL: " & Err.Number & " " & Err.Description)
             openurl = False
