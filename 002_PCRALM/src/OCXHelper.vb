@@ -192,14 +192,12 @@ Ok:
         GetLocaleInfo(modShared.GetThreadLocale(), LOCALE_IDEFAULTANSICODEPAGE, s, Len(s))
         currentcodepage = Val(s)
         If currentcodepage = 0 Then currentcodepage = 28591
-        currentcodepage = 50220
         s = New String(vbNullChar, 50)
         GetLocaleInfo(modShared.GetThreadLocale(), LOCALE_ILANGUAGE, s, Len(s))
         ' LOCALE_ILANGUAGE is returned as hex digits, so the "&h" prefix makes the conversion read
         ' them as hex.
         currentlangid = "&h" & s
         If currentlangid = 0 Then currentlangid = 1033
-        currentlangid = &H411
 
     End Sub
 
