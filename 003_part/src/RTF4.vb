@@ -362,7 +362,7 @@ Partial Public Class RTF4
         Set(ByVal Value As String)
             On Error Resume Next
             If WordInstalled = False Then
-                RichTextBox1.Text = Value
+                RichTextBox1.Rtf = Value
             End If
         End Set
     End Property
@@ -605,6 +605,7 @@ ErrHandler2:
         ' oworddoc.saved fails when no Word document exists, and saved then stays empty. So this
         ' path runs only in Word mode; RTF highlighting is done directly by Highlight.
         If Len(highlightwords) > 0 And updateinprogress = False Then
+            updateinprogress = True
             saved = oworddoc.saved
             If Len(saved) > 0 Then
                 apstring = highlightwords
@@ -629,9 +630,9 @@ ErrHandler2:
 
                 oworddoc.Application.selection.collapse()
             End If
-            ' updateinprogress is static and nothing here sets it back to False. Only the first
-            ' pending request after load goes through this timer path.
-            updateinprogress = True
+            ' updateinprogress is cleared once the request is handled, so later requests are
+            ' taken on a following tick.
+            updateinprogress = False
         End If
     End Sub
 
@@ -1246,8 +1247,8 @@ SkipThisDir:
         Dim appool As Object
         Dim sw As Boolean
 
-        ' The branch follows Check1.Checked, not WordInstalled.
-        sw = Check1.Checked
+        ' The branch follows WordInstalled.
+        sw = WordInstalled
         If sw = False Then
             point = 0
             result = 1
@@ -1342,7 +1343,7 @@ NotThere:
         'Called from TALVINOR to start the Highlighting Process
         highlightwords = words
 
-        If Check1.Checked = False Then
+        If WordInstalled = False Then
             Call Highlight_RTF(words)
         End If
         Return ""
@@ -1625,7 +1626,7 @@ Try_Again:
 
     Sub Resize_Word_Window()
 
-        If wordhwnd > 0 Then
+        If wordhwnd > 0 AndAlso owordapp IsNot Nothing Then
             ' A windowstate other than 0 is reset to 0 before the window is positioned.
             ' SetWindowPos sizes are then applied to a window in that state.
             If owordapp.windowstate <> 0 Then
