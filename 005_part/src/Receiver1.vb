@@ -150,8 +150,8 @@ Class Receiver1
                         Visible = False
                         currentcontrol.visible = False
 
+                        currentcontrol.Dispatch_Message(tempobj)
                     End If
-                    currentcontrol.Dispatch_Message(tempobj)
 
                     currentcontrol = Nothing
 
