@@ -136,9 +136,12 @@ Partial Public Class HTML1
             bmp.Save(ms, ImageFormat.Png)
             bmp.Dispose()
             ' This overwrites t2.png in the application folder on every call.
-            My.Computer.FileSystem.WriteAllBytes(modShared.AppPath & "\t2.png", ms.ToArray(), False)
-            ' The data URI can go straight into an img src. On any failure the result is an
-            ' empty string, so callers must check for that.
+            Try
+                My.Computer.FileSystem.WriteAllBytes(modShared.AppPath & "\t2.png", ms.ToArray(), False)
+            Catch ex2 As Exception
+            End Try
+            ' The data URI can go straight into an img src. If capture or encoding fails the result
+            ' is an empty string, so callers must check for that; a failed t2.png write is ignored.
             Brush = "data:image/png;base64," & Convert.ToBase64String(ms.ToArray())
         Catch ex As Exception
             Brush = ""
