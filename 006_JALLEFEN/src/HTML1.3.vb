@@ -233,7 +233,7 @@ Partial Public Class HTML1
             '- For current application, ignore keydown event by disabling the timer
             Timer3.Enabled = False
             ' Sizes are clamped to the HTML range 1 to 7. For example "12" becomes 7 and "0"
-            ' becomes 2. A SelectedIndex of -1 throws here and is only logged.
+            ' becomes 2. A SelectedIndex of -1 throws here and is logged.
             TempVar = CShort(Microsoft.VisualBasic.Val(Combo1.Items.Item(Combo1.SelectedIndex)))
             If TempVar < 1 Then
                 TempVar = 2
@@ -250,6 +250,7 @@ Partial Public Class HTML1
             Exit Sub
         Catch
             Error_Log("Error Combo1_SelectedIndexChanged(): " & Err.Description)
+            Timer3.Enabled = True
         End Try
     End Sub
 
@@ -436,7 +437,7 @@ Partial Public Class HTML1
             CommonDialog1.Filter = "HTML Documents (*.htm)|*.htm"
             CommonDialog1Save.Filter = "HTML Documents (*.htm)|*.htm"
 
-            CommonDialog1Save.ShowDialog()
+            If CommonDialog1Save.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
 
             s = GetHTMLsource
             Dim xFilename As String = CommonDialog1Save.FileName
