@@ -94,7 +94,7 @@ Partial Public Class HTML1
 			' This rewrites the whole body, not just the selection: every opening P tag becomes a
 			' DIV, keeping its attributes, and every closing P becomes a closing DIV.
 			L = DHTMLedit1.Document.DomDocument.body.innerHTML
-			L = G.RegReplace(L, "/(\<)(p)([\S\s]*?)(\>)/ig", "$1div$3$4")
+			L = G.RegReplace(L, "/(\<)(p)(\b[\S\s]*?)(\>)/ig", "$1div$3$4")
 			L = G.RegReplace(L, "/\<\/p\>/ig", "</div>")
 			DHTMLedit1.Document.DomDocument.body.innerHTML = L
 		Catch ex As Exception
