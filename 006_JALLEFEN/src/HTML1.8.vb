@@ -139,8 +139,9 @@ Partial Public Class HTML1
             SetWindowPos(hh, HWND_NOTOPMOST, 0, 0, 0, 0, &H2 Or &H10 Or &H80)
             'write txt to doc then shellandwait to doc and retrieve file. run cancelspellcheck() to reset bg color.
             spellcheck = True
+            Dim helper As Process = Nothing
             Try
-                myScriptX.ShellProgram(My.Application.Info.DirectoryPath + "\pcrspell64.exe", spellfile)
+                helper = Process.GetProcessById(myScriptX.ShellProgram(My.Application.Info.DirectoryPath + "\pcrspell64.exe", spellfile))
             Catch ex As Exception
                 cancelspellcheck()
                 MsgBox("Spell Check could not be performed. Process terminated unexpectedly.", MsgBoxStyle.OkOnly, "Error")
@@ -149,11 +150,14 @@ Partial Public Class HTML1
 
             ' Polls until the helper has written a non-empty .tmp file. FileLen throws while the
             ' file is missing, so that error is swallowed. The loop ends only when output appears
-            ' or when CancelSpell is set by an event that DoEvents lets run.
+            ' or when CancelSpell is set: the helper could not be started, it ended without output, or
+            ' an event that DoEvents lets run set it.
             Do While existingsize < 1
+                Dim helperended As Boolean = helper IsNot Nothing AndAlso helper.HasExited
                 Try
                     existingsize = Val(FileLen(tempdoc))
                 Catch
+                    If helperended Then cancelspellcheck()
                 End Try
                 If CancelSpell Then
                     KillFile(spellfile)
@@ -310,6 +314,7 @@ Partial Public Class HTML1
 
 
             mbody = mbody & EncodeQP(pcrbody) & htmlbody
+            htmlbody = ""
             mbody = mbody & "." & vbCrLf
 
         End If
@@ -373,12 +378,13 @@ Partial Public Class HTML1
 
         ' A MailTime that is already set is reused, so the file time can differ from the moment of
         ' writing.
+        On Error GoTo 0
         If Len(MailTime) = 0 Then MailTime = System.DateTime.Now.ToString()
         Dim PEXPORT As String
         PEXPORT = CheckPath(SENTITEMPATH) + "\" + Trim(VB6.Format(CDate(MailTime), "yyyy_mm_dd_hh_nn_ss") & "_" & mbox2) + ".eml"
 
 
-        Write_File(PEXPORT, mbody & htmlbody & mtinfo & htmllabel & alabel & tcHeaders & extraXtra & vrs_boundaryLineEnd, modShared.enumfilemode.binarymode)
+        My.Computer.FileSystem.WriteAllBytes(PEXPORT, StringToBytes(mbody & htmlbody & mtinfo & htmllabel & alabel & tcHeaders & extraXtra & vrs_boundaryLineEnd), False)
     End Sub
 
     Public Function EncodeQP(ByVal words As String) As String
@@ -436,7 +442,7 @@ Partial Public Class HTML1
 
             ' The time is taken in UTC, so the zone is written as -0000 rather than a local
             ' offset.
-            Date_Header = "Date: " & VB6.Format(UtcDateTime, "ddd, dd mmm yyyy h:nn:ss") & " -0000"
+            Date_Header = "Date: " & UtcDateTime.ToString("ddd, dd MMM yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & " -0000"
         Catch
             Error_Log("Error Date_Header(): " & Err.Description)
 
@@ -522,6 +528,7 @@ Partial Public Class HTML1
         Try
 
             Cursor.Current = Cursors.AppStarting
+            spath = DecodeBase64(surlencoded)
 
             axstring = XLate("You are attempting to open a local file from your Internet Browser. Do you want to continue?", False, "", 0, "") & vbCrLf & spath
 
