@@ -202,7 +202,7 @@ errhand:
         Dim de As String
         Dim cntr As Integer
 
-        de = ""
+        de = "off"
         On Error Resume Next
         Dim returnvalue As Boolean
         Do While de = "off" And cntr < 100
