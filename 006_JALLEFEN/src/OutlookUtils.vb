@@ -84,7 +84,7 @@ Module OutlookUtils
 
         If Len(CGI_Language) > 3 Then
             ' Position 4 assumes a two-letter language followed by one separator character.
-            CGI_SubLanguage = Mid(CGI_Language, 4)
+            CGI_SubLanguage = LCase(Mid(CGI_Language, 4))
         Else
             CGI_SubLanguage = ""
         End If
@@ -112,7 +112,7 @@ Module OutlookUtils
         Dim lLength As Integer
         Dim LcType As Integer
         Dim Locale As Integer
-        Dim bytearray As Byte() = Nothing
+        Dim bytearray(19) As Byte
         ' A value of 1 selects the default sublanguage when no subtag case below matches.
         Dim Sublanguagenumber As Integer = 1
         Static localsetme As Integer
@@ -190,9 +190,9 @@ Module OutlookUtils
         ' LOCALE_IDATE is "0" for month-day-year, "1" for day-month-year and "2" for
         ' year-month-day. Anything else falls back to mdy.
         Select Case bytearray(0)
-            Case CByte("1")
+            Case AscW("1")
                 SQL_MDYOrder = "dmy"
-            Case CByte("2")
+            Case AscW("2")
                 SQL_MDYOrder = "ymd"
             Case Else
                 SQL_MDYOrder = "mdy"
@@ -201,14 +201,14 @@ Module OutlookUtils
         lLength = 2
         LcType = LOCALE_SDATE
         GetLocaleInfo(Locale, LcType, bytearray, lLength)
-        Thread_Locale_Date_Separator = CStr(bytearray(0))
+        Thread_Locale_Date_Separator = System.Text.Encoding.Unicode.GetString(bytearray, 0, 2)
         ' The system separator is kept as well, so Format_Date can swap between the two.
         GetLocaleInfo(SystemLocale, LcType, bytearray, lLength)
-        System_Locale_Date_Separator = CStr(bytearray(0))
+        System_Locale_Date_Separator = System.Text.Encoding.Unicode.GetString(bytearray, 0, 2)
 
         LcType = LOCALE_SMONDECIMALSEP
         GetLocaleInfo(Locale, LcType, bytearray, lLength)
-        Thread_Locale_Decimal_Separator = CStr(bytearray(0))
+        Thread_Locale_Decimal_Separator = System.Text.Encoding.Unicode.GetString(bytearray, 0, 2)
 
         lLength = 10
         LcType = LOCALE_S1159
@@ -217,7 +217,7 @@ Module OutlookUtils
         LcType = GetLocaleInfo(Locale, LcType, bytearray, lLength)
         ' A count of 0 or 1 means no text came back, so the English marker is used.
         If LcType > 1 Then
-            Thread_Locale_AM = Left(System.Text.Encoding.Default.GetString(bytearray), LcType - 1)
+            Thread_Locale_AM = Left(System.Text.Encoding.Unicode.GetString(bytearray), LcType - 1)
         Else
             Thread_Locale_AM = "AM"
         End If
@@ -225,7 +225,7 @@ Module OutlookUtils
         LcType = LOCALE_S2359
         LcType = GetLocaleInfo(Locale, LcType, bytearray, lLength)
         If LcType > 1 Then
-            Thread_Locale_PM = Left(System.Text.Encoding.Default.GetString(bytearray), LcType - 1)
+            Thread_Locale_PM = Left(System.Text.Encoding.Unicode.GetString(bytearray), LcType - 1)
         Else
             Thread_Locale_PM = "PM"
         End If
@@ -414,6 +414,7 @@ skip_date_process:
             ' Zero makes the next call run SetDateLocale again.
             SetThreadLocale(SystemLocale)  ' set it back
             SystemLocale = 0
+            ChangeToTime = False
         End If
     End Function
 
