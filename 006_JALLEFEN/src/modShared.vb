@@ -145,13 +145,14 @@ Public Module modShared
         Try
             ' FileShare.ReadWrite allows opening a file that another process holds open for
             ' writing.
-            Dim fs As FileStream = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using fs As FileStream = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             Dim length As Integer = FileLen(filename)
             ' A zero-length file gives an empty array, since the upper bound is -1.
             Dim buf(length - 1) As Byte
 
             fs.Read(buf, 0, length)
             contents = BytesToString(buf)
+            End Using
             Return True
         Catch
             Return False
@@ -159,11 +160,12 @@ Public Module modShared
     End Function
     Function Read_File_Shared(ByVal filename As String, ByRef contents() As Byte) As Boolean
         Try
-            Dim fs As FileStream = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Using fs As FileStream = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             Dim length As Integer = FileLen(filename)
 
             ReDim contents(length - 1)
             fs.Read(contents, 0, length)
+            End Using
             Return True
         Catch
             Return False
@@ -217,7 +219,7 @@ Public Module modShared
 
     End Function
     Function DecompressString(ByVal TheString As String, Optional ByVal gzip As Boolean = False) As String
-        Dim dataArray() As Byte = System.Text.Encoding.Default.GetBytes(TheString)
+        Dim dataArray() As Byte = StringToBytes(TheString)
         DecompressString = BytesToString(DecompressBytes(dataArray, gzip))
     End Function
     ''' <summary>
@@ -361,18 +363,17 @@ xlfound:
         GetLocaleInfo(GetThreadLocale(), LOCALE_IDEFAULTANSICODEPAGE, i, Len(i))
         CurrentCodePage = Val(i)
         If CurrentCodePage = 0 Then CurrentCodePage = 28591
-        CurrentCodePage = 50220
         i = New String(Chr(0), 50)
         GetLocaleInfo(GetThreadLocale(), LOCALE_ILANGUAGE, i, Len(i))
         ' LOCALE_ILANGUAGE is returned as hex digits, so "0409" reads as 1033.
         CurrentLangId = Convert.ToInt32(CDec("&h" & i))
         If CurrentLangId = 0 Then CurrentLangId = 1033
-        CurrentLangId = 1041
     End Sub
     Function TextToRTF(ByVal src As String, Optional ByRef forcefont As String = "") As String
         Dim ob As New System.Windows.Forms.RichTextBox
         ob.Text = src
         TextToRTF = ob.Rtf
+        ob.Dispose()
     End Function
     Function RTFToText(ByVal src As String) As String
         Dim rich As New System.Windows.Forms.RichTextBox
@@ -539,7 +540,7 @@ ExitPoint:
                 replacements(0).name = "amp;"
                 replacements(0).replace = "&"
                 replacements(1).name = "quot;"
-                replacements(1).replace = "\"""
+                replacements(1).replace = """"
                 replacements(2).name = "nbsp;"
                 replacements(2).replace = " "
                 replacements(3).name = "szlig;"
@@ -549,7 +550,7 @@ ExitPoint:
                 replacements(5).name = "#189;"
                 replacements(5).replace = "1/2"
                 replacements(6).name = "#163;"
-                replacements(6).replace = "<="
+                replacements(6).replace = ChrW(163)
                 replacements(7).name = "acute;"
                 replacements(7).replace = ""
                 replacements(8).name = "grave;"
@@ -563,7 +564,7 @@ ExitPoint:
                 replacements(12).name = "ring;"
                 replacements(12).replace = ""
                 replacements(13).name = "#9;"
-                replacements(13).replace = "\t"
+                replacements(13).replace = vbTab
             End If
 
             For x = 0 To Len(src) - 1
@@ -572,7 +573,7 @@ ExitPoint:
                     If TitleTag < 1 Then
                         ' A '<' followed by a space is not counted as a tag start, so "a < b"
                         ' keeps the b. The '<' itself is never copied.
-                        If src(x + 1) <> " "c Then
+                        If x + 1 < Len(src) AndAlso src(x + 1) <> " "c Then
                             InTag = InTag + 1
                         End If
                     End If
@@ -667,7 +668,7 @@ ExitPoint:
                         sb.Append(vbCrLf)
                     ElseIf String.Compare(src, x + 1, "XMP", 0, 3, True) = 0 Then
                         sb.Append(vbCrLf)
-                    ElseIf String.Compare(src, x + 1, "/H", 0, 2, True) = 0 AndAlso src(x + 3) >= "0"c AndAlso src(x + 3) <= "9"c Then
+                    ElseIf String.Compare(src, x + 1, "/H", 0, 2, True) = 0 AndAlso x + 3 < Len(src) AndAlso src(x + 3) >= "0"c AndAlso src(x + 3) <= "9"c Then
                         sb.Append(vbCrLf)
                     End If
                 ElseIf TitleTag <= 0 Then
