@@ -23,7 +23,7 @@ Friend Class SpellEncode
 	End Sub
 	Sub RemoveFromStack(ByRef stack As String)
 		Dim i As Integer
-		' The first entry has no "|" before it, so it is never removed, and the root group stays
+		' An entry stored without a "|" before it is never removed, so the RTF root group stays
 		' on the stack.
 		i = InStrRev(stack, "|")
 		If i > 0 Then stack = Left(stack, i - 1)
@@ -82,6 +82,11 @@ Friend Class SpellEncode
 					If (Mid(doc, i, 7) = "\bullet") Then arr(i) = "*"
 					If (Mid(doc, i, 2) = "\}") Then arr(i) = "}"
 					If (Mid(doc, i, 2) = "\{") Then arr(i) = "{"
+					If (Mid(doc, i, 2) = "\}") Or (Mid(doc, i, 2) = "\{") Then
+						i = i + 1
+						part = ""
+						skip = False
+					End If
 					' i moves onto the second backslash, which is then written as one literal
 					' backslash.
 					If (Mid(doc, i, 2) = "\\") Then
@@ -332,7 +337,7 @@ Endit:
 						scripttagend = InStr(i, doc, ">")
 						close = InStr(i, doc, " ")
 						If close < scripttagend Then scripttagend = close
-						If scripttagend > 0 Then stack = stack & IIf(stack = "", "", "|") & LCase(Mid(doc, i, scripttagend - i))
+						If scripttagend > 0 Then stack = stack & "|" & LCase(Mid(doc, i, scripttagend - i))
 						scan = True
 				End Select
 			End If
@@ -344,7 +349,7 @@ Endit:
 				End Select
 			End If
 			If scan Then
-				start = InStr(1, stack, "|<scr", 1) + InStr(1, stack, "|<app", 1) + InStr(1, stack, "|<sty", 1) + InStr(1, stack, "|<obj", 1) + InStr(1, stack, "|<ifr", 1) + InStr(1, stack, "|<htm", 1) + InStr(1, stack, "|<xml", 0) + InStr(1, stack, "|<hea", 1)
+				start = InStr(1, stack, "|<scr", 1) + InStr(1, stack, "|<app", 1) + InStr(1, stack, "|<sty", 1) + InStr(1, stack, "|<obj", 1) + InStr(1, stack, "|<ifr", 1) + InStr(2, stack, "|<htm", 1) + InStr(1, stack, "|<xml", 0) + InStr(1, stack, "|<hea", 1)
 				scan = False
 			End If
 			If start = 0 Then
@@ -459,10 +464,11 @@ Endit:
 		start = 1
 		For i = 1 To Len(doc)
 			chr = Mid(doc, i, 1)
-			If chr = HTML_MARKER And last = 0 Then
+			If Mid(doc, i, Len(HTML_MARKER)) = HTML_MARKER And last = 0 Then
 				start = i
+				i = i + Len(HTML_MARKER) - 1
 			Else
-				If chr = "&" Then
+				If chr = "&" And last = 0 Then
 					' Each of these four entities becomes its own marker, with i moved onto the
 					' closing ";" first, so entity names never reach the checker as words.
 					If Mid(doc, i, 6) = "&nbsp;" Then
