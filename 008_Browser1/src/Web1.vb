@@ -114,10 +114,13 @@ Public Class Web1
         SetupDragDropDetection(br.Document.Window, dragElements, ev1, ev2, ev3)
     End Sub
     Private Sub SetupDragDropDetection(window As HtmlWindow, dragElements As List(Of HtmlElement), ev1 As HtmlElementEventHandler, ev2 As HtmlElementEventHandler, ev3 As HtmlElementEventHandler)
-        ' Frames are walked recursively, so the root HTML element of every nested frame gets the
-        ' drag handlers.
+        ' Frames are walked recursively, so the root HTML element of every nested frame whose
+        ' document can be read gets the drag handlers.
         For Each frm As HtmlWindow In window.Frames
-            SetupDragDropDetection(frm, dragElements, ev1, ev2, ev3)
+            Try
+                SetupDragDropDetection(frm, dragElements, ev1, ev2, ev3)
+            Catch ex As UnauthorizedAccessException
+            End Try
         Next
 
         For Each e As HtmlElement In window.Document.GetElementsByTagName("HTML")
