@@ -58,6 +58,10 @@ Public Class WebViewEdge
         Return str
     End Function
 
+    Private Function escapeJS(ByVal str As String) As String
+        Return str.Replace("\", "\\").Replace("'", "\'").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace(ChrW(&H2028), "\u2028").Replace(ChrW(&H2029), "\u2029")
+    End Function
+
     ''' <summary>
     ''' The action is matched case-insensitively. The result is data_return for WEBCOMMAND, a
     ''' Boolean for ISDOCUMENTVALID, "" after an exception, and Nothing otherwise. Error details are
@@ -182,7 +186,7 @@ Public Class WebViewEdge
                         ' script string. Anything that does not parse as an integer of at least 1
                         ' leaves successful at 0 and takes the fallback below.
                         Integer.TryParse(unescapeJSON(AwaitSync(EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.getElementById('detailframe').src = 'about:blank';" &
-                                     "navigateUrl('" & CStr(arg1).Replace("'", "\'") & "');"))), successful)
+                                     "navigateUrl('" & escapeJS(CStr(arg1)) & "');"))), successful)
                     Catch
                     End Try
 
@@ -202,7 +206,7 @@ Public Class WebViewEdge
                                 "document.getElementById('tdlist').innerHTML = 'Loading...';" &
                                 "if (showList) showList();" &
                                 "document.getElementById('tddetail').style.display='none';" &
-                                "document.getElementById('listframe').src = '" & CStr(arg1).Replace("'", "\'") & "';"))
+                                "document.getElementById('listframe').src = '" & escapeJS(CStr(arg1)) & "';"))
                     End If
 
                 Case eFRAMES_PROCESSING.eDocument_DomDocument_InvokeScript_arg1,
@@ -235,17 +239,17 @@ Public Class WebViewEdge
                 Case eFRAMES_PROCESSING.eDocument_Write_arg1, eFRAMES_PROCESSING.WEBCOMMAND_RUNJAVASCRIPT
 
                     If arg1 IsNot Nothing Then
-                        EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.write('" & arg1.ToString.Replace("'", "\'") & "')")
+                        EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.write('" & escapeJS(arg1.ToString) & "')")
                     End If
 
                 Case eFRAMES_PROCESSING.eDocument_DomDocument_frames_arg1_document_body_innerHtml_arg2, eFRAMES_PROCESSING.ADXFRAMES_HIDEPANE, eFRAMES_PROCESSING.Parameter1
 
-                    EdgeBrowser.CoreWebView2.ExecuteScriptAsync("window.frames['" & arg1.ToString.Replace("'", "\'") & "'].document.body.innerHTML = " & If(arg2 Is Nothing, "null", "'" & arg2.ToString.Replace("'", "\'") & "'") & ";")
+                    EdgeBrowser.CoreWebView2.ExecuteScriptAsync("window.frames['" & arg1.ToString.Replace("'", "\'") & "'].document.body.innerHTML = " & If(arg2 Is Nothing, "null", "'" & escapeJS(arg2.ToString) & "'") & ";")
 
                 Case eFRAMES_PROCESSING.eDocument_DomDocument_frames_arg1_document_location_href_set_arg2, eFRAMES_PROCESSING.ADXFRAMES_SETFRAME
 
                     If arg1 IsNot Nothing Then
-                        EdgeBrowser.CoreWebView2.ExecuteScriptAsync("window.frames['" & arg1.ToString.Replace("'", "\'") & "'].document.location.href = " & If(arg2 Is Nothing, "null", "'" & arg2.ToString.Replace("'", "\'") & "'") & ";")
+                        EdgeBrowser.CoreWebView2.ExecuteScriptAsync("window.frames['" & arg1.ToString.Replace("'", "\'") & "'].document.location.href = " & If(arg2 Is Nothing, "null", "'" & escapeJS(arg2.ToString) & "'") & ";")
                     End If
 
                 Case eFRAMES_PROCESSING.eDocument_DomDocument_frames_arg1_document_location_href_get, eFRAMES_PROCESSING.ADXFRAMES_GETPANE
@@ -258,19 +262,19 @@ Public Class WebViewEdge
 
                     EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.getElementById('" & arg1.ToString.Replace("'", "\'") & "').innerHTML = " & If(arg2 Is Nothing,
                         "null",
-                        "'" & arg2.ToString.Replace("'", "\'") & "'") & ";")
+                        "'" & escapeJS(arg2.ToString) & "'") & ";")
 
                 Case eFRAMES_PROCESSING.eDocument_DomDocument_GetElementById_arg1_style_display_arg2
 
                     EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.getElementById('" & arg1.ToString.Replace("'", "\'") & "').style.display = " & If(arg2 Is Nothing,
                         "null",
-                        "'" & arg2.ToString.Replace("'", "\'") & "'") & ";")
+                        "'" & escapeJS(arg2.ToString) & "'") & ";")
 
                 Case eFRAMES_PROCESSING.eDocument_DomDocument_GetElementById_arg1_src_arg2
 
                     EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.getElementById('" & arg1.ToString.Replace("'", "\'") & "').src = " & If(arg2 Is Nothing,
                         "null",
-                        "'" & arg2.ToString.Replace("'", "\'") & "'") & ";")
+                        "'" & escapeJS(arg2.ToString) & "'") & ";")
 
                 Case eFRAMES_PROCESSING.eDocument_Title_set_arg1, eFRAMES_PROCESSING.ADXFRAMES_RESPONDPANE, eFRAMES_PROCESSING.NotificationQueue
 
@@ -298,7 +302,7 @@ Public Class WebViewEdge
 
                 Case eFRAMES_PROCESSING.eBody_SetAttribute_arg1_arg2, eFRAMES_PROCESSING.WEBCOMMAND_REGISTEREVENT
 
-                    EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.body.setAttribute('" & arg1.ToString.Replace("'", "\'") & "', " & If(arg2 Is Nothing, "null", "'" & arg2.ToString.Replace("'", "\'") & "'") & ");")
+                    EdgeBrowser.CoreWebView2.ExecuteScriptAsync("document.body.setAttribute('" & arg1.ToString.Replace("'", "\'") & "', " & If(arg2 Is Nothing, "null", "'" & escapeJS(arg2.ToString) & "'") & ");")
 
             End Select
 
