@@ -342,6 +342,7 @@ Public Class TALVINORController
 
         Try
             ipc.SendData("SetMailBody", sbody, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False)
+            Return True
         Catch
             Error_Log("Error SetMailBody(): " & Err.Description)
             Return False
@@ -428,6 +429,7 @@ Public Class TALVINORController
     Public Function SetParams(ByVal params As String) As Boolean
         Try
             fmancontrol.SetParams(params)
+            Return True
         Catch
             Error_Log("Error SetParams(): " & Err.Description)
             Return False
@@ -521,6 +523,8 @@ Public Class TALVINORController
         Catch
             Error_Log("Error OpenRegistry(): " & Err.Description)
             Return ""
+        Finally
+            ctlloc.Dispose()
         End Try
     End Function
     Public Function SaveRegistry(ByRef KeyName As String, ByRef keysetting As String) As Boolean
@@ -530,6 +534,8 @@ Public Class TALVINORController
         Catch
             Error_Log("Error SaveRegistry(): " & Err.Description)
             Return False
+        Finally
+            ctlloc.Dispose()
         End Try
     End Function
 
@@ -735,7 +741,7 @@ Public Class TALVINORController
                                 "<RECURINTERVAL>" & RecurInterval & "</RECURINTERVAL>" & _
                                 "<RECURNUMBER>" & RecurNumber & "</RECURNUMBER>"
 
-        ipc.SendData("CREATEAPPOINTMENT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False)
+        Return ipc.SendData("CREATEAPPOINTMENT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False) IsNot Nothing
 
     End Function
     Public Function Create_Contact(ByRef CustomerId As String, ByRef CompanyName As String, ByRef FirstName As String,
@@ -774,7 +780,7 @@ Public Class TALVINORController
                                 "<BUSINESSFAX>" & BusinessFax & "</BUSINESSFAX>" & _
                                 "<NOTES>" & Notes & "</NOTES>"
 
-        ipc.SendData("CREATECONTACT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False)
+        Return ipc.SendData("CREATECONTACT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False) IsNot Nothing
 
     End Function
 
@@ -784,7 +790,7 @@ Public Class TALVINORController
         End If
         Dim params As String = "<TASKID>" & TaskId & "</TASKID>"
 
-        ipc.SendData("DELETEAPPOINTMENT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False)
+        Return ipc.SendData("DELETEAPPOINTMENT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False) IsNot Nothing
 
     End Function
 
@@ -794,7 +800,7 @@ Public Class TALVINORController
         End If
         Dim params As String = "<CUSTOMERID>" & CustomerId & "</CUSTOMERID>"
 
-        ipc.SendData("DELETECONTACT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False)
+        Return ipc.SendData("DELETECONTACT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False) IsNot Nothing
     End Function
 
     Public Function Move_Appointment(ByRef TaskId As String, ByRef TaskDate As String, ByRef TaskTime As String, ByRef TaskDuration As String) As Boolean
@@ -806,7 +812,7 @@ Public Class TALVINORController
                                "<TASKTIME>" & TaskTime & "</TASKTIME>" & _
                                "<TASKDURATION>" & TaskDuration & "</TASKDURATION>"
 
-        ipc.SendData("MOVEAPPOINTMENT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False)
+        Return ipc.SendData("MOVEAPPOINTMENT", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False) IsNot Nothing
 
     End Function
 
@@ -816,12 +822,12 @@ Public Class TALVINORController
         End If
         Dim params As String = "<TASKID>" & TaskId & "</TASKID>"
 
-        ipc.SendData("REMOVEALARM", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False)
+        Return ipc.SendData("REMOVEALARM", params, Nothing, Nothing, Nothing, Nothing, 0, "", Nothing, True, False) IsNot Nothing
 
     End Function
 
     Private Sub statusmessages_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles statusmessages.DoubleClick
-        MsgBox(statusmessages.Items(statusmessages.SelectedIndex))
+        If statusmessages.SelectedIndex >= 0 Then MsgBox(statusmessages.Items(statusmessages.SelectedIndex))
     End Sub
     Private Sub statusmessages_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles statusmessages.SelectedIndexChanged
 
