@@ -68,13 +68,14 @@ Module WindowManipulation
     Public Const WS_MAXIMIZEBOX As Integer = &H10000
     Public Const WS_MINIMIZEBOX As Integer = &H20000
     Public Const SWP_NOZORDER As Integer = &H4
-    Public Const SWP_DRAWFRAME As Integer = 20
+    Public Const SWP_DRAWFRAME As Integer = &H20
     Public Const SWP_DEFERERASE As Integer = &H2000
 
     Public Const GW_HWNDNEXT As Integer = 2
 
     Private sPattern As String
     Private storehwnd As IntPtr
+    Private searchingChildren As Boolean
 
     Private cancelprocess As Boolean
     Private proc As Process
@@ -84,9 +85,9 @@ Module WindowManipulation
 
     Private Delegate Function EnumWindowsProc(hwnd As IntPtr, lParam As IntPtr) As Boolean
     Public Function EnumWinProc(hwnd As IntPtr, lParam As IntPtr) As Boolean
-        ' Invisible windows and windows with a parent are skipped, and enumeration goes on.
+        ' Invisible windows, and windows with a parent outside a child search, are skipped, and enumeration goes on.
         If IsWindowVisible(hwnd) = 0 Then Return True
-        If Not GetParent(hwnd) = 0 Then Return True
+        If Not searchingChildren AndAlso Not GetParent(hwnd) = 0 Then Return True
         Dim rc As Integer
         Dim strhold As String
 
@@ -126,7 +127,9 @@ Module WindowManipulation
         Dim rc As Integer
         ' CLng(True) is -1, so lParam is nonzero when matching case and 0 otherwise. Results go
         ' through module fields, so only one search can run at a time.
+        searchingChildren = True
         rc = EnumChildWindows(windowHWNDToEnumerate, AddressOf EnumWinProc, CType(CLng(bMatchCase), IntPtr))
+        searchingChildren = False
 
         Return CType(storehwnd, Integer)
     End Function
@@ -147,6 +150,6 @@ Module WindowManipulation
     Public Function MakeDWord(LoWord As Integer, HiWord As Integer) As Long
         ' WS_MAXIMIZEBOX is &H10000, so this multiply shifts HiWord up 16 bits. MakeDWord(3, 2) =
         ' &H20003 = 131075. The mask keeps only the low 16 bits of LoWord.
-        Return (HiWord * WS_MAXIMIZEBOX) Or (LoWord And &HFFFFL)
+        Return (CLng(HiWord) * WS_MAXIMIZEBOX) Or (LoWord And &HFFFFL)
     End Function
 End Module
