@@ -135,9 +135,9 @@ Public Class ipc_messaging
         Dim copy As New CopyData
         Dim sendobject As New SerialObject
         Dim Return_Value As SerialObject = Nothing
+        Dim eventid As String = Nothing
         Try
 
-            Dim eventid As String
             Dim datastring As String
             Dim pCopyData As System.IntPtr
             If action = "CONFIRMATION" Then
@@ -208,6 +208,7 @@ Public Class ipc_messaging
             End If
 
             Marshal.FreeHGlobal(copy.lpData)
+            copy.lpData = IntPtr.Zero
             Return_Value = sendobject
             GoTo exit_function
         Catch
@@ -215,6 +216,8 @@ Public Class ipc_messaging
             Return Nothing
         Finally
             isExecuting = False
+            If copy.lpData <> IntPtr.Zero Then Marshal.FreeHGlobal(copy.lpData)
+            If eventid IsNot Nothing AndAlso action <> "CONFIRMATION" Then senderqueue.Remove(eventid)
             If Not isServer AndAlso Not sendobject Is Nothing AndAlso sendobject.ErrorNumber <> 0 Then
                 Err.Raise(sendobject.ErrorNumber, , sendobject.ErrorDesc)
             End If
