@@ -520,7 +520,7 @@ Partial Public Class AddinModule
     '
     Me.AdxRibbonNewMailButtonCompanyAttachments.Caption = "Company Attachments (TO: / CC:)"
     Me.AdxRibbonNewMailButtonCompanyAttachments.Id = "adxRibbonButton_aa70adc4d41d42b4ae4242425ac592b8"
-    Me.AdxRibbonNewMailButtonCompanyAttachments.Image = 4
+    Me.AdxRibbonNewMailButtonCompanyAttachments.Image = 5
     Me.AdxRibbonNewMailButtonCompanyAttachments.ImageList = Me.ImageListRibbonIcons
     Me.AdxRibbonNewMailButtonCompanyAttachments.ImageTransparentColor = System.Drawing.Color.Transparent
     Me.AdxRibbonNewMailButtonCompanyAttachments.Ribbons = CType(2L, AddinExpress.MSO.ADXRibbons)
