@@ -189,8 +189,9 @@ Class ContactComposer
             skip_ContactSyncNextSave = True
             oContact.Save()
             DoEvents(True, 0)
-            skip_ContactSyncNextSave = False
         Catch ex As Exception : Error_Logging.Log_Error("")
+        Finally
+            skip_ContactSyncNextSave = False
         End Try
     End Sub
     ''' <summary>
@@ -348,7 +349,7 @@ Class ContactComposer
                     Error_Logging.Log_Error(ToString2(candidate))
                 End Try
                 If Len(new_candidate_id) > 0 Then
-                    cache_candidate.AddRecord(UBound(candidate) & "_" & new_candidate_id, candidate)
+                    cache_candidate.RemoveRecord(UBound(candidate) & "_" & new_candidate_id)
 
                     ' changed_fields here comes from GetContactFields and lists the contact values
                     ' that differ from the stored record.
@@ -412,6 +413,7 @@ Class ContactComposer
     End Function
     Public Sub SetContactCompanyFields(ByVal Company_Id As String, Optional ByVal company() As CompanyField = Nothing)
         GetCompanyFields(Company_Id, company)
+        If company Is Nothing OrElse Len(company.Field(CompanyFieldList.Company_Id)) = 0 Then Exit Sub
         SetContactCompanyFields(company)
     End Sub
     ''' <summary>
@@ -543,6 +545,7 @@ Class ContactComposer
     End Function
     Public Sub SetContactFields(ByVal Candidate_Id As String, Optional ByVal candidate() As CandidateField = Nothing)
         GetCandidateFields(Candidate_Id, candidate)
+        If candidate Is Nothing OrElse Len(candidate.Field(CandidateFieldList.Candidate_Id)) = 0 Then Exit Sub
         SetContactFields(candidate)
     End Sub
     ''' <summary>
@@ -570,7 +573,7 @@ Class ContactComposer
                     ' SetContactCompanyFields resets changed_fields and then logs company changes.
                     ' Keeping Company_Id ahead of the logging fields keeps both sets of changes in
                     ' the log.
-                    Case CandidateFieldList.Company_Id : SetContactCompanyFields(candidate(x).FieldValue, Nothing)
+                    Case CandidateFieldList.Company_Id : If Len(candidate(x).FieldValue) > 0 Then SetContactCompanyFields(candidate(x).FieldValue, Nothing)
                     Case CandidateFieldList.Candidate_Id : Candidate_Id = candidate(x).FieldValue
                     Case CandidateFieldList.First_Name : Merge_Candidate_Field(candidate(x).FieldName, candidate(x).FieldValue, oContact.FirstName)
                     Case CandidateFieldList.Last_Name : Merge_Candidate_Field(candidate(x).FieldName, candidate(x).FieldValue, oContact.LastName)
@@ -804,7 +807,7 @@ Class ContactComposer
             oContact.Display()
             ' The window is looked up by a title built from the non-empty name parts and the
             ' Contact suffix, with a trailing wildcard.
-            Dim wnd As IntPtr = FindWindowWild((If(Len(oContact.FirstName) > 0, oContact.FirstName & " ", "")) & (If(Len(oContact.MiddleName) > 0, oContact.MiddleName & " ", "")) & (If(Len(oContact.LastName) > 0, oContact.LastName & " ", "")) & " - Contact*", True)
+            Dim wnd As IntPtr = FindWindowWild((If(Len(oContact.FirstName) > 0, oContact.FirstName & " ", "")) & (If(Len(oContact.MiddleName) > 0, oContact.MiddleName & " ", "")) & (If(Len(oContact.LastName) > 0, oContact.LastName & " ", "")) & "- Contact*", True)
             SetForegroundWindow(wnd, False)
         Catch ex As Exception : Error_Logging.Log_Error("")
         End Try
