@@ -375,7 +375,10 @@ Public Class DragDropForm
     Private Sub TALVINORDrop_AttachmentHandler_PCRAPI_File(e As TALVINORDragDropControl.DragDropDataEventArgs, fileHandler As Func(Of SollaNix.PCRAPI.File, String))
         Try
             TALVINORDrop_AttachmentHandler(e, Sub(attachment)
-                                             If Not TALVINORAuthentication.TALVINORLogon(True) Then MsgBox("Cannot log into PCRecruiter.", , "Error")
+                                             If Not TALVINORAuthentication.TALVINORLogon(True) Then
+                                                 MsgBox("Cannot log into PCRecruiter.", , "Error")
+                                                 Exit Sub
+                                             End If
                                              Dim f As SollaNix.PCRAPI.File = New SollaNix.PCRAPI.File
                                              f.FileName = attachment.FileName
                                              f.FileData = attachment.FileData
@@ -442,6 +445,7 @@ Public Class DragDropForm
             ' A Nothing selection, as with a non-Outlook drag, means there is nothing to process.
             If sel Is Nothing Then Exit Sub
             Dim createAll As Boolean = False
+            Dim skipAll As Boolean = False
             Using Meter As New frmMeter(False)
                 Meter.MeterMaximum = sel.Count
                 ' Outlook Selection is 1-based, so the loop runs from 1 to Count.
@@ -459,9 +463,9 @@ Public Class DragDropForm
                         Else
                             Dim oneRecord As Boolean = False
                             ' After Yes To All, later unmatched addresses get no prompt and go
-                            ' straight to record creation. A single selection offers only Yes and
-                            ' No.
-                            If Not createAll Then
+                            ' straight to record creation; after No To All they get no prompt and
+                            ' no record. A single selection offers only Yes and No.
+                            If Not createAll AndAlso Not skipAll Then
                                 Dim v As New VDialog
                                 v.MainInstruction = "Create name record for email address:" & vbNewLine & emailAddresses(0)
                                 v.WindowTitle = "Create Name Record?"
@@ -474,6 +478,9 @@ Public Class DragDropForm
                                 v.Show()
                                 If v.Result = VDialogResult.YesToAll Then
                                     createAll = True
+                                End If
+                                If v.Result = VDialogResult.NoToAll Then
+                                    skipAll = True
                                 End If
                                 If v.Result = VDialogResult.Yes Then
                                     oneRecord = True
@@ -585,6 +592,8 @@ Public Class DragDropForm
                                                Dim ddx As frmDropdown = New frmDropdown(False, "", Nothing)
                                                ddx.QueueDropdown(TALVINOR_Dropdown_Handler.eDROPDOWN_TYPE.ACTIVITIES, TALVINOR_Dropdown_Handler.eDROPDOWN_ACTION.CREATE, SollaNix.Structures.TALVINOR_Record_Type.RECORD_TYPE_CANDIDATES, candidate_id, SollaNix.Structures.TALVINOR_Record_Type.RECORD_TYPE_NONE, Nothing, Nothing)
                                                If Not ddx.DoNotShow Then ddx.ShowDialog()
+                                               ddx.Close()
+                                               ddx.Dispose()
                                                Return Nothing
                                            End Function)
     End Sub
@@ -595,7 +604,7 @@ Public Class DragDropForm
 
     Private Sub AddEmailActivity_TALVINORDrop(sender As Object, e As TALVINORDragDropControl.DragDropDataEventArgs) Handles AddEmailActivity.TALVINORDrop
         Dim emails As List(Of DragDropData.EmailInfo) = e.ddd.GetEmailInfo
-        If UBound(emails) > -1 Then
+        If emails.Count > 0 Then
             Using Meter As New frmMeter(False)
                 Meter.MeterMaximum = emails.Count
                 Dim email_activities As List(Of PCRAPI.CandidateActivity) = New List(Of PCRAPI.CandidateActivity)
