@@ -173,10 +173,11 @@ Public Class DragDropData
             Get
                 If Me._FileData Is Nothing Then
                     Try
-                        ' A failed read is swallowed and leaves the cache empty. Callers get
+                        ' A failed read is logged and leaves the cache empty. Callers get
                         ' Nothing, and every later access tries the read again.
                         Me._FileData = IO.File.ReadAllBytes(Me.FilePath)
                     Catch ex As System.Exception
+                        Error_Logging.Log_Error("")
                     End Try
                 End If
                 Return Me._FileData
@@ -454,7 +455,8 @@ Public Class TALVINORDragDropControl
             e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.None
             Dim r = ClientRectangle
             r.Width -= 2
-            e.Graphics.DrawRectangle(pen, ClientRectangle)
+            r.Height -= 2
+            e.Graphics.DrawRectangle(pen, r)
         End Using
     End Sub
 End Class
