@@ -161,7 +161,7 @@ Module Extensions
 
         ' Handles negative starts.
         If start < 0 Then start = source.Length + start
-        If start > source.Length Then
+        If start >= source.Length Then
             Return Nothing
         End If
 
@@ -443,8 +443,10 @@ Module Extensions
         Try
             ' A missing key throws and falls back to en-US. A present key without this value
             ' returns Nothing instead.
-            Dim x As String = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Internet Explorer\International").GetValue("AcceptLanguage")
-            Return x
+            Using key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Internet Explorer\International")
+                Dim x As String = key.GetValue("AcceptLanguage")
+                Return x
+            End Using
         Catch
         End Try
         Return "en-US"
