@@ -268,7 +268,9 @@ Module Globals
     Public Function isInhalerInstalled() As Boolean
         Try
             ' Presence of the key is the whole test; a registry error counts as not installed.
-            If My.Computer.Registry.ClassesRoot.OpenSubKey("Inhaler3.clsInhalerLaunch") IsNot Nothing Then Return True
+            Using key = My.Computer.Registry.ClassesRoot.OpenSubKey("Inhaler3.clsInhalerLaunch")
+                If key IsNot Nothing Then Return True
+            End Using
         Catch
 
         End Try
