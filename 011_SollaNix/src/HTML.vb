@@ -32,7 +32,7 @@ Module HTML
             html(0).replace = "&"
 
             html(1).name = "quot;"
-            html(1).replace = "\"""
+            html(1).replace = """"
 
             html(2).name = "nbsp;"
             html(2).replace = " "
@@ -47,7 +47,7 @@ Module HTML
             html(5).replace = "1/2"
 
             html(6).name = "#163;"
-            html(6).replace = "<="
+            html(6).replace = ChrW(163)
 
             html(7).name = "acute;"
             html(7).replace = ""
@@ -68,14 +68,14 @@ Module HTML
             html(12).replace = ""
 
             html(13).name = "#9;"
-            html(13).replace = "\t"
+            html(13).replace = vbTab
         End If
 
         ' Len returns 0 for Nothing, so a Nothing or empty src gives an empty string.
         For i = 0 To Len(src) - 1
             If src(i) = "<"c Then
                 If ignore < 1 Then
-                    If src(i + 1) <> " "c Then
+                    If i + 1 < Len(src) AndAlso src(i + 1) <> " "c Then
                         c += 1
                     End If
                 End If
@@ -171,7 +171,7 @@ Module HTML
                     clean.Append(vbCrLf)
                 ElseIf (String.Compare(src, i + 1, "/H", 0, 2, True) = 0) Then
                     ' Only /H followed by a digit, such as </H2>, gives a line break.
-                    If (src(i + 3) >= "0"c AndAlso src(i + 3) <= "9"c) Then
+                    If (i + 3 < Len(src) AndAlso src(i + 3) >= "0"c AndAlso src(i + 3) <= "9"c) Then
                         clean.Append(vbCrLf)
                     End If
                 End If
