@@ -616,7 +616,7 @@ Imports System.Runtime.Serialization
             Dim acount As Integer = oMail.Attachments.Count
             ' Removal runs backwards so that indexes not yet visited stay valid.
             For i As Integer = acount To 1 Step -1
-                If Len(CType(Me.MAPIProperty(MAPI.MAPI_PROPERTIES.PR_ATTACH_CONTENT_ID_A, oMail.Attachments(i).PropertyAccessor), String).ToString) > 0 Then
+                If Len(CType(Me.MAPIProperty(MAPI.MAPI_PROPERTIES.PR_ATTACH_CONTENT_ID_A, oMail.Attachments(i).PropertyAccessor), String)) > 0 Then
                     oMail.Attachments.Remove(i)
                 End If
             Next
@@ -984,7 +984,7 @@ Imports System.Runtime.Serialization
                         GoTo UNKNOWN_RECIPIENT_TYPE
 
                 End Select
-                For i As Integer = 1 To oMail.Recipients.Count
+                For i As Integer = oMail.Recipients.Count To 1 Step -1
                     Try
                         Dim RCPT As Outlook.Recipient = oMail.Recipients(i)
                         If RCPT.Type = otype AndAlso RCPT.AddressEntry.Address.ToLower = email Then RCPT.Delete()
@@ -1551,7 +1551,7 @@ UNKNOWN_RECIPIENT_TYPE:
             ret = Replace(Replace(ret, "[[", "<"), "]]", ">")
 
             'remove @ from the display name part if the email value already carries a display name with an address
-            Dim i As Integer = InStrRev(m.email, "<")
+            Dim i As Integer = If(InStr(m.email, "<") > 0, InStrRev(ret, "<"), 0)
             If i > 0 Then
                 ret = Replace(Left(ret, i - 1), "@", "") & Mid(ret, i)
             End If
