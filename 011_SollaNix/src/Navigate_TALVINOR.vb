@@ -449,7 +449,7 @@ navigate_done:
                             mail_usage = eMAIL_USAGE.PLACEMAIL
                     End Select
 
-                    Dim mymail As New MailComposer(mail_usage)
+                    Using mymail As New MailComposer(mail_usage)
 
                     caName = HttpUtility.HtmlDecode(ParseXMLEx("name", packet, "", ""))
                     caEmail = HttpUtility.HtmlDecode(ParseXMLEx("email", packet, "", ""))
@@ -464,7 +464,7 @@ navigate_done:
 
                             If rx.RegMatch(0, caEmail, "/^\s?(?:([^<]*)<\s?([\w\.\%\+\-]+?@[\w\%\+\-]+?\.[\w\.\%\+\-]+)\s?>|\""?([\w\.\%\+\-]+?@[\w\%\+\-]+?\.[\w\.\%\+\-]+))/i", match) >= 0 Then
                                 caName = match(1)
-                                caEmail = match(2)
+                                caEmail = If(Len(match(2)) > 0, match(2), match(3))
                             End If
                         End If
                     End If
@@ -476,7 +476,7 @@ navigate_done:
 
                         If rx.RegMatch(0, ccEmail, "/^\s?(?:([^<]*)<\s?([\w\.\%\+\-]+?@[\w\%\+\-]+?\.[\w\.\%\+\-]+)\s?>|\""?([\w\.\%\+\-]+?@[\w\%\+\-]+?\.[\w\.\%\+\-]+))/i", match) >= 0 Then
                             ccName = match(1)
-                            ccEmail = match(2)
+                            ccEmail = If(Len(match(2)) > 0, match(2), match(3))
                         End If
                     End If
 
@@ -694,7 +694,7 @@ navigate_done:
                     Next
 
 
-                    mymail.Dispose()
+                    End Using
                 Case "SEARCHEMAIL"
                     Dim myOutlookId() As String
                     ' outlookid1 has the form "[folder/id][time...]". Splitting on "][" separates
