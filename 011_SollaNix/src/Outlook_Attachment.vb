@@ -63,14 +63,15 @@ Class Outlook_Attachment
         ' create temp file
         '
         Try
-            ' Saves at most once per instance, since Len of Nothing is 0. Without an attachment
-            ' the path stays empty.
+            ' Saves once per instance; a failed save leaves the path empty, so the next call tries
+            ' again. Without an attachment the path stays empty.
             If Len(_attachment_path) = 0 Then
                 If Me.Attachment IsNot Nothing Then
                     ' A GUID name keeps attachments with the same file name from overwriting each
                     ' other; the original extension is kept.
-                    _attachment_path = System.IO.Path.GetTempPath() & GUIDS.GUIDGen & System.IO.Path.GetExtension(Me.Attachment.FileName)
-                    Call Me.Attachment.SaveAsFile(_attachment_path)
+                    Dim p As String = System.IO.Path.GetTempPath() & GUIDS.GUIDGen & System.IO.Path.GetExtension(Me.Attachment.FileName)
+                    Call Me.Attachment.SaveAsFile(p)
+                    _attachment_path = p
                 End If
             End If
         Catch ex As Exception
