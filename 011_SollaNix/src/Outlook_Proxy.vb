@@ -266,9 +266,9 @@ Friend Class Outlook_Proxy
 
             Dim res As Integer = Nothing
 
-            ' Folder declares no Count member, so CObj forces late binding and the name is
-            ' resolved on the COM object at run time.
-            res = CObj(Me.f).Count
+            ' Folder declares no Count member, so the count is taken from the folder's Items
+            ' collection.
+            res = Me.f.Items.Count
 
             Return res
         End Function
@@ -542,12 +542,17 @@ Friend Class Outlook_Proxy
         Private Function Property_List(ByVal props As UserProperties) As DictionaryNoError(Of String, String)
             Dim res As DictionaryNoError(Of String, String) = New DictionaryNoError(Of String, String)
 
-            ' Any exception ends the loop quietly and returns the entries gathered so far, so the
-            ' list may be partial. This includes Add meeting a name already in the dictionary.
-            ' Each Value is turned into a String by implicit conversion.
+            ' Any other exception ends the loop quietly and returns the entries gathered so far, so
+            ' the list may be partial. A name already in the dictionary keeps the later value.
+            ' Each Value is turned into a String by implicit conversion, or by Convert.ToString
+            ' when implicit conversion cannot handle it.
             Try
                 For Each prop As UserProperty In props
-                    res.Add(prop.Name, prop.Value)
+                    Try
+                        res(prop.Name) = prop.Value
+                    Catch ex As InvalidCastException
+                        res(prop.Name) = Convert.ToString(prop.Value)
+                    End Try
 
                 Next
 
