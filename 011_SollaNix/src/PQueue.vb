@@ -89,14 +89,14 @@ Class PQueue(Of ItemType)
         SyncLock Me
             Try
                 If Items.Contains(value.ToString) Then Items.Remove(value.ToString)
-                Dim str As FileStream = File.Create(Me._queue_path & "\" & Clean_Filename(value.ToString) & "." & Me._queue_name & ".que")
+                Using str As FileStream = File.Create(Me._queue_path & "\" & Clean_Filename(value.ToString) & "." & Me._queue_name & ".que")
 
                 Dim serial As BinaryFormatter = New BinaryFormatter()
                 serial.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
 
                 serial.Serialize(str, value)
-                str.Close()
-                Items.Add(value, value.ToString, If(toIndex > 0 AndAlso Items.Count >= toIndex, Items(toIndex), Nothing))
+                End Using
+                Items.Add(value, value.ToString, If(toIndex > 0 AndAlso Items.Count >= toIndex, CObj(toIndex), Nothing))
             Catch ex As Exception
                 Log_Error("")
 
