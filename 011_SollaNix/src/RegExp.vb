@@ -68,7 +68,7 @@ Class RegExp
         ' ignored.
         If Left(pattern, 1) = "/" Then
             Dim loc = InStrRev(pattern, "/")
-            If loc > 0 Then
+            If loc > 1 Then
                 Dim args As String = Mid(pattern, loc + 1)
                 pattern = Mid(pattern, 2, loc - 2)
                 If args.Contains("i") Then options = options Or RegexOptions.IgnoreCase
