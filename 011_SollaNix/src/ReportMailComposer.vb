@@ -313,14 +313,8 @@ Friend Class ReportMailComposer
 
     Public ReadOnly Property Body() As String
         Get
-            MsgBox("test PR_BODY=" & Me(MAPI.MAPI_PROPERTIES.PR_BODY_A))
             Dim strBody As String = oReport.Body
             strBody = SmashStringToBytes(strBody).GetString
-            Try
-                oReport.Body = strBody
-            Catch ex As Exception
-                MsgBox("yes, you can't reset the body back=" & ex.Message)
-            End Try
             Return strBody
         End Get
     End Property
@@ -361,7 +355,6 @@ z:
     End Property
     Public ReadOnly Property [To]() As String
         Get
-            MsgBox("TEST: To=" & Me(MAPI.MAPI_PROPERTIES.PR_DISPLAY_TO_A))
             Return Me(MAPI.MAPI_PROPERTIES.PR_DISPLAY_TO_A)
         End Get
     End Property
@@ -649,7 +642,7 @@ x:
             End If
             ' "[[" and "]]" in either part become angle brackets.
             Get_Mail_Address = Replace(Replace(Get_Mail_Address, "[[", "<"), "]]", ">")
-            Dim i As Integer = InStrRev(m.email, "<")
+            Dim i As Integer = If(InStrRev(m.email, "<") > 0, InStrRev(Get_Mail_Address, "<"), 0)
             If i > 0 Then
                 Get_Mail_Address = Replace(Left(Get_Mail_Address, i - 1), "@", "") & Mid(Get_Mail_Address, i)
             End If
@@ -679,8 +672,7 @@ x:
             End If
             If Not oReport Is Nothing Then
                 Try
-                    ' Items without an EntryID were never stored. They are neither saved nor
-                    ' released here.
+                    ' Items without an EntryID were never stored. They are not saved here.
                     If Len(oReport.EntryID) > 0 Then
                         If dirty_flag Then
                             ' If Saved cannot be read, the item is treated as saved and no save is
@@ -698,8 +690,8 @@ x:
                                 End Try
                             End If
                         End If
-                        oReport.ReleaseComWrapper()
                     End If
+                    oReport.ReleaseComWrapper()
                 Catch
                     Error_Logging.Log_Error("")
                 End Try
