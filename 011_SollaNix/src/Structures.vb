@@ -49,7 +49,9 @@ Module Structures
                 Try
                     ' Writing past the end grows the array up to that index and keeps earlier
                     ' values. For example, setting 128 when UBound is 99 gives slots 0 to 128.
-                    If UBound(iTALVINORState, 1) < i Then
+                    If iTALVINORState Is Nothing Then
+                        ReDim iTALVINORState(i)
+                    ElseIf UBound(iTALVINORState, 1) < i Then
                         ReDim Preserve iTALVINORState(i)
                     End If
                     iTALVINORState(i) = value
