@@ -808,9 +808,9 @@ TALVINORLogon_:
                 If unconfigured Then Exit Do
                 If offset > UBound(connection_config, 1) Then ReDim Preserve connection_config(offset)
                 If connection_config(offset).UID <> config.UID Or connection_config(offset).URL <> config.URL Or connection_config(offset).user <> config.user Then
-                    connection_config(offset) = config
                     ' this connection has been changed - assume that we need to log off if currently logged on to this offset
                     If current_connection_offset = offset Then TALVINORLogoff()
+                    connection_config(offset) = config
                     ' if was logged on then remember that we need re-logon
                     If TALVINOR_Authentication_State = Structures.eTALVINOR_Authentication_State.TALVINOR_State_Logged_In Then TALVINOR_Authentication_State = Structures.eTALVINOR_Authentication_State.TALVINOR_State_Logged_In_But_There_Are_Database_Enumeration_Changes
                 Else
