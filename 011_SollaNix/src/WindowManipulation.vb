@@ -179,7 +179,7 @@ SkipTest:
         Try
             If item IsNot Nothing Then
                 If Len(item.Subject) > 0 Then
-                    result = item.Subject & "*"
+                    result = EscapeLike(item.Subject) & "*"
                 End If
             End If
         Catch
@@ -193,7 +193,7 @@ SkipTest:
         Try
             If item IsNot Nothing Then
                 If Len(item.Subject) > 0 Then
-                    result = item.Subject & "*"
+                    result = EscapeLike(item.Subject) & "*"
                 End If
             End If
         Catch
@@ -207,7 +207,7 @@ SkipTest:
         Try
             If item IsNot Nothing Then
                 If Len(item.Subject) > 0 Then
-                    result = item.Subject & "*"
+                    result = EscapeLike(item.Subject) & "*"
                 End If
             End If
         Catch
@@ -221,13 +221,25 @@ SkipTest:
         Try
             If item IsNot Nothing Then
                 If Len(item.Subject) > 0 Then
-                    result = item.Subject & "*"
+                    result = EscapeLike(item.Subject) & "*"
                 End If
             End If
         Catch
             Log_Error("")
         End Try
         Return result
+    End Function
+
+    Private Function EscapeLike(ByVal s As String) As String
+        Dim sb As New StringBuilder(s.Length)
+        For Each c As Char In s
+            If c = "["c OrElse c = "*"c OrElse c = "?"c OrElse c = "#"c Then
+                sb.Append("["c).Append(c).Append("]"c)
+            Else
+                sb.Append(c)
+            End If
+        Next
+        Return sb.ToString()
     End Function
 
     Public Sub SetForegroundWindow(ByVal hwnd As IntPtr, Optional set_zorder_only As Boolean = False)
