@@ -51,9 +51,12 @@ Partial Class frmBGStatus
         SyncLock Me
             Try
                 Dim gb_name As String = sr.ToString
+                BGStatus.Pop(sr)
 
-                Me.Controls.Remove(StatusUI(gb_name))
+                Dim ctl As Control = StatusUI(gb_name)
+                Me.Controls.Remove(ctl)
                 StatusUI.Remove(gb_name)
+                ctl.Dispose()
             Catch
                 Log_Error()
             End Try
@@ -64,8 +67,10 @@ Partial Class frmBGStatus
             Try
                 Dim gb_name As String = BGStatus.Pop(index).ToString
 
-                Me.Controls.Remove(StatusUI(gb_name))
+                Dim ctl As Control = StatusUI(gb_name)
+                Me.Controls.Remove(ctl)
                 StatusUI.Remove(gb_name)
+                ctl.Dispose()
             Catch
                 Log_Error()
             End Try
@@ -117,7 +122,7 @@ Partial Class frmBGStatus
                         Case StatusReporter.eRUNNING_STATE.RUNNING
                             btn.Text = "Pause"
                     End Select
-                    btn.Enabled = r.thread_attached > 0 OrElse Not (r.running_state = StatusReporter.eRUNNING_STATE.COMPLETED)
+                    btn.Enabled = r.thread_attached = 0 OrElse Not (r.running_state = StatusReporter.eRUNNING_STATE.COMPLETED)
                     x = x + 1
                 End While
             Catch
