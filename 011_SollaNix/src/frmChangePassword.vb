@@ -45,9 +45,10 @@ Friend Class frmChangePassword
 
                         Dim response As String = easy.Open(db_config.URL & "/rest/uiapi/access-token/resetpassword", postData, "", cUrl.enumRequestMethod.POST_raw_xml_method, True)
 
-                        ' Only a "success" value of exactly "false" counts as failure. Any other
-                        ' value, including an empty one, falls through to success = True.
-                        If SimpleXML.ParseXMLEx("success", response, "", "") = "false" Then
+                        ' A "success" value of "false", or no value at all, counts as failure. Any
+                        ' other value falls through to success = True.
+                        Dim successValue As String = SimpleXML.ParseXMLEx("success", response, "", "")
+                        If successValue = "false" OrElse successValue = "" Then
                             MsgBox(SimpleXML.ParseXMLEx("error", response, "", ""))
                             ' Leaves success False and the dialog open so the user can retry.
                             Exit Sub
