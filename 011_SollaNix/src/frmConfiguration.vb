@@ -342,6 +342,11 @@ Partial Class frmConfiguration
                 Dim i As Integer = InStr(1, TestCredentials, ": ")
                 If i > 0 Then TestCredentials = Mid(TestCredentials, i + 2)
             End Try
+            Try
+                msClient.Close()
+            Catch
+                msClient.Abort()
+            End Try
 
             If IsLoggedIn(credentials) Then TestCredentials = "Success!"
 
@@ -569,7 +574,7 @@ Partial Class frmConfiguration
     Private Function Check_Duplicate_DBID(Optional ByRef dbid As String = "", Optional remove_dupes As Boolean = False) As Boolean
 
         Try
-            Dim config As New TALVINOR_Connection_Config, eof As Boolean = False, db_ids() As String = Nothing
+            Dim config As New TALVINOR_Connection_Config, eof As Boolean = False, db_ids(10) As String
             Dim i As Integer = 0
             Do
                 Load_Database_Config(i, config, eof)
@@ -629,7 +634,7 @@ Partial Class frmConfiguration
 
                     If frm.ProcessCancelled Then Exit Sub
                 Loop
-                ReDim Preserve whole_file(total_size)
+                ReDim Preserve whole_file(total_size - 1)
                 INET.Cancel()
             End Using
 
@@ -762,7 +767,7 @@ Partial Class frmConfiguration
         refreshCategoriesAllowOnce = True
         Dim oMail = DirectCast(OlApp.CreateItem(OlItemType.olMailItem), MailItem)
         oMail.ShowCategoriesDialog()
-        oMail.Close(OlInspectorClose.olSave)
+        oMail.Close(OlInspectorClose.olDiscard)
         Extensions.ReleaseComWrapper(oMail)
     End Sub
 
