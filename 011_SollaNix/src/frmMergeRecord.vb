@@ -23,6 +23,7 @@ Friend Class frmMergeRecord
             Case Else
                 Error_Logging.Log_Error("frmMergeRecord New(" & prefer.ToString & ") - Skipping display of form")
                 result = eRESULT.UNKNOWN
+                Exit Sub
         End Select
 
         ' Skip and apply-to-all are shown only when more conflicts follow.
