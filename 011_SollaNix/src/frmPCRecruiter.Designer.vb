@@ -9,7 +9,9 @@ Partial Class frmPCRecruiter
             If Not (components Is Nothing) Then
                 components.Dispose()
             End If
-            watcher.Dispose()
+            If watcher IsNot Nothing Then
+                watcher.Dispose()
+            End If
         End If
         MyBase.Dispose(disposing)
     End Sub
