@@ -66,6 +66,7 @@ Friend Class frmPCRecruiter
 
 
             watcher = New FileSystemWatcher(Globals.apppath, "notify")
+            watcher.SynchronizingObject = Me
 
             watcher.EnableRaisingEvents = True
         Catch
