@@ -28,8 +28,9 @@ Friend Class frmPassword
         If e.KeyCode = Keys.Enter Then btnLogon_Click(Nothing, Nothing)
     End Sub
 
-    Private Sub frmPassword_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
+    Private Sub frmPassword_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
         ' Reset on every showing because the hidden form is reused.
+        If Not Me.Visible Then Exit Sub
         logon = False
         cancel = False
     End Sub
