@@ -30,6 +30,8 @@ Partial Public Class OUTLOOK
                 arrApps = AppFolder.Items.Restrict("[LastModificationTime] > '" & FilterTime & "'")
             Catch
                 MsgBox(Err().Description)
+                isConnected = False
+                Exit Sub
             End Try
 
         Else
