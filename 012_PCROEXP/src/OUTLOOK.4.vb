@@ -125,7 +125,7 @@ L1:
 
 
     Public Sub Prepare_Deleted_Tasks(ByVal syncdate As Date2)
-        On Error Resume Next
+        On Error GoTo L1
         Dim myitem As Object
 
         Dim MyFolder As Object
@@ -171,10 +171,17 @@ L1:
         End If
         myitem = Nothing
         MyFolder = Nothing
+L0:
+        Exit Sub
+L1:
+        Call Error_Log("Error: " & Err.Description & "; " & Err.Number)
+        isConnected = False
+        On Error Resume Next
+        Resume L0
     End Sub
 
     Public Sub Prepare_Modified_Tasks(ByVal syncdate As Date2)
-        On Error Resume Next
+        On Error GoTo L1
 
         Dim myitem As Object
         Dim MyFolder As Object
@@ -228,6 +235,13 @@ L1:
         End If
         myitem = Nothing
         MyFolder = Nothing
+L0:
+        Exit Sub
+L1:
+        Call Error_Log("Error: " & Err.Description & "; " & Err.Number)
+        isConnected = False
+        On Error Resume Next
+        Resume L0
     End Sub
 
     ''' <summary>
