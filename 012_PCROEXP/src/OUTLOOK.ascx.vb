@@ -124,6 +124,8 @@ Partial Public Class OUTLOOK
             End If
         Catch
             MsgBox("ERROR: " + Err.Description)
+            isConnected = False
+            Exit Sub
         End Try
 
         For Each Item In Items
