@@ -326,6 +326,7 @@ Partial Public Class OUTLOOK
 
             If Not syncObj.IsTokenValid(token) Then
                 MsgBox("Authorization is required to sync contacts!")
+                Return False
             Else
                 syncObj.SetAuthToken(token)
             End If
@@ -338,8 +339,8 @@ Partial Public Class OUTLOOK
             End If
             syncObj.SyncContacts(groupLink, minDate, rollupCode, selectedRollup)
             MsgBox("Sync Complete", MsgBoxStyle.OkOnly, "PCRecruiter")
-        Catch
-            MsgBox("Sync Complete", MsgBoxStyle.OkOnly, "PCRecruiter")
+        Catch ex As Exception
+            MsgBox("Contact sync failed: " & ex.Message, MsgBoxStyle.Exclamation, "PCRecruiter")
         End Try
         Return False
     End Function
@@ -367,8 +368,8 @@ Partial Public Class OUTLOOK
 
             syncObj.SyncEvents(calendarLink, minDate, timezone, location, description)
             MsgBox("Sync Complete", MsgBoxStyle.OkOnly, "PCRecruiter")
-        Catch
-            MsgBox("Sync Complete", MsgBoxStyle.OkOnly, "PCRecruiter")
+        Catch ex As Exception
+            MsgBox("Calendar sync failed: " & ex.Message, MsgBoxStyle.Exclamation, "PCRecruiter")
         End Try
         Return False
 
