@@ -115,9 +115,9 @@ Module Timesheets1
             If Len(tmpcity) = 0 Then
                 tmpcity = "(City)"
             End If
-            ' A state that is empty or longer than two characters is replaced before Check_State
-            ' runs, so only two-character codes reach it here.
-            If Len(tmpstate) = 0 Or Len(tmpstate) > 2 Then
+            ' A state that Check_State cannot convert to a code is replaced with CA before the
+            ' request is built.
+            If Len(Check_State(tmpstate)) = 0 Then
                 tmpstate = "CA"
             End If
             If Len(tmpzip) = 0 Then
@@ -169,7 +169,7 @@ Module Timesheets1
             If Len(tmpcity) = 0 Then
                 tmpcity = "(City)"
             End If
-            If Len(tmpstate) = 0 Or Len(tmpstate) > 2 Then
+            If Len(Check_State(tmpstate)) = 0 Then
                 tmpstate = "CA"
             End If
             If Len(tmpzipcode) = 0 Then
@@ -177,7 +177,7 @@ Module Timesheets1
             End If
 
             ' This add uses stopOnError, unlike the other requests in this module.
-            requestXML = "<?xml version=""1.0""?><?qbxml version=""2.0""?><QBXML><QBXMLMsgsRq onError = ""stopOnError""><VendorAddRq requestID=""1""><VendorAdd><Name>" & HtmlEncode(vendor) & "</Name><IsActive>1</IsActive><CompanyName>" & HtmlEncode(vendor) & "</CompanyName><Salutation>Mr</Salutation><FirstName>" & HtmlEncode(ParseXML("FirstName", pcrxmldata, "", "")) & "</FirstName><LastName>" & HtmlEncode(ParseXML("LastName", pcrxmldata, "", "")) & "</LastName><VendorAddress><Addr1>" & HtmlEncode(tmpaddress) & "</Addr1><Addr2></Addr2><City>" & HtmlEncode(tmpcity) & "</City><State>" & HtmlEncode(tmpstate) & "</State><PostalCode>" & HtmlEncode(tmpzipcode) & "</PostalCode><Country>USA</Country></VendorAddress><Phone></Phone><AltPhone></AltPhone><Fax></Fax><Email>" & HtmlEncode(ParseXML("EMAIL", pcrxmldata, "", "")) & "</Email><Contact></Contact><NameOnCheck>" & HtmlEncode(QBnameoncheck) & "</NameOnCheck><AccountNumber></AccountNumber><VendorTypeRef><FullName>Consultant</FullName></VendorTypeRef><TermsRef><FullName>Due on receipt</FullName></TermsRef><CreditLimit></CreditLimit></VendorAdd></VendorAddRq></QBXMLMsgsRq></QBXML>"
+            requestXML = "<?xml version=""1.0""?><?qbxml version=""2.0""?><QBXML><QBXMLMsgsRq onError = ""stopOnError""><VendorAddRq requestID=""1""><VendorAdd><Name>" & HtmlEncode(vendor) & "</Name><IsActive>1</IsActive><CompanyName>" & HtmlEncode(vendor) & "</CompanyName><Salutation>Mr</Salutation><FirstName>" & HtmlEncode(ParseXML("FirstName", pcrxmldata, "", "")) & "</FirstName><LastName>" & HtmlEncode(ParseXML("LastName", pcrxmldata, "", "")) & "</LastName><VendorAddress><Addr1>" & HtmlEncode(tmpaddress) & "</Addr1><Addr2></Addr2><City>" & HtmlEncode(tmpcity) & "</City><State>" & HtmlEncode(Check_State(tmpstate)) & "</State><PostalCode>" & HtmlEncode(tmpzipcode) & "</PostalCode><Country>USA</Country></VendorAddress><Phone></Phone><AltPhone></AltPhone><Fax></Fax><Email>" & HtmlEncode(ParseXML("EMAIL", pcrxmldata, "", "")) & "</Email><Contact></Contact><NameOnCheck>" & HtmlEncode(QBnameoncheck) & "</NameOnCheck><AccountNumber></AccountNumber><VendorTypeRef><FullName>Consultant</FullName></VendorTypeRef><TermsRef><FullName>Due on receipt</FullName></TermsRef><CreditLimit></CreditLimit></VendorAdd></VendorAddRq></QBXMLMsgsRq></QBXML>"
             sout = "REQ: Sync_Vendor"
             Call Update_Status(sout, requestXML)
             respout = qbXMLRP.ProcessRequest(sessionid, requestXML)
@@ -633,17 +633,23 @@ ErrorHandler:
         Exit Function
     End Function
     ''' <summary>
-    ''' Compares only the CustomerRef that ParseXML returns from the response. Any error leaves the
+    ''' Compares each CustomerRef in the response. Any error leaves the
     ''' result False.
     ''' </summary>
     Function CheckForAssignment(ByVal assignment As String, ByVal xmldata As String) As Boolean
         Dim tstr, chkname As String
+        Dim pos As Integer
         On Error Resume Next
-        tstr = ParseXML("customerref", xmldata, "", "")
-        chkname = ParseXML("fullname", tstr, "", "")
-        If chkname = assignment Then
-            CheckForAssignment = True
-        End If
+        pos = InStr(1, xmldata, "<customerref", vbTextCompare)
+        Do While pos > 0
+            tstr = ParseXML("customerref", Mid(xmldata, pos), "", "")
+            chkname = ParseXML("fullname", tstr, "", "")
+            If chkname = assignment Then
+                CheckForAssignment = True
+                Exit Function
+            End If
+            pos = InStr(pos + 1, xmldata, "<customerref", vbTextCompare)
+        Loop
     End Function
     Function Create_Note(ByRef pcrxmldata As String, ByRef addlnote As String, ByVal sdate As Date) As String
         'Only place with note will be the timehsheet entires on timetrackingaddrq/modrq
