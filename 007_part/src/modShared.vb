@@ -99,6 +99,7 @@ Public Module modShared
             ' gives a zero-length array.
             ReDim buffer(flen - 1)
             myFile.Read(buffer, 0, flen)
+            myFile.Close()
             ' Decodes as code page 1252, unlike Read_File's binary mode.
             contents = BytesToString(buffer)
             Read_File_Shared = True
@@ -120,6 +121,7 @@ Public Module modShared
             flen = FileLen(filename)
             ReDim contents(flen - 1)
             myFile.Read(contents, 0, flen)
+            myFile.Close()
             Read_File_Shared = True
 
         Catch
@@ -372,14 +374,12 @@ fini:
         ' Val reads the leading digits and stops at the nul padding.
         CurrentCodePage = Val(cp)
         If CurrentCodePage = 0 Then CurrentCodePage = 28591         'hardcoded western
-        CurrentCodePage = 50220
 
         langid = New String(Chr(0), 50)
         i = GetLocaleInfo(GetThreadLocale, LOCALE_ILANGUAGE, langid, Len(langid))
         ' LOCALE_ILANGUAGE returns a hex string. Example: "0409" read as &h0409 is 1033.
         CurrentLangId = Convert.ToInt32(CDec("&h" & langid))
         If CurrentLangId = 0 Then CurrentLangId = 1033              'hardcoded english
-        CurrentLangId = 1041
     End Sub
 
 
@@ -390,6 +390,7 @@ fini:
         rtfbox = New Windows.Forms.RichTextBox
         rtfbox.Text = src
         TextToRTF = rtfbox.Rtf
+        rtfbox.Dispose()
     End Function
 
     Function RTFToText(ByVal src As String) As String
@@ -605,7 +606,7 @@ fini:
                 replIT(0).name = "amp;"
                 replIT(0).replacewith = "&"
                 replIT(1).name = "quot;"
-                replIT(1).replacewith = "\"""
+                replIT(1).replacewith = """"
                 replIT(2).name = "nbsp;"
                 replIT(2).replacewith = " "
                 replIT(3).name = "szlig;"
@@ -615,7 +616,7 @@ fini:
                 replIT(5).name = "#189;"
                 replIT(5).replacewith = "1/2"
                 replIT(6).name = "#163;"
-                replIT(6).replacewith = "<="
+                replIT(6).replacewith = ChrW(163)
                 replIT(7).name = "acute;"
                 replIT(7).replacewith = ""
                 replIT(8).name = "grave;"
@@ -629,7 +630,7 @@ fini:
                 replIT(12).name = "ring;"
                 replIT(12).replacewith = ""
                 replIT(13).name = "#9;"
-                replIT(13).replacewith = "\t"
+                replIT(13).replacewith = vbTab
             End If
 
             For nodeiter = 0 To Len(src) - 1
@@ -637,7 +638,7 @@ fini:
                 ' character is not a space.
                 If src(nodeiter) = "<"c Then
                     If (spstring < 1) Then
-                        If src(nodeiter + 1) <> " "c Then
+                        If nodeiter + 1 < Len(src) AndAlso src(nodeiter + 1) <> " "c Then
                             inpar += 1
                         End If
                     End If
@@ -731,7 +732,7 @@ fini:
                         ingen.Append(vbCrLf)
                     ElseIf (String.Compare(src, nodeiter + 1, "XMP", 0, 3, True) = 0) Then
                         ingen.Append(vbCrLf)
-                    ElseIf ((String.Compare(src, nodeiter + 1, "/H", 0, 2, True) = 0) AndAlso (src(nodeiter + 3) >= "0"c) AndAlso (src(nodeiter + 3) <= "9"c)) Then                ' kop 
+                    ElseIf ((String.Compare(src, nodeiter + 1, "/H", 0, 2, True) = 0) AndAlso (nodeiter + 3 < Len(src)) AndAlso (src(nodeiter + 3) >= "0"c) AndAlso (src(nodeiter + 3) <= "9"c)) Then                ' kop 
                         ingen.Append(vbCrLf)
                     End If
                 Else

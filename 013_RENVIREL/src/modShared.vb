@@ -170,6 +170,7 @@ Module modShared
             Dim fsize As Integer = FileLen(filename)
             Dim t(fsize - 1) As Byte
             fs.Read(t, 0, fsize)
+            fs.Close()
             contents = BytesToString(t)
             Return True
         Catch
@@ -182,6 +183,7 @@ Module modShared
             Dim fsize As Integer = FileLen(filename)
             ReDim contents(fsize - 1)
             fs.Read(contents, 0, fsize)
+            fs.Close()
             Return True
         Catch
             Return False
@@ -353,17 +355,16 @@ exitfunction:
         modShared.GetLocaleInfo(modShared.GetThreadLocale(), LOCALE_IDEFAULTANSICODEPAGE, t, Len(t))
         modShared.CurrentCodePage = Val(t)
         If modShared.CurrentCodePage = 0 Then modShared.CurrentCodePage = 28591
-        modShared.CurrentCodePage = 50220
         t = New String(vbNullChar, 50)
         modShared.GetLocaleInfo(modShared.GetThreadLocale(), LOCALE_ILANGUAGE, t, Len(t))
         modShared.CurrentLangId = CDec("&h" & t)
         If modShared.CurrentLangId = 0 Then modShared.CurrentLangId = &H409
-        modShared.CurrentLangId = &H411 'DEFAULT VALUE = japanese
     End Sub
     Public Function TextToRTF(ByVal src As String, Optional ByRef forcefont As String = "") As String
         Dim r As New System.Windows.Forms.RichTextBox
         r.Text = src
-        Return r.Rtf
+        TextToRTF = r.Rtf
+        r.Dispose()
 
     End Function
 
@@ -534,7 +535,7 @@ L0:
                 replacementstrings(0).name = "amp;"
                 replacementstrings(0).replace = "&"
                 replacementstrings(1).name = "quot;"
-                replacementstrings(1).replace = "\"""
+                replacementstrings(1).replace = """"
                 replacementstrings(2).name = "nbsp;"
                 replacementstrings(2).replace = " "
                 replacementstrings(3).name = "szlig;"
@@ -544,7 +545,7 @@ L0:
                 replacementstrings(5).name = "#189;"
                 replacementstrings(5).replace = "1/2"
                 replacementstrings(6).name = "#163;"
-                replacementstrings(6).replace = "<="
+                replacementstrings(6).replace = ChrW(163)
                 replacementstrings(7).name = "acute;"
                 replacementstrings(7).replace = ""
                 replacementstrings(8).name = "grave;"
@@ -558,14 +559,14 @@ L0:
                 replacementstrings(12).name = "ring;"
                 replacementstrings(12).replace = ""
                 replacementstrings(13).name = "#9;"
-                replacementstrings(13).replace = "\t"
+                replacementstrings(13).replace = vbTab
             End If
 
             For p As Integer = 0 To Len(src) - 1
                 If src(p) = "<"c Then
                     ' A "<" followed by a space does not start a tag, so the text after it is
                     ' kept, though the "<" itself is dropped.
-                    If ctitle < 1 AndAlso Not (src(p + 1) = " "c) Then
+                    If ctitle < 1 AndAlso p + 1 < Len(src) AndAlso Not (src(p + 1) = " "c) Then
                         cspace += 1
                     End If
                     If String.Compare(src, p + 1, "TITLE", 0, 5, True) = 0 Then
@@ -656,7 +657,7 @@ L0:
                         dst.Append(vbCrLf)
                     ElseIf String.Compare(src, p + 1, "XMP", 0, 3, True) = 0 Then
                         dst.Append(vbCrLf)
-                    ElseIf String.Compare(src, p + 1, "/H", 0, 2, True) = 0 AndAlso (src(p + 3) >= "0"c) AndAlso Not (src(p + 3) > "9"c) Then
+                    ElseIf String.Compare(src, p + 1, "/H", 0, 2, True) = 0 AndAlso p + 3 < Len(src) AndAlso (src(p + 3) >= "0"c) AndAlso Not (src(p + 3) > "9"c) Then
                         dst.Append(vbCrLf)
                     End If
                 ElseIf ctitle > 0 Then
