@@ -24,6 +24,14 @@ Public Class AddinTests
         Assert.Equal("dflt", SollaNix.SimpleXML.ParseXMLEx("missing", packet, "dflt"))
     End Sub
 
+    ' Entities become their characters; a body cut off after "<" or "</H" still strips.
+    <Fact>
+    Public Sub StripHTMLDecodesEntitiesAndToleratesACutOffTag()
+        Assert.Equal("say ""hi"" " & ChrW(163) & "5" & vbTab & "x", SollaNix.HTML.StripHTML("say &quot;hi&quot; &#163;5&#9;x"))
+        Assert.Equal("a ", SollaNix.HTML.StripHTML("a <"))
+        Assert.Equal("Title", SollaNix.HTML.StripHTML("Title</H"))
+    End Sub
+
     <Fact>
     Public Sub PhoneNumbersCompareDigitsOnly()
         Assert.True(SollaNix.PhoneNumbers.Compare("+1 (555) 010", "1555010"))

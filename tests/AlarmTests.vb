@@ -227,6 +227,11 @@ Public Class AlarmTests
     End Sub
 
     <Fact>
+    Public Sub DialOutKeepsAllElevenDigitsOfANumberWithALeadingOne()
+        Assert.StartsWith("915551234567,,,89|", Dialed("<TAPI2>9</TAPI2><TAPI5>3</TAPI5>", "1 (555) 123-4567 x89"))
+    End Sub
+
+    <Fact>
     Public Sub DialOutInInternationalFormat()
         Assert.EndsWith("|Ann|" & vbLf, Dialed("<TAPI6>1</TAPI6>", "(555) 123-4567"))
         Assert.StartsWith("+1 (555) 1234567|", Dialed("<TAPI6>1</TAPI6>", "(555) 123-4567"))

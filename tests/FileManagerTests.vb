@@ -112,6 +112,19 @@ Public Class SpellHelperTests
         Assert.Equal("<p>This is a <b><span style=""background-color:yellow"">sentense</b></span> with an <span style=""background-color:yellow"">eror</span> &amp; more.</p>" & vbCrLf, result)
     End Sub
 
+    ' A style block, an attribute holding an entity and a literal [A] in the text come back as sent.
+    <Fact>
+    Public Sub SpellCheckLeavesStyleBlocksAndTagAttributesAlone()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "pcrdoctmp")
+        Directory.CreateDirectory(folder)
+        Dim doc As String = Path.Combine(folder, EncodeGuid(IdentityJet()) & ".doc")
+        Write_File(doc, "<style>.eror { color: red }</style><p title=""&quot;Note&quot;"">Press [A] for an eror.</p>", enumfilemode.unicodemode)
+        Assert.True(Run(doc).WaitForExit(60000))
+        Dim result As String = ""
+        Assert.True(Read_File(Replace(doc, ".doc", ".tmp"), result, enumfilemode.unicodemode))
+        Assert.Equal("<style>.eror { color: red }</style><p title=""&quot;Note&quot;"">Press [A] for an <span style=""background-color:yellow"">eror</span>.</p>" & vbCrLf, result)
+    End Sub
+
     <Fact>
     Public Sub ApiClipTurnsWordsTextIntoPlainText()
         ' The desktop's clipboard manager keeps what the helper copies after it exits.

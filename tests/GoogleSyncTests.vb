@@ -147,4 +147,11 @@ Public Class GoogleSyncTests
         Assert.Equal({"PCROEXP"}, boxes)
         Assert.DoesNotContain(server.Requests(), Function(q) q.Contains("gsync.exe"))
     End Sub
+
+    <Fact>
+    Public Sub SyncContactsWithAnUnknownTokenAsksForAuthorizationAndSyncsNothing()
+        Assert.Equal({"True"}, Sync("Sync_Contacts|||R1|R1|jo|42|" & server.Root & "|not-a-token"))
+        Assert.Equal({"PCROEXP"}, boxes)
+        Assert.DoesNotContain(server.Requests(), Function(q) q.Contains("gsync.exe"))
+    End Sub
 End Class

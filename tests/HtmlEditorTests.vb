@@ -147,6 +147,22 @@ Public Class HtmlEditorTests
         Assert.Contains("<html><body>Caf=E9=20at=205</body></html>", eml)
     End Sub
 
+    ' The Date header is the mail standard's, in English whatever the culture, and the closing
+    ' boundary is written once.
+    <Fact>
+    Public Sub SaveLocalWritesAStandardDateHeaderAndOneClosingBoundary()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
+        Try
+            Dim eml As String = SaveLocal("")
+            Assert.Matches("\r\nDate: (Mon|Tue|Wed|Thu|Fri|Sat|Sun), \d\d (Jan|Feb|Mar|Apr|May|Jun|Jul|Aug|Sep|Oct|Nov|Dec) \d{4} \d\d:\d\d:\d\d -0000\r\n", eml)
+            Dim boundary As String = Regex.Match(eml, "boundary=""([^""]+)""").Groups(1).Value
+            Assert.Single(Regex.Matches(eml, Regex.Escape("--" & boundary & "--")).Cast(Of Match)())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SaveLocalWithAttachmentsWritesMultipartMixed()
         Dim part As String = "Content-Type: application/octet-stream;" & vbCrLf & "Content-Disposition: attachment; filename=""cv.txt""" & vbCrLf & vbCrLf & "Q1Y=" & vbCrLf & vbCrLf

@@ -102,6 +102,15 @@ Public Class OutlookHostTests
         Assert.Equal(Soap("Logon").Length - 1, Soap("Logoff").Length)
     End Sub
 
+    ' A connection whose user is changed in the options logs the old user's sessions off first.
+    <Fact>
+    Public Sub ChangingTheConnectionsUserLogsTheOldSessionsOff()
+        server.AddUser("DB=TESTDB&USER=other&PASSWORD=secret")
+        Host({"TESTDB tester secret"}, "Toolbar_Config", "answer frmConfiguration tbUser=other btnClose", "wait 3")
+        Assert.Equal(2, Soap("Logoff").Count(Function(s) s.Contains("<UserName>tester</UserName>")))
+        Assert.Contains(Soap("Logon"), Function(s) s.Contains("<UserName>other</UserName>"))
+    End Sub
+
     <Fact>
     Public Sub TwoFactorLogonAsksForTheCode()
         server.AddUser("DB=TESTDB&USER=coder&PASSWORD=pw&TWOFACTOR=424242")
@@ -109,6 +118,15 @@ Public Class OutlookHostTests
         Assert.Contains("frm2fa ""Two-Factor Verification""", r("started"))
         Assert.Contains("<TwoFactorCode>424242</TwoFactorCode>", Soap("Logon").Last())
         Assert.EndsWith("Logout button, database TESTDB", r("Toolbar_Logout"))
+    End Sub
+
+    ' After a password that failed too, closing the prompt cancels the logon: the prompt shown again
+    ' starts with its flags reset, so the close is not taken for a logon that asks once more.
+    <Fact>
+    Public Sub ClosingThePasswordPromptAfterAFailedTryCancelsTheLogon()
+        Dim r = Host({"TESTDB tester wrong"}, "answer frmPassword tbPass=bad btnLogon", "wait 2", "answer frmPassword", "wait 2")
+        Assert.Contains("frmPassword", r("started"))
+        Assert.DoesNotContain("frmPassword", r("Quit"))
     End Sub
 
     <Fact>

@@ -70,6 +70,16 @@ Public Class QuickBooksTests
     End Sub
 
     <Fact>
+    Public Sub PushingASecondJobsTimesheetAgainAddsNothing()
+        Dim dayShift As String = Timesheet("Fir").Replace("<ASSIGNMENT>Night shift</ASSIGNMENT><ASSIGNMENTID>77</ASSIGNMENTID>", "<ASSIGNMENT>Day shift</ASSIGNMENT><ASSIGNMENTID>78</ASSIGNMENTID>")
+        Send("InitTimesheets", Timesheet("Fir"))
+        Send("InitTimesheets", dayShift)
+        Send("InitTimesheets", dayShift)
+        Assert.Equal(4, Entries("Fir Ltd:Night shift (77)").Count)
+        Assert.Equal(4, Entries("Fir Ltd:Day shift (78)").Count)
+    End Sub
+
+    <Fact>
     Public Sub AVendorsTimeIsBookedToTheVendorWithoutPayroll()
         Send("InitTimesheets", Timesheet("Elm", "<qbvendor>Elm Contracting</qbvendor>"))
         Assert.Empty(Company("EmployeeRet[LastName='Elm']"))
