@@ -202,11 +202,9 @@ Partial Public Class RTF4
     Const HWND_NOTOPMOST = -2
     Const SWP_NOZORDER = &H4
     ''' <summary>
-    ''' Holds decimal 20 (&amp;H14). As a SetWindowPos flag it sets the same bits as SWP_NOZORDER +
-    ''' SWP_NOACTIVATE. In the margin code it is the twips-per-point factor: 72 pt * 20 = 1440
-    ''' twips.
+    ''' The margin code's factor: 72 pt * 20 = 1440 twips.
     ''' </summary>
-    Const SWP_DRAWFRAME = 20
+    Const TWIPS_PER_POINT = 20
     Const SWP_HIDEWINDOW = &H80
     Const SWP_NOACTIVATE = &H10
     Const SWP_SHOWWINDOW = &H40
@@ -524,10 +522,10 @@ ErrHandler2:
         helper.currentview = CInt(docwindow.view.type)
         ' Word margins are in points and the PageSet dialog works in twips. Multiply by 20 going
         ' out and divide coming back, so 72 pt becomes 1440 twips and then 72 pt again.
-        helper.currentmarginleft = CInt(oworddoc.PageSetup.LeftMargin * SWP_DRAWFRAME)
-        helper.currentmarginright = CInt(oworddoc.PageSetup.RightMargin * SWP_DRAWFRAME)
-        helper.currentmargintop = CInt(oworddoc.PageSetup.TopMargin * SWP_DRAWFRAME)
-        helper.currentmarginbottom = CInt(oworddoc.PageSetup.BottomMargin * SWP_DRAWFRAME)
+        helper.currentmarginleft = CInt(oworddoc.PageSetup.LeftMargin * TWIPS_PER_POINT)
+        helper.currentmarginright = CInt(oworddoc.PageSetup.RightMargin * TWIPS_PER_POINT)
+        helper.currentmargintop = CInt(oworddoc.PageSetup.TopMargin * TWIPS_PER_POINT)
+        helper.currentmarginbottom = CInt(oworddoc.PageSetup.BottomMargin * TWIPS_PER_POINT)
 
         Dim tempform As New PageSet
         tempform.opener = Me
@@ -536,10 +534,10 @@ ErrHandler2:
 
         If helper.cancelled = False Then
             Cursor.Current = Cursors.WaitCursor
-            oworddoc.PageSetup.LeftMargin = helper.currentmarginleft / SWP_DRAWFRAME
-            oworddoc.PageSetup.RightMargin = helper.currentmarginright / SWP_DRAWFRAME
-            oworddoc.PageSetup.TopMargin = helper.currentmargintop / SWP_DRAWFRAME
-            oworddoc.PageSetup.BottomMargin = helper.currentmarginbottom / SWP_DRAWFRAME
+            oworddoc.PageSetup.LeftMargin = helper.currentmarginleft / TWIPS_PER_POINT
+            oworddoc.PageSetup.RightMargin = helper.currentmarginright / TWIPS_PER_POINT
+            oworddoc.PageSetup.TopMargin = helper.currentmargintop / TWIPS_PER_POINT
+            oworddoc.PageSetup.BottomMargin = helper.currentmarginbottom / TWIPS_PER_POINT
             docwindow.view.type = Val(helper.currentview)
             Init_Command_Bars(True)
         End If
@@ -1596,9 +1594,9 @@ Try_Again:
             ' Embeds Word's top-level window in Picture2. It is placed at 50x50 here and sized to
             ' the panel by Resize_All below.
             SetParent(wordhwnd, CInt(Picture2.Handle))
-            SetWindowPos(wordhwnd, HWND_NOTOPMOST, 0, 0, 50, 50, SWP_DRAWFRAME)
+            SetWindowPos(wordhwnd, HWND_NOTOPMOST, 0, 0, 50, 50, SWP_NOZORDER Or SWP_NOACTIVATE)
             Call Set_Window_Style()
-            SetWindowPos(wordhwnd, HWND_NOTOPMOST, 0, 0, 50, 50, SWP_DRAWFRAME)
+            SetWindowPos(wordhwnd, HWND_NOTOPMOST, 0, 0, 50, 50, SWP_NOZORDER Or SWP_NOACTIVATE)
             ' Word is made visible only after it is re-parented and its frame is stripped.
             owordapp.Visible = True
 
@@ -1761,10 +1759,10 @@ Try_Again:
         helper.defaultmargintop = CInt(GetSetting("PCRecruiter", "Settings", "MarginTop", "1440"))
         helper.defaultmarginbottom = CInt(GetSetting("PCRecruiter", "Settings", "MarginBottom", "1440"))
 
-        oworddoc.PageSetup.LeftMargin = helper.defaultmarginleft / SWP_DRAWFRAME
-        oworddoc.PageSetup.RightMargin = helper.defaultmarginright / SWP_DRAWFRAME
-        oworddoc.PageSetup.TopMargin = helper.defaultmargintop / SWP_DRAWFRAME
-        oworddoc.PageSetup.BottomMargin = helper.defaultmarginbottom / SWP_DRAWFRAME
+        oworddoc.PageSetup.LeftMargin = helper.defaultmarginleft / TWIPS_PER_POINT
+        oworddoc.PageSetup.RightMargin = helper.defaultmarginright / TWIPS_PER_POINT
+        oworddoc.PageSetup.TopMargin = helper.defaultmargintop / TWIPS_PER_POINT
+        oworddoc.PageSetup.BottomMargin = helper.defaultmarginbottom / TWIPS_PER_POINT
 
     End Sub
     '

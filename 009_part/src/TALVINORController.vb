@@ -448,7 +448,7 @@ Public Class TALVINORController
             ' values, not packed, so the helper must read them that way. Posting does not wait for
             ' the helper, so resizing never blocks on it.
             If targethwnd <> Nothing Then
-                WindowManipulation.PostMessage(targethwnd, 5, Me.Width, Me.Height)
+                WindowManipulation.PostMessage(targethwnd, WindowManipulation.WM_SIZE, Me.Width, Me.Height)
             End If
         Catch
             Error_Log("Error Sample_Resize(): " & Err.Description)
@@ -975,7 +975,7 @@ Public Class TALVINORController
         ' cleared to Zero by a failed SetNotifyHandle, Zero is what gets sent.
         SetNotifyHandle(m_notifyhandle)
         If targethwnd <> Nothing Then
-            WindowManipulation.PostMessage(targethwnd, 5, Me.Width, Me.Height)
+            WindowManipulation.PostMessage(targethwnd, WindowManipulation.WM_SIZE, Me.Width, Me.Height)
         End If
     End Function
 
