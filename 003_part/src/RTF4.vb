@@ -222,6 +222,7 @@ Partial Public Class RTF4
     Const WS_DLGFRAME = &H400000
     Const WS_THICKFRAME = &H40000
     Const WS_MAXIMIZEBOX = &H10000
+    Const FTA_OPENISSAFE = &H10000
     Const WS_MINIMIZEBOX = &H20000
     Const WS_SYSMENU = &H80000
     Const MF_BYPOSITION = &H400
@@ -831,9 +832,9 @@ ErrHandler2:
         On Error Resume Next
         ' These registry writes may fail, for example without write access. On Error Resume Next
         ' lets initialization continue.
-        SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document.8", "EditFlags", WS_MAXIMIZEBOX)
+        SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document.8", "EditFlags", FTA_OPENISSAFE)
         SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document.8", "BrowserFlags", 0)
-        SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document", "EditFlags", WS_MAXIMIZEBOX)
+        SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document", "EditFlags", FTA_OPENISSAFE)
         SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document", "BrowserFlags", 0)
         '
         helper.defaultmarginleft = CInt(GetSetting("PCRecruiter", "Settings", "MarginLeft", "1440"))
@@ -1686,7 +1687,7 @@ Try_Again:
     Sub Init_Command_Bars(Optional clearall As Boolean = False)
         On Error Resume Next
         Dim cmdcaptions As String
-        Dim aardvark() As String
+        Dim toolbarNames() As String
         Dim j As Integer
         Dim x As Integer
 
@@ -1711,12 +1712,12 @@ Try_Again:
         End If
 
         If Len(cmdcaptions) > 5 Then
-            aardvark = Split(cmdcaptions, "|")
-            For j = 0 To UBound(aardvark)
-                If LCase(aardvark(j)) = "ribbon" Then
+            toolbarNames = Split(cmdcaptions, "|")
+            For j = 0 To UBound(toolbarNames)
+                If LCase(toolbarNames(j)) = "ribbon" Then
                     turnonribbon = True
                 Else
-                    If wordversion < 12 Then owordapp.CommandBars(aardvark(j)).Visible = True
+                    If wordversion < 12 Then owordapp.CommandBars(toolbarNames(j)).Visible = True
                 End If
                 If wordversion < 12 Then DoEvents()
             Next j
