@@ -832,10 +832,10 @@ ErrHandler2:
         On Error Resume Next
         ' These registry writes may fail, for example without write access. On Error Resume Next
         ' lets initialization continue.
-        SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document.8", "EditFlags", FTA_OPENISSAFE)
-        SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document.8", "BrowserFlags", 0)
-        SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document", "EditFlags", FTA_OPENISSAFE)
-        SetKeyValueLong(&H80000002, "SOFTWARE\Classes\Word.Document", "BrowserFlags", 0)
+        SetKeyValueLong(HKEY_LOCAL_MACHINE, "SOFTWARE\Classes\Word.Document.8", "EditFlags", FTA_OPENISSAFE)
+        SetKeyValueLong(HKEY_LOCAL_MACHINE, "SOFTWARE\Classes\Word.Document.8", "BrowserFlags", 0)
+        SetKeyValueLong(HKEY_LOCAL_MACHINE, "SOFTWARE\Classes\Word.Document", "EditFlags", FTA_OPENISSAFE)
+        SetKeyValueLong(HKEY_LOCAL_MACHINE, "SOFTWARE\Classes\Word.Document", "BrowserFlags", 0)
         '
         helper.defaultmarginleft = CInt(GetSetting("PCRecruiter", "Settings", "MarginLeft", "1440"))
         helper.defaultmarginright = CInt(GetSetting("PCRecruiter", "Settings", "MarginRight", "1440"))
@@ -1631,11 +1631,11 @@ Try_Again:
             If owordapp.windowstate <> 0 Then
                 owordapp.windowstate = 0
             End If
-            ' &H15 = NOSIZE + NOZORDER + NOACTIVATE, so this call only moves the window to (1,0).
-            Call SetWindowPos(wordhwnd, HWND_NOTOPMOST, 1, 0, 0, 0, &H15)
-            ' &H16 = NOMOVE + NOZORDER + NOACTIVATE, so this call only sizes the window to the
+            ' This call only moves the window to (1,0).
+            Call SetWindowPos(wordhwnd, HWND_NOTOPMOST, 1, 0, 0, 0, SWP_NOSIZE Or SWP_NOZORDER Or SWP_NOACTIVATE)
+            ' This call only sizes the window to the
             ' panel, 2 px narrower than Picture2.
-            Call SetWindowPos(wordhwnd, HWND_NOTOPMOST, 0, 0, Picture2.Width - 2, Picture2.Height, &H16)
+            Call SetWindowPos(wordhwnd, HWND_NOTOPMOST, 0, 0, Picture2.Width - 2, Picture2.Height, SWP_NOMOVE Or SWP_NOZORDER Or SWP_NOACTIVATE)
         End If
 
     End Sub
@@ -1838,7 +1838,7 @@ Try_Again:
                 Return Me.Brush()
             Case "SETLANGUAGE"
                 ' The controller passes the language XML on as base64 of UTF-8.
-                helper.languagexml = UTF8ToUTF16(DecodeBase64(tempobj.data_arg1), 65001)
+                helper.languagexml = UTF8ToUTF16(DecodeBase64(tempobj.data_arg1), CP_UTF8)
                 SetLanguage(helper.languagexml)
         End Select
 
