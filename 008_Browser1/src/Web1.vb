@@ -107,7 +107,7 @@ Public Class Web1
         End If
         ' Posted even when sender is not a WebBrowser, so the host always hears of completion.
         If NotifyHandle <> 0 Then
-            PostMessage(NotifyHandle, WM_USER, 0, 2048)
+            PostMessage(NotifyHandle, WM_USER, 0, eEVENT_PROCESSING.eEVENT_DOCUMENTCOMPLETED)
         End If
     End Sub
     Private Sub SetupDragDropDetection(br As WebBrowser, dragElements As List(Of HtmlElement), ev1 As HtmlElementEventHandler, ev2 As HtmlElementEventHandler, ev3 As HtmlElementEventHandler)
@@ -205,7 +205,7 @@ Public Class Web1
     Private Sub WebBrowser1_DocumentTitleChanged(sender As Object, e As EventArgs) Handles WebBrowser1.DocumentTitleChanged
         Try
             If NotifyHandle <> 0 Then
-                PostMessage(NotifyHandle, WM_USER, 0, 4096)
+                PostMessage(NotifyHandle, WM_USER, 0, eEVENT_PROCESSING.eEVENT_DOCUMENTTITLECHANGED)
             End If
         Catch
         End Try
@@ -253,7 +253,7 @@ Public Class Web1
             MsgBox(Err.Description)
         End Try
         If NotifyHandle <> 0 Then
-            PostMessage(NotifyHandle, WM_USER, 0, WM_USER)
+            PostMessage(NotifyHandle, WM_USER, 0, eEVENT_PROCESSING.eEVENT_NAVIGATED)
         End If
     End Sub
     Private Sub WebBrowser1_DragOver(sender As Object, e As HtmlElementEventArgs)
@@ -263,7 +263,7 @@ Public Class Web1
             ' Stops the event reaching parent elements, so one drag-over posts one message.
             e.BubbleEvent = False
             If NotifyHandle <> IntPtr.Zero Then
-                PostMessage(NotifyHandle, WM_USER, 0, 8192)
+                PostMessage(NotifyHandle, WM_USER, 0, eEVENT_PROCESSING.eEVENT_DRAGENTER)
             End If
         End If
     End Sub

@@ -831,13 +831,13 @@ Module Extensions
                         ' The lParam value selects the event; unknown values are ignored. Handler
                         ' exceptions are logged and do not escape WndProc.
                         Select Case m.LParam.ToInt32
-                            Case 2048
+                            Case WebControlConsts.eEVENT_PROCESSING.eEVENT_DOCUMENTCOMPLETED
                                 parent_event.Raise_OnDocumentCompleted()
-                            Case 4096
+                            Case WebControlConsts.eEVENT_PROCESSING.eEVENT_DOCUMENTTITLECHANGED
                                 parent_event.Raise_OnDocumentTitleChanged()
-                            Case 1024
+                            Case WebControlConsts.eEVENT_PROCESSING.eEVENT_NAVIGATED
                                 parent_event.Raise_OnNavigated()
-                            Case 8192
+                            Case WebControlConsts.eEVENT_PROCESSING.eEVENT_DRAGENTER
                                 parent_event.Raise_OnDragEnter()
                         End Select
                     Catch
