@@ -108,7 +108,7 @@ SkipTest:
             ' For an empty title, the main window is looked up once and cached in App_HWND. A
             ' failed lookup leaves -1, so the next call searches again.
             If Len(title) = 0 Then
-                If CType(App_HWND, IntPtr) = INVALID_HANDLE_VALUE Then
+                If App_HWND = INVALID_HANDLE_VALUE Then
 
                     title = "*Microsoft Outlook*"
                     App_HWND = FindWindowWild(title, True)

@@ -77,10 +77,10 @@ Friend Class frmPCRecruiter
     End Sub
     Private WithEvents watcher As FileSystemWatcher
     ''' <summary>
-    ''' Handles Created only, despite the name, so rewriting an existing "notify" file raises
+    ''' Handles Created only, so rewriting an existing "notify" file raises
     ''' nothing; the filter has no wildcard and matches only that exact file name.
     ''' </summary>
-    Private Sub watcher_Changed(ByVal sender As Object, ByVal e As FileSystemEventArgs) Handles watcher.Created
+    Private Sub watcher_Created(ByVal sender As Object, ByVal e As FileSystemEventArgs) Handles watcher.Created
         Try
             Dim vc As String = TALVINORForm.WebBrowser1.WebCommand(WebControlConsts.eFRAMES_PROCESSING.ProcessingInstruction, "", "")
             ' An empty instruction falls back to a default title before the "~" marker is added.
@@ -146,7 +146,7 @@ Friend Class frmPCRecruiter
         If Running Then Exit Sub
         Running = True
         Try
-            ' Only processing instructions ending in "~" are notifications; watcher_Changed
+            ' Only processing instructions ending in "~" are notifications; watcher_Created
             ' appends that marker, so other title changes return here without processing.
             If Extensions.Right(TALVINORForm.WebBrowser1.WebCommand(WebControlConsts.eFRAMES_PROCESSING.ProcessingInstruction, "", ""), 1) <> "~" Then
                 Exit Sub
