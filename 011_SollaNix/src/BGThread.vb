@@ -1148,10 +1148,9 @@ Module BGThread
         ''' </summary>
         Public syncnow_connection_offset As Integer = -1
         Private _syncnow_connection_offset As Integer = -1
-        ''' <summary>
-        ''' Also used as an item count: status updates come every 10 items.
-        ''' </summary>
         Private Const SYNC_INTERVAL_MINUTES As Integer = 10
+        Private Const FIRST_SYNC_DELAY_SECONDS As Integer = 10
+        Private Const STATUS_EVERY_N_ITEMS As Integer = 10
 
         ''' <summary>
         ''' IMPORT means Outlook to PCRecruiter and EXPORT means PCRecruiter to Outlook, matching
@@ -1165,14 +1164,13 @@ Module BGThread
         End Enum
 
         Public Sub Sync()
-            ' dt adds SYNC_INTERVAL_MINUTES as seconds, so the first sync is due 10 seconds after
-            ' start. Later runs are 10 minutes apart.
+            ' The first sync is due 10 seconds after start. Later runs are 10 minutes apart.
             Try
                 'Get a thread status watch started
                 sr = BGStatusWindow.Add_Status_Watch("Calendar Sync", True, Nothing)
 
                 'Set the first sync time
-                Dim dt As Date = DateAdd(DateInterval.Second, SYNC_INTERVAL_MINUTES, Now)
+                Dim dt As Date = DateAdd(DateInterval.Second, FIRST_SYNC_DELAY_SECONDS, Now)
 
                 'Loop until the app is terminating, set proper status
                 While Not isTerminating
@@ -1456,9 +1454,7 @@ Module BGThread
 
                         'Another, and check for termination
                         f += 1
-                        ' SYNC_INTERVAL_MINUTES serves as an item count here, so status updates
-                        ' every 10 items.
-                        If f Mod SYNC_INTERVAL_MINUTES = 0 Then sr.status = "Preparing Deleted Items (" & f & " of " & count & ")..."
+                        If f Mod STATUS_EVERY_N_ITEMS = 0 Then sr.status = "Preparing Deleted Items (" & f & " of " & count & ")..."
                         Sleep(SLEEP_THROTTLE_PER_ITEM)
                         item = items.GetNext
                     Loop
@@ -1670,7 +1666,7 @@ continue_loop_block:
 
                         'Check for termination
                         f += 1
-                        If f Mod SYNC_INTERVAL_MINUTES = 0 Then sr.status = "Preparing New/Modified Items (" & f & " of " & count & ")..."
+                        If f Mod STATUS_EVERY_N_ITEMS = 0 Then sr.status = "Preparing New/Modified Items (" & f & " of " & count & ")..."
                         Sleep(SLEEP_THROTTLE_PER_ITEM)
                         item = items.GetNext
                     Loop
@@ -1776,7 +1772,7 @@ continue_loop_block:
                             Sleep(1)
                         End If
 
-                        If itemNo = 1 OrElse itemNo Mod SYNC_INTERVAL_MINUTES = 0 Then sr.status = "Applying Deleted Items (" & deletes & ")..."
+                        If itemNo = 1 OrElse itemNo Mod STATUS_EVERY_N_ITEMS = 0 Then sr.status = "Applying Deleted Items (" & deletes & ")..."
                     Loop
 
                     'Release com wrapper
@@ -1903,7 +1899,7 @@ continue_loop_block:
                             Sleep(1)
                         End If
 
-                        If itemNo = 1 OrElse itemNo Mod SYNC_INTERVAL_MINUTES = 0 Then sr.status = "Applying New/Modified Items (" & tally & ")..."
+                        If itemNo = 1 OrElse itemNo Mod STATUS_EVERY_N_ITEMS = 0 Then sr.status = "Applying New/Modified Items (" & tally & ")..."
                     Loop
 
                     'Release com wrapper
