@@ -104,7 +104,7 @@ Public Class SpellHelperTests
     Public Sub SpellCheckMarksTheMisspelledWordsInTheTmpFile()
         Dim folder As String = Path.Combine(Path.GetTempPath(), "pcrdoctmp")
         Directory.CreateDirectory(folder)
-        Dim doc As String = Path.Combine(folder, EncodeGuid(IdentityJet()) & ".doc")
+        Dim doc As String = Path.Combine(folder, EncodeGuid(GUIDGen()) & ".doc")
         Write_File(doc, "<p>This is a <b>sentense</b> with an eror &amp; more.</p>", enumfilemode.unicodemode)
         Assert.True(Run(doc).WaitForExit(60000))
         Dim result As String = ""
@@ -117,7 +117,7 @@ Public Class SpellHelperTests
     Public Sub SpellCheckLeavesStyleBlocksAndTagAttributesAlone()
         Dim folder As String = Path.Combine(Path.GetTempPath(), "pcrdoctmp")
         Directory.CreateDirectory(folder)
-        Dim doc As String = Path.Combine(folder, EncodeGuid(IdentityJet()) & ".doc")
+        Dim doc As String = Path.Combine(folder, EncodeGuid(GUIDGen()) & ".doc")
         Write_File(doc, "<style>.eror { color: red }</style><p title=""&quot;Note&quot;"">Press [A] for an eror.</p>", enumfilemode.unicodemode)
         Assert.True(Run(doc).WaitForExit(60000))
         Dim result As String = ""

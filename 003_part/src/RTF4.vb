@@ -474,7 +474,7 @@ ErrHandler:
             ' Expire_Temp_Files removes it after 90 minutes.
             ' The path goes to another program, so it is built with this system's separator.
             Dim pcrdoctmp As String = IO.Path.Combine(GetTempDir(), "pcrdoctmp")
-            Dim pcrdoc As String = IO.Path.Combine(pcrdoctmp, EncodeGuid(IdentityJet()) & ".rtf")
+            Dim pcrdoc As String = IO.Path.Combine(pcrdoctmp, EncodeGuid(GUIDGen()) & ".rtf")
             MkDir(pcrdoctmp)
             RichTextBox1.SaveFile(pcrdoc)
             Shell("xdg-open """ & pcrdoc & """", AppWinStyle.NormalFocus)
@@ -954,7 +954,7 @@ ErrHandler2:
             Timer1.Enabled = False
 
             MkDir(GetTempDir() & "\~pcrtemp\")
-            tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(IdentityJet()) & ".doc"
+            tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(GUIDGen()) & ".doc"
             oworddoc.saved = True
             oworddoc.SaveFormat = 6
             ' Format 6 is Word's RTF format, so the file holds RTF despite the .doc name. Saved =
@@ -987,7 +987,7 @@ ErrHandler2:
             '
             temp = ""
             Timer1.Enabled = False
-            tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(IdentityJet()) & ".doc"
+            tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(GUIDGen()) & ".doc"
             oworddoc.saved = True
             oworddoc.SaveFormat = 6
             oworddoc.SaveAs(tempdoc, 6)
@@ -1019,7 +1019,7 @@ ErrHandler2:
 
         If WordInstalled = True Then
             Timer1.Enabled = False
-            tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(IdentityJet()) & ".doc"
+            tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(GUIDGen()) & ".doc"
             oworddoc.saved = True
             oworddoc.SaveAs(tempdoc, 6)
             Read_File_Shared(tempdoc, cont)
@@ -1038,8 +1038,8 @@ ErrHandler2:
         On Error Resume Next
         ' The RichTextBox is always loaded first, so in RTF mode nothing more is needed.
         RichTextBox1.Rtf = New_TextRTF
-        tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(IdentityJet()) & ".doc"
-        tempdoc2 = GetTempDir() & "\~pcrtemp\" & EncodeGuid(IdentityJet()) & "A.doc"
+        tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(GUIDGen()) & ".doc"
+        tempdoc2 = GetTempDir() & "\~pcrtemp\" & EncodeGuid(GUIDGen()) & "A.doc"
 
         ' wordoff = "Y" turns Word mode off for the rest of this control's life and hides the Word
         ' option.
@@ -1143,7 +1143,7 @@ SkipThisDir:
                 DoEvents()
             Loop
             '
-            tempfileheader = GetTempDir() & "\~pcrtemp\" & EncodeGuid(IdentityJet()) & "xx.doc"
+            tempfileheader = GetTempDir() & "\~pcrtemp\" & EncodeGuid(GUIDGen()) & "xx.doc"
             filenum = FreeFile()
             FileOpen(filenum, tempfileheader, OpenMode.Output, , OpenShare.Shared)
 
@@ -1214,8 +1214,8 @@ SkipThisDir:
         Dim aboutblank As String
 
 
-        tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(IdentityJet()) & ".doc"
-        aboutblank = GetTempDir() & "\~pcrtemp\" & EncodeGuid(IdentityJet()) & ".doc"
+        tempdoc = GetTempDir() & "\~pcrtemp\" & EncodeGuid(GUIDGen()) & ".doc"
+        aboutblank = GetTempDir() & "\~pcrtemp\" & EncodeGuid(GUIDGen()) & ".doc"
         Application.DoEvents()
         oworddoc.Save()
         Application.DoEvents()
@@ -1390,7 +1390,7 @@ NotThere:
     End Sub
     Function Get_About_Blank() As String
         On Error Resume Next
-        Get_About_Blank = EncodeGuid(IdentityJet()) & ".htm"
+        Get_About_Blank = EncodeGuid(GUIDGen()) & ".htm"
     End Function
 
     Sub Expire_Temp_Files()

@@ -129,7 +129,7 @@ Partial Public Class HTML1
             If My.Computer.FileSystem.DirectoryExists(tempparta) = False Then
                 MkDir(tempparta)
             End If
-            spellfile = tempparta & "\" & EncodeGuid(IdentityJet()) & ".doc"
+            spellfile = tempparta & "\" & EncodeGuid(GUIDGen()) & ".doc"
 
             ' The helper is expected to leave its corrected text beside the input under the same
             ' name with .tmp, for example "x.doc" becomes "x.tmp".

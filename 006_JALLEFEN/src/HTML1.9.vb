@@ -224,7 +224,7 @@ errhand:
     Function Get_About_Blank() As String
         'create a random file for us to use.
         Dim returnvalue As String
-        returnvalue = EncodeGuid(IdentityJet()) & ".htm"
+        returnvalue = EncodeGuid(GUIDGen()) & ".htm"
         Get_About_Blank = returnvalue
     End Function
 

@@ -850,8 +850,8 @@ notfound:
     Public Function Killspace(ByVal urlparam As String) As String
         Return HttpUtility.UrlEncode(urlparam)
     End Function
-    Public Function IdentityJet() As String
-        IdentityJet = "{" & Guid.NewGuid.ToString & "}"
+    Public Function GUIDGen() As String
+        GUIDGen = "{" & Guid.NewGuid.ToString & "}"
     End Function
     Public Function HtmlEncode(ByVal words As String) As String
         HtmlEncode = HttpUtility.HtmlEncode(words)
@@ -860,7 +860,7 @@ notfound:
         HtmlDecode = HttpUtility.HtmlDecode(words)
     End Function
     ''' <summary>
-    ''' Braces become square brackets, so the braced GUID from IdentityJet comes out in square
+    ''' Braces become square brackets, so the braced GUID from GUIDGen comes out in square
     ''' brackets.
     ''' </summary>
     Public Function EncodeGuid(ByVal g As String) As String

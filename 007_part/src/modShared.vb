@@ -983,8 +983,8 @@ fout:
         Killspace = HttpUtility.UrlEncode(urlparam)
     End Function
 
-    Function IdentityJet() As String
-        IdentityJet = "{" & Guid.NewGuid.ToString & "}"
+    Function GUIDGen() As String
+        GUIDGen = "{" & Guid.NewGuid.ToString & "}"
     End Function
 
     Function HtmlEncode(ByVal words As String) As String

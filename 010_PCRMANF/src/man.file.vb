@@ -79,7 +79,7 @@ Partial Public Class FILEM
 
         If Len(savename) = 0 Then
             initdir()
-            savename = Path.Combine(GetTempDir(), "~pcrtemp", EncodeGuid(IdentityJet) & "." & sExt)
+            savename = Path.Combine(GetTempDir(), "~pcrtemp", EncodeGuid(GUIDGen) & "." & sExt)
             tempfilelist.Add(savename, "")
         End If
         downloading = True

@@ -59,7 +59,7 @@ Partial Public Class OUTLOOK
                     ' The final True also defines PCRID as a folder field, which lets the
                     ' "[PCRID]" filters in Find and Restrict match it.
                     MyAppt.UserProperties.Add("PCRID", 1, True)
-                    MyAppt.UserProperties("PCRID").value = EncodeGUID(IdentityJet)
+                    MyAppt.UserProperties("PCRID").value = EncodeGUID(GUIDGen)
                     MyAppt.Save
                 Else
                     ispcrid = False

@@ -212,7 +212,7 @@ L1:
                 ' below.
                 If InStr(1, Get_Value(myitem.UserProperties("PCRID")), "[", CompareMethod.Text) = 0 And InStr(1, Get_Value(myitem.UserProperties("PCRID")), "]", CompareMethod.Text) = 0 Then
                     myitem.UserProperties.Add("PCRID", 1, True)
-                    myitem.UserProperties("PCRID").value = EncodeGUID(IdentityJet())
+                    myitem.UserProperties("PCRID").value = EncodeGUID(GUIDGen())
                     myitem.Save()
                 End If
 

@@ -858,7 +858,7 @@ usemissing:
         Return System.Web.HttpUtility.UrlEncode(urlparam)
     End Function
 
-    Public Function IdentityJet() As String
+    Public Function GUIDGen() As String
         Return "{" & Guid.NewGuid().ToString() & "}"
     End Function
 
