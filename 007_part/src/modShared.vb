@@ -580,23 +580,23 @@ fini:
 
 
     ''' <summary>
-    ''' Converts HTML to plain text in one pass. inpar counts open tags and spstring counts the
+    ''' Converts HTML to plain text in one pass. InTag counts open tags and TitleTag counts the
     ''' depth inside elements whose whole content is dropped (TITLE, SCRIPT, STYLE and the like).
     ''' Text is copied only while both are zero.
     ''' </summary>
     Public Function StripHTML(ByVal src As String, Optional ByVal blRemoveNBSP As Boolean = False) As String
-        Dim nodeiter As Integer
-        Dim inlen As UInteger
-        Dim inpar As Integer
-        Dim ingen As StringBuilder
-        Dim spstring As Integer
+        Dim i As Integer
+        Dim length As UInteger
+        Dim InTag As Integer
+        Dim sb As StringBuilder
+        Dim TitleTag As Integer
         ' Static, so the entity table is built on the first call and then shared by every later
         ' call in the process.
         Static replIT() As REPLACEIT = Nothing
 
         Dim ii As Integer
 
-        ingen = New StringBuilder
+        sb = New StringBuilder
 
         Try
             If replIT Is Nothing Then
@@ -633,134 +633,134 @@ fini:
                 replIT(13).replacewith = vbTab
             End If
 
-            For nodeiter = 0 To Len(src) - 1
+            For i = 0 To Len(src) - 1
                 ' The '<' itself is never copied. It counts as a tag opener only when the next
                 ' character is not a space.
-                If src(nodeiter) = "<"c Then
-                    If (spstring < 1) Then
-                        If nodeiter + 1 < Len(src) AndAlso src(nodeiter + 1) <> " "c Then
-                            inpar += 1
+                If src(i) = "<"c Then
+                    If (TitleTag < 1) Then
+                        If i + 1 < Len(src) AndAlso src(i + 1) <> " "c Then
+                            InTag += 1
                         End If
                     End If
                     ' Every test is a case-insensitive prefix match on the text after '<', and the
                     ' first match wins. So "<BRx" counts as BR.
-                    If (String.Compare(src, nodeiter + 1, "TITLE", 0, 5, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/TITLE", 0, 6, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "XML", 0, 3, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/XML", 0, 4, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "SCRIPT", 0, 6, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/SCRIPT", 0, 7, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "NOSCRIPT", 0, 8, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/NOSCRIPT", 0, 9, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "NOFRAMES", 0, 8, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/NOFRAMES", 0, 9, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "COMMENT", 0, 7, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/COMMENT", 0, 8, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "IFRAME", 0, 6, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/IFRAME", 0, 7, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "STYLE", 0, 5, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/STYLE", 0, 6, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "APPLET", 0, 6, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/APPLET", 0, 7, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "OBJECT", 0, 6, True) = 0) Then
-                        spstring += 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/OBJECT", 0, 7, True) = 0) Then
-                        spstring -= 1
-                    ElseIf (String.Compare(src, nodeiter + 1, "/TD", 0, 3, True) = 0) Then
-                        ingen.Append(" "c)                                             ' table item
-                    ElseIf (String.Compare(src, nodeiter + 1, "/TR", 0, 3, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' table row
-                    ElseIf (String.Compare(src, nodeiter + 1, "BR", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' linebreak
-                    ElseIf (String.Compare(src, nodeiter + 1, "ADDRESS", 0, 7, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' address 
-                    ElseIf (String.Compare(src, nodeiter + 1, "CENTER", 0, 6, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' center 
-                    ElseIf (String.Compare(src, nodeiter + 1, "BLOCKQUOTE", 0, 10, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' quote 
-                    ElseIf (String.Compare(src, nodeiter + 1, "DD", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' definition 
-                    ElseIf (String.Compare(src, nodeiter + 1, "DIR", 0, 3, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' dir 
-                    ElseIf (String.Compare(src, nodeiter + 1, "DIV", 0, 3, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "DL", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' definition list 
-                    ElseIf (String.Compare(src, nodeiter + 1, "DT", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "FORM", 0, 4, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' formulier?
-                    ElseIf (String.Compare(src, nodeiter + 1, "HR", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "LI", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "LISTING", 0, 7, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "MENU", 0, 4, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "OL", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "P ", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)                                             ' paragraaf
-                    ElseIf (String.Compare(src, nodeiter + 1, "P>", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "/P>", 0, 3, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "PLAINTEXT", 0, 9, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "PRE", 0, 3, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "UL", 0, 2, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf (String.Compare(src, nodeiter + 1, "XMP", 0, 3, True) = 0) Then
-                        ingen.Append(vbCrLf)
-                    ElseIf ((String.Compare(src, nodeiter + 1, "/H", 0, 2, True) = 0) AndAlso (nodeiter + 3 < Len(src)) AndAlso (src(nodeiter + 3) >= "0"c) AndAlso (src(nodeiter + 3) <= "9"c)) Then                ' kop 
-                        ingen.Append(vbCrLf)
+                    If (String.Compare(src, i + 1, "TITLE", 0, 5, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/TITLE", 0, 6, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "XML", 0, 3, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/XML", 0, 4, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "SCRIPT", 0, 6, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/SCRIPT", 0, 7, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "NOSCRIPT", 0, 8, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/NOSCRIPT", 0, 9, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "NOFRAMES", 0, 8, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/NOFRAMES", 0, 9, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "COMMENT", 0, 7, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/COMMENT", 0, 8, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "IFRAME", 0, 6, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/IFRAME", 0, 7, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "STYLE", 0, 5, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/STYLE", 0, 6, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "APPLET", 0, 6, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/APPLET", 0, 7, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "OBJECT", 0, 6, True) = 0) Then
+                        TitleTag += 1
+                    ElseIf (String.Compare(src, i + 1, "/OBJECT", 0, 7, True) = 0) Then
+                        TitleTag -= 1
+                    ElseIf (String.Compare(src, i + 1, "/TD", 0, 3, True) = 0) Then
+                        sb.Append(" "c)                                             ' table item
+                    ElseIf (String.Compare(src, i + 1, "/TR", 0, 3, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' table row
+                    ElseIf (String.Compare(src, i + 1, "BR", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' linebreak
+                    ElseIf (String.Compare(src, i + 1, "ADDRESS", 0, 7, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' address 
+                    ElseIf (String.Compare(src, i + 1, "CENTER", 0, 6, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' center 
+                    ElseIf (String.Compare(src, i + 1, "BLOCKQUOTE", 0, 10, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' quote 
+                    ElseIf (String.Compare(src, i + 1, "DD", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' definition 
+                    ElseIf (String.Compare(src, i + 1, "DIR", 0, 3, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' dir 
+                    ElseIf (String.Compare(src, i + 1, "DIV", 0, 3, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "DL", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' definition list 
+                    ElseIf (String.Compare(src, i + 1, "DT", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "FORM", 0, 4, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' formulier?
+                    ElseIf (String.Compare(src, i + 1, "HR", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "LI", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "LISTING", 0, 7, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "MENU", 0, 4, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "OL", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "P ", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)                                             ' paragraaf
+                    ElseIf (String.Compare(src, i + 1, "P>", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "/P>", 0, 3, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "PLAINTEXT", 0, 9, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "PRE", 0, 3, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "UL", 0, 2, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf (String.Compare(src, i + 1, "XMP", 0, 3, True) = 0) Then
+                        sb.Append(vbCrLf)
+                    ElseIf ((String.Compare(src, i + 1, "/H", 0, 2, True) = 0) AndAlso (i + 3 < Len(src)) AndAlso (src(i + 3) >= "0"c) AndAlso (src(i + 3) <= "9"c)) Then                ' kop 
+                        sb.Append(vbCrLf)
                     End If
                 Else
                     ' Inside a dropped element every character is discarded, including '>', so
-                    ' inpar is not reset there.
-                    If (spstring > 0) Then
+                    ' InTag is not reset there.
+                    If (TitleTag > 0) Then
                         ' do nothing
-                    ElseIf (src(nodeiter) = ">"c) Then
+                    ElseIf (src(i) = ">"c) Then
                         ' A '>' ends the tag only when the character before it is not a space. It
-                        ' resets inpar to 0 instead of decrementing it, so any run of opened tags
+                        ' resets InTag to 0 instead of decrementing it, so any run of opened tags
                         ' closes at once.
-                        If nodeiter > 0 Then
-                            If src(nodeiter - 1) <> " "c Then
-                                inpar = 0                                                          'tags zouden geen spaties mogen bevatten 
+                        If i > 0 Then
+                            If src(i - 1) <> " "c Then
+                                InTag = 0                                                          'tags zouden geen spaties mogen bevatten 
                             End If
                         End If
                     Else
                         ' Entities are decoded only outside tags. The name after '&' must match a
                         ' table entry, including its ';'.
-                        If (src(nodeiter) = "&"c) AndAlso (inpar = 0) AndAlso (spstring = 0) Then
+                        If (src(i) = "&"c) AndAlso (InTag = 0) AndAlso (TitleTag = 0) Then
                             For ii = 0 To HTML_REPLACEMENTS - 1
-                                If (String.Compare(src, nodeiter + 1, replIT(ii).name, 0, Len(replIT(ii).name), True) = 0) Then
-                                    ingen.Append(replIT(ii).replacewith)
-                                    inlen += Len(replIT(ii).replacewith)
+                                If (String.Compare(src, i + 1, replIT(ii).name, 0, Len(replIT(ii).name), True) = 0) Then
+                                    sb.Append(replIT(ii).replacewith)
+                                    length += Len(replIT(ii).replacewith)
                                     ' Moves onto the ';'; the For loop's own step then moves past
                                     ' it. For "&amp;" the index goes from '&' by 4 to ';', and
                                     ' Next lands after it.
-                                    nodeiter += Len(replIT(ii).name)
+                                    i += Len(replIT(ii).name)
                                     Exit For
                                 End If
                             Next
@@ -768,19 +768,19 @@ fini:
                             ' With no match ii ends at 14 and the '&' is copied as plain text.
                             If (ii < HTML_REPLACEMENTS) Then Continue For
                         End If
-                        If (inpar < 1) AndAlso (spstring < 1) Then
-                            ' LF is dropped and CR becomes one space. inlen grows only when an
+                        If (InTag < 1) AndAlso (TitleTag < 1) Then
+                            ' LF is dropped and CR becomes one space. length grows only when an
                             ' entity is decoded, so before the first decoded entity every CR adds
                             ' a space without checking the previous character.
-                            If (src(nodeiter) <> Microsoft.VisualBasic.vbCr) AndAlso (src(nodeiter) <> Microsoft.VisualBasic.vbLf) Then
-                                ingen.Append(src(nodeiter))
-                            ElseIf (src(nodeiter) = vbCr) Then
-                                If inlen > 0 Then
-                                    If (ingen(ingen.Length - 1) <> " ") Then
-                                        ingen.Append(" "c)
+                            If (src(i) <> Microsoft.VisualBasic.vbCr) AndAlso (src(i) <> Microsoft.VisualBasic.vbLf) Then
+                                sb.Append(src(i))
+                            ElseIf (src(i) = vbCr) Then
+                                If length > 0 Then
+                                    If (sb(sb.Length - 1) <> " ") Then
+                                        sb.Append(" "c)
                                     End If
                                 Else
-                                    ingen.Append(" "c)
+                                    sb.Append(" "c)
                                 End If
                             End If
                         End If
@@ -789,15 +789,15 @@ fini:
             Next
 
             If blRemoveNBSP Then
-                StripHTML = Replace(ingen.ToString, "&nbsp;", " ")
+                StripHTML = Replace(sb.ToString, "&nbsp;", " ")
             Else
-                StripHTML = ingen.ToString
+                StripHTML = sb.ToString
             End If
         Catch
             ' Any exception during the scan returns an empty string rather than partial text.
             StripHTML = ""
         Finally
-            ingen = Nothing
+            sb = Nothing
         End Try
     End Function
 
