@@ -445,7 +445,7 @@ Partial Public Class HTML1
 	End Sub
 	Public Sub Delcells11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Delcells11.Click
 		Try
-			MyWebExec.execCommand(CShort(5005), 0)
+			MyWebExec.execCommand(DECMD_DELETECELLS, 0)
 
 		Catch ex As Exception
 			Error_Log("Error Delcells11_Click(): " & Err.Description)
@@ -453,7 +453,7 @@ Partial Public Class HTML1
 	End Sub
 	Public Sub Delcolumn11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Delcolumn11.Click
 		Try
-			MyWebExec.execCommand(CShort(5006), 0)
+			MyWebExec.execCommand(DECMD_DELETECOLS, 0)
 
 		Catch ex As Exception
 			Error_Log("Error Delcolumn11_Click(): " & Err.Description)
@@ -470,7 +470,7 @@ Partial Public Class HTML1
 	Public Sub DelRows11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles DelRows11.Click
 
 		Try
-			MyWebExec.execCommand(CShort(5007), 0)
+			MyWebExec.execCommand(DECMD_DELETEROWS, 0)
 
 		Catch ex As Exception
 			Error_Log("Error DelRows11_Click(): " & Err.Description)
@@ -563,7 +563,7 @@ Partial Public Class HTML1
 	Private Sub Find11_Click()
 
 		Try
-			MyWebExec.execCommand(CShort(5008), 1)
+			MyWebExec.execCommand(DECMD_FINDTEXT, 1)
 
 		Catch ex As Exception
 			Error_Log("Error Find11_Click(): " & Err.Description)

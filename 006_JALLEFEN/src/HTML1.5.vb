@@ -32,7 +32,7 @@ Partial Public Class HTML1
 	
 	Public Sub InsCell11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InsCell11.Click
 		Try
-			MyWebExec.execCommand(CShort(5019), 0)
+			MyWebExec.execCommand(DECMD_INSERTCELL, 0)
 		Catch ex As Exception
 			Error_Log("Error InsCell11_Click(): " & Err.Description)
 		End Try
@@ -40,7 +40,7 @@ Partial Public Class HTML1
 	
 	Public Sub InsColumn11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles InsColumn11.Click
 		Try
-			MyWebExec.execCommand(CShort(5020), 0)
+			MyWebExec.execCommand(DECMD_INSERTCOL, 0)
 		Catch ex As Exception
 			Error_Log("Error InsColumn11_Click(): " & Err.Description)
 		End Try
@@ -78,7 +78,7 @@ Partial Public Class HTML1
 	
 	Public Sub Merge11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Merge11.Click
 		Try
-			MyWebExec.execCommand(CShort(5029), 0)
+			MyWebExec.execCommand(DECMD_MERGECELLS, 0)
 		Catch ex As Exception
 			Error_Log("Error Merge11_Click(): " & Err.Description)
 		End Try
@@ -224,7 +224,7 @@ Partial Public Class HTML1
 	
 	Public Sub Split11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Split11.Click
 		Try
-			MyWebExec.execCommand(CShort(5047), 0)
+			MyWebExec.execCommand(DECMD_SPLITCELL, 0)
 			
 		Catch ex As Exception
 			Error_Log("Error Split11_Click(): " & Err.Description)
