@@ -13,7 +13,7 @@ Partial Public Class HTML1
     Private Sub ContextCopy_Click(sender As Object, e As EventArgs) Handles ContextCopy.Click
         Try
             ' Option 2 runs the command without prompting the user.
-            MyWebExec.ExecWB(OLECMDID_COPY, 2)
+            MyWebExec.ExecWB(OLECMDID_COPY, OLECMDEXECOPT_DONTPROMPTUSER)
         Catch ex As Exception
             Error_Log("Error Copy11_Click(): " & Err.Description)
         End Try
@@ -23,7 +23,7 @@ Partial Public Class HTML1
         Try
             ' Take the snapshot before the cut so that Undo restores the removed text.
             Store_Undo(False)
-            MyWebExec.ExecWB(OLECMDID_CUT, 2)
+            MyWebExec.ExecWB(OLECMDID_CUT, OLECMDEXECOPT_DONTPROMPTUSER)
         Catch ex As Exception
             Error_Log("Error Cut11_Click(): " & Err.Description)
         End Try
@@ -46,7 +46,7 @@ Partial Public Class HTML1
 
     Private Sub ContextSelectAll_Click(sender As Object, e As EventArgs) Handles ContextSelectAll.Click
         Try
-            MyWebExec.ExecWB(OLECMDID_SELECTALL, 2)
+            MyWebExec.ExecWB(OLECMDID_SELECTALL, OLECMDEXECOPT_DONTPROMPTUSER)
         Catch ex As Exception
             Error_Log("Error SelectAll11_Click(): " & Err.Description)
         End Try

@@ -407,7 +407,7 @@ Partial Public Class HTML1
 
     Private Sub Command13_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command13.Click
         Try
-            MyWebExec.ExecWB(6, 1)
+            MyWebExec.ExecWB(OLECMDID_PRINT, OLECMDEXECOPT_PROMPTUSER)
             Exit Sub
         Catch
             Error_Log("Error Command13_Click(): " & Err.Description)

@@ -426,7 +426,7 @@ Partial Public Class HTML1
 	Public Sub Copy11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Copy11.Click
 		Try
 			' 2 is OLECMDEXECOPT_DONTPROMPTUSER, so the copy runs without a prompt.
-			MyWebExec.ExecWB(OLECMDID_COPY, 2)
+			MyWebExec.ExecWB(OLECMDID_COPY, OLECMDEXECOPT_DONTPROMPTUSER)
 
 		Catch ex As Exception
 			Error_Log("Error Copy11_Click(): " & Err.Description)
@@ -437,7 +437,7 @@ Partial Public Class HTML1
 
 		Try
 			Store_Undo(False)
-			MyWebExec.ExecWB(OLECMDID_CUT, 2)
+			MyWebExec.ExecWB(OLECMDID_CUT, OLECMDEXECOPT_DONTPROMPTUSER)
 
 		Catch ex As Exception
 			Error_Log("Error Cut11_Click(): " & Err.Description)

@@ -189,7 +189,7 @@ Partial Public Class HTML1
 	Public Sub SelectAll11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SelectAll11.Click
 		Try
 			'UPGRADE_WARNING: Couldn't resolve default property of object MyWebExec.ExecWB. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			MyWebExec.ExecWB(OLECMDID_SELECTALL, 2)
+			MyWebExec.ExecWB(OLECMDID_SELECTALL, OLECMDEXECOPT_DONTPROMPTUSER)
 		Catch ex As Exception
 			Error_Log("Error SelectAll11_Click(): " & Err.Description)
 		End Try
@@ -371,7 +371,7 @@ Partial Public Class HTML1
 	Public Sub Undo11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Undo11.Click
 		Try
 			'UPGRADE_WARNING: Couldn't resolve default property of object MyWebExec.ExecWB. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			MyWebExec.ExecWB(15, 2)
+			MyWebExec.ExecWB(OLECMDID_UNDO, OLECMDEXECOPT_DONTPROMPTUSER)
 		Catch ex As Exception
 			Error_Log("Error Undo11_Click(): " & Err.Description)
 		End Try
@@ -399,7 +399,7 @@ Partial Public Class HTML1
 		Try
 			List1.Items.Clear()
 			'UPGRADE_WARNING: Couldn't resolve default property of object MyWebExec.ExecWB. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-			MyWebExec.ExecWB(OLECMDID_CLOSE, 2)
+			MyWebExec.ExecWB(OLECMDID_CLOSE, OLECMDEXECOPT_DONTPROMPTUSER)
 		Catch ex As Exception
 			Error_Log("Error UserControl_Hide(): " & Err.Description)
 		End Try

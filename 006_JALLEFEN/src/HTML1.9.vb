@@ -167,7 +167,7 @@ errhand:
 
         On Error GoTo errhand
         ' Errors are swallowed here and nothing is logged.
-        MyWebExec.ExecWB(3, 2)
+        MyWebExec.ExecWB(OLECMDID_SAVE, OLECMDEXECOPT_DONTPROMPTUSER)
         Exit Sub
 errhand:
 
