@@ -59,9 +59,9 @@ Public Module findwindowlike1
             If f1 > 0 Then
                 hwndstatic = f1
             End If
-            ' &H3 is SWP_NOSIZE Or SWP_NOMOVE, so 20, 20, 0, 0 are ignored and only the z-order
+            ' With SWP_NOSIZE Or SWP_NOMOVE, 20, 20, 0, 0 are ignored and only the z-order
             ' changes.
-            SetWindowPos(New IntPtr(f1), HWND_TOPMOST, 20, 20, 0, 0, &H3)
+            SetWindowPos(New IntPtr(f1), HWND_TOPMOST, 20, 20, 0, 0, SWP_NOSIZE Or SWP_NOMOVE)
 
             Return f1
         Catch
