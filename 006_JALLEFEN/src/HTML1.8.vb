@@ -136,7 +136,7 @@ Partial Public Class HTML1
             tempdoc = Replace(spellfile, ".doc", ".tmp", 1, -1, CompareMethod.Text)
 
             Write_File(spellfile, spelltext, modShared.enumfilemode.unicodemode)
-            SetWindowPos(hh, HWND_NOTOPMOST, 0, 0, 0, 0, &H2 Or &H10 Or &H80)
+            SetWindowPos(hh, HWND_NOTOPMOST, 0, 0, 0, 0, SWP_NOMOVE Or SWP_NOACTIVATE Or SWP_HIDEWINDOW)
             'write txt to doc then shellandwait to doc and retrieve file. run cancelspellcheck() to reset bg color.
             spellcheck = True
             Dim helper As Process = Nothing
