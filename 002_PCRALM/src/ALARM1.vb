@@ -115,7 +115,7 @@ ErrorHandler:
 
     Public Function SetLanguage(langXML As String) As Boolean
         ' The language XML arrives as base64-encoded UTF-8 and is kept as decoded text.
-        helper.languagexml = UTF8ToUTF16(DecodeBase64(langXML), 65001)
+        helper.languagexml = UTF8ToUTF16(DecodeBase64(langXML), CP_UTF8)
     End Function
 
     Private Sub GetTasksFromServer()
@@ -151,7 +151,7 @@ ErrorHandler:
                     AllTasks(iIndex).Time1 = OpenKey(data, "TASK" & iIndex + 1, "T1")
                     AllTasks(iIndex).Time2 = OpenKey(data, "TASK" & iIndex + 1, "T2")
                     AllTasks(iIndex).Duration = OpenKey(data, "TASK" & iIndex + 1, "DUR")
-                    Dim strMemo As String = UTF8ToUTF16(DecodeBase64(OpenKey(data, "TASK" & iIndex + 1, "BODY")), 65001)
+                    Dim strMemo As String = UTF8ToUTF16(DecodeBase64(OpenKey(data, "TASK" & iIndex + 1, "BODY")), CP_UTF8)
                     ' The rollup block is extracted and the "<linked>" check is made on the full
                     ' memo, before either piece is stripped from the text shown.
                     Dim Rollup_Memo As String = Extract_Rollup_Jump(strMemo)
@@ -160,7 +160,7 @@ ErrorHandler:
                     strMemo = Replace(strMemo, Rollup_Memo, "", 1, -1, vbTextCompare)
                     strMemo = Replace(strMemo, "<linked>", "", 1, -1, vbTextCompare)
                     AllTasks(iIndex).Memo = Trim(strMemo)
-                    AllTasks(iIndex).Subject = UTF8ToUTF16(DecodeBase64(OpenKey(data, "TASK" & iIndex + 1, "SUB")), 65001)
+                    AllTasks(iIndex).Subject = UTF8ToUTF16(DecodeBase64(OpenKey(data, "TASK" & iIndex + 1, "SUB")), CP_UTF8)
                     AllTasks(iIndex).TaskCode = OpenKey(data, "TASK" & iIndex + 1, "CD")
                     AllTasks(iIndex).JumpId = OpenKey(data, "TASK" & iIndex + 1, "JMP")
                     AllTasks(iIndex).Action = ""
@@ -255,7 +255,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         ' Values are stored as base64 of UTF-8; OpenRegistry reverses this, and a missing key
         ' reads as an empty string.
-        SaveSetting("PCRecruiter", "ThinClient", KeyName, EncodeBase64(UTF16ToUTF8(keysetting, 65001)))
+        SaveSetting("PCRecruiter", "ThinClient", KeyName, EncodeBase64(UTF16ToUTF8(keysetting, CP_UTF8)))
         Exit Function
 ErrorHandler:
         Error_Log("Error SaveRegistry(): " & Err.Description)
@@ -263,7 +263,7 @@ ErrorHandler:
     Public Function OpenRegistry(ByRef KeyName As String) As String
         'Opens Registry Information. KeyName is the Registry's key.
         On Error GoTo ErrorHandler
-        OpenRegistry = UTF8ToUTF16(DecodeBase64(GetSetting("PCRecruiter", "ThinClient", KeyName, "")), 65001)
+        OpenRegistry = UTF8ToUTF16(DecodeBase64(GetSetting("PCRecruiter", "ThinClient", KeyName, "")), CP_UTF8)
         Exit Function
 ErrorHandler:
         Error_Log("Error OpenRegistry(): " & Err.Description)
@@ -459,7 +459,7 @@ ErrorHandler:
         Try
             objINET.Cancel()
             ' A non-empty body makes the request a POST; otherwise it is a GET.
-            objINET.Execute(sURL, IIf(Len(sPostData) > 0, "POST", "GET"), UTF16ToUTF8(sPostData, 65001), headers)
+            objINET.Execute(sURL, IIf(Len(sPostData) > 0, "POST", "GET"), UTF16ToUTF8(sPostData, CP_UTF8), headers)
 
             ' DoEvents keeps the UI and timers running while the request is in progress, so other
             ' event handlers may run in the middle of this call.

@@ -389,7 +389,7 @@ errhand:
             Case "SETLANGUAGE"
                 ' The argument is Base64 of UTF-8 text (code page 65001). It is converted before
                 ' being stored and applied to the control and to five context menus.
-                helper.languagexml = UTF8ToUTF16(DecodeBase64(CStr(tempobj.data_arg1)), 65001)
+                helper.languagexml = UTF8ToUTF16(DecodeBase64(CStr(tempobj.data_arg1)), CP_UTF8)
 
                 Call SetLanguage(helper.languagexml, Me)
 

@@ -39,7 +39,7 @@ Partial Public Class OUTLOOK
         ' The stored cookie is base64 and is decoded only here. It goes on its own CRLF line when
         ' headers already has content, e.g. "A: b" becomes "A: b" & vbCrLf & "cookie: ...".
         If Not Len(Me.cookie) = 0 Then headers &= If(Len(headers) > 0, vbCrLf, "") & "cookie: " & DecodeBase64(Me.cookie)
-        mypcrINET.Execute(sURL, If(Len(sPostData) > 0, "POST", "GET"), UTF16ToUTF8(sPostData, 65001), headers)
+        mypcrINET.Execute(sURL, If(Len(sPostData) > 0, "POST", "GET"), UTF16ToUTF8(sPostData, CP_UTF8), headers)
         Do While mypcrINET.StillExecuting
             Application.DoEvents()
             System.Threading.Thread.Sleep(10) ' wait a bit
