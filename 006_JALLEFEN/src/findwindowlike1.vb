@@ -20,7 +20,7 @@ Public Module findwindowlike1
     Public Declare Function SetFocusAPI Lib "user32" Alias "SetForegroundWindow" (ByVal hwnd As Integer) As Integer
     Public Declare Function GetWindow Lib "user32" Alias "GetWindow" (ByVal hwnd As Integer, ByVal wCmd As Integer) As Integer
     Public Declare Function GetDesktopWindow Lib "user32" Alias "GetDesktopWindow" () As Integer
-    Public Declare Function GetWindowLW Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As Integer, ByVal nIndex As Integer) As Integer
+    Public Declare Function GetWindowLong Lib "user32" Alias "GetWindowLongA" (ByVal hwnd As Integer, ByVal nIndex As Integer) As Integer
     Public Declare Function GetParent Lib "user32" Alias "GetParent" (ByVal hwnd As Integer) As Integer
     Public Declare Function GetClassName Lib "user32" Alias "GetClassNameA" (ByVal hwnd As Integer, ByVal lpClassName As String, ByVal nMaxCount As Integer) As Integer
     Public Declare Function GetWindowText Lib "user32" _
@@ -116,7 +116,7 @@ Public Module findwindowlike1
                 s = Left$(s, LastFound)
 
                 If GetParent(hWnd2) Then
-                    LastFound = GetWindowLW(hWnd2, GWL_ID)
+                    LastFound = GetWindowLong(hWnd2, GWL_ID)
                     ctlID = New IntPtr(CLng("&H" & Hex(LastFound)))
                 Else
                     ctlID = IntPtr.Zero
