@@ -417,7 +417,7 @@ errhand:
                 Exit Function
             Case "SETDOCHTML"
 
-                dochtml = CStr(tempobj.data_arg1.ToString)
+                dochtml = tempobj.data_arg1.ToString
             Case "SETFOCUS"
                 ' Focus errors are ignored, so SETFOCUS never reaches the error log.
                 On Error Resume Next
