@@ -223,9 +223,7 @@ errhand:
 
     Function Get_About_Blank() As String
         'create a random file for us to use.
-        Dim returnvalue As String
-        returnvalue = EncodeGuid(GUIDGen()) & ".htm"
-        Get_About_Blank = returnvalue
+        Get_About_Blank = EncodeGuid(GUIDGen()) & ".htm"
     End Function
 
     Public Sub Expire_Temp_Files()
