@@ -482,8 +482,7 @@ L0:
     End Function
     Public Function GetTempDir() As String
         On Error Resume Next
-        Dim tmp As String = System.IO.Path.GetTempPath
-        Return CheckPath(tmp)
+        Return CheckPath(System.IO.Path.GetTempPath)
     End Function
     Public Function MkDir(ByVal directoryname As String) As Boolean
         Try
