@@ -230,8 +230,7 @@ Module modShared
         End Try
     End Function
     Public Function DecompressString(ByVal TheString As String, Optional ByVal gzip As Boolean = False) As String
-        Dim x As Byte() = StringToBytes(TheString)
-        Return BytesToString(DecompressBytes(x, gzip))
+        Return BytesToString(DecompressBytes(StringToBytes(TheString), gzip))
     End Function
     ''' <summary>
     ''' gzip must match how the data was compressed. A ZOutputStream built without a level inflates
