@@ -1162,7 +1162,6 @@ usemissing:
         Try
             SetThreadLocale(New System.Globalization.CultureInfo(lang, False))
         Catch ex As Exception
-            Dim foo = ex
         End Try
     End Sub
 
