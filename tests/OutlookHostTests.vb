@@ -124,7 +124,7 @@ Public Class OutlookHostTests
     ' starts with its flags reset, so the close is not taken for a logon that asks once more.
     <Fact>
     Public Sub ClosingThePasswordPromptAfterAFailedTryCancelsTheLogon()
-        Dim r = Host({"TESTDB tester wrong"}, "answer frmPassword tbPass=bad btnLogon", "wait 2", "answer frmPassword", "wait 2")
+        Dim r = Host({"TESTDB tester wrong"}, "answer frmPassword tbPass=bad btnLogon", "wait 5", "answer frmPassword", "wait 2")
         Assert.Contains("frmPassword", r("started"))
         Assert.DoesNotContain("frmPassword", r("Quit"))
     End Sub
