@@ -15,6 +15,14 @@ Public Class OutlookControlTests
     Private ReadOnly tag As String = Guid.NewGuid().ToString("N").Substring(0, 8)
 
     Public Sub New()
+        ' The Outlook store is this process's and server ids start again with each server, so each
+        ' test starts with an empty calendar and Deleted Items.
+        For Each n As Integer In {9, 3}
+            Dim items As IEnumerable = Folder(n).Items
+            For Each item As Object In items.Cast(Of Object)().ToArray()
+                item.Delete()
+            Next
+        Next
         host.Controls.Add(ctl)
         host.Show()
         Send("SETBASEURL", server.Root)
