@@ -100,29 +100,27 @@ Public Class SpellHelperTests
         Return Process.Start(New ProcessStartInfo("mono", """" & exe & """ " & args) With {.UseShellExecute = False})
     End Function
 
-    <Fact>
-    Public Sub SpellCheckMarksTheMisspelledWordsInTheTmpFile()
+    ' The text as a .doc file beside the editor's, checked by the helper: its .tmp file's text.
+    Private Shared Function Checked(ByVal text As String) As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "pcrdoctmp")
         Directory.CreateDirectory(folder)
         Dim doc As String = Path.Combine(folder, EncodeGuid(GUIDGen()) & ".doc")
-        Write_File(doc, "<p>This is a <b>sentense</b> with an eror &amp; more.</p>", enumfilemode.unicodemode)
+        Write_File(doc, text, enumfilemode.unicodemode)
         Assert.True(Run(doc).WaitForExit(60000))
         Dim result As String = ""
         Assert.True(Read_File(Replace(doc, ".doc", ".tmp"), result, enumfilemode.unicodemode))
-        Assert.Equal("<p>This is a <b><span style=""background-color:yellow"">sentense</b></span> with an <span style=""background-color:yellow"">eror</span> &amp; more.</p>" & vbCrLf, result)
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub SpellCheckMarksTheMisspelledWordsInTheTmpFile()
+        Assert.Equal("<p>This is a <b><span style=""background-color:yellow"">sentense</b></span> with an <span style=""background-color:yellow"">eror</span> &amp; more.</p>" & vbCrLf, Checked("<p>This is a <b>sentense</b> with an eror &amp; more.</p>"))
     End Sub
 
     ' A style block, an attribute holding an entity and a literal [A] in the text come back as sent.
     <Fact>
     Public Sub SpellCheckLeavesStyleBlocksAndTagAttributesAlone()
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "pcrdoctmp")
-        Directory.CreateDirectory(folder)
-        Dim doc As String = Path.Combine(folder, EncodeGuid(GUIDGen()) & ".doc")
-        Write_File(doc, "<style>.eror { color: red }</style><p title=""&quot;Note&quot;"">Press [A] for an eror.</p>", enumfilemode.unicodemode)
-        Assert.True(Run(doc).WaitForExit(60000))
-        Dim result As String = ""
-        Assert.True(Read_File(Replace(doc, ".doc", ".tmp"), result, enumfilemode.unicodemode))
-        Assert.Equal("<style>.eror { color: red }</style><p title=""&quot;Note&quot;"">Press [A] for an <span style=""background-color:yellow"">eror</span>.</p>" & vbCrLf, result)
+        Assert.Equal("<style>.eror { color: red }</style><p title=""&quot;Note&quot;"">Press [A] for an <span style=""background-color:yellow"">eror</span>.</p>" & vbCrLf, Checked("<style>.eror { color: red }</style><p title=""&quot;Note&quot;"">Press [A] for an eror.</p>"))
     End Sub
 
     <Fact>
