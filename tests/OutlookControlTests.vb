@@ -306,6 +306,14 @@ Public Class OutlookControlTests
     End Sub
 
     <Fact>
+    Public Sub WeeklyAppointmentIsCreatedRecurring()
+        Send("CREATEAPPOINTMENT", "<TASKID>w-" & tag & "</TASKID><TASKDATE>1/8/2027</TASKDATE><TASKTIME>9:00 AM</TASKTIME><TASKSUBJECT>Standup</TASKSUBJECT><RECURINTERVAL>W</RECURINTERVAL><RECURNUMBER>4</RECURNUMBER>")
+        Dim a As Object = FindAppointment("w-" & tag)
+        Assert.True(a.IsRecurring)
+        Assert.Equal({1, 4}, {CInt(a.GetRecurrencePattern().RecurrenceType), CInt(a.GetRecurrencePattern().Occurrences)})
+    End Sub
+
+    <Fact>
     Public Sub ContactIsCreatedUpdatedAndDeleted()
         Dim xml As String = "<CUSTOMERID>k-" & tag & "</CUSTOMERID><COMPANYNAME>Acme</COMPANYNAME><FIRSTNAME>Ann</FIRSTNAME><LASTNAME>Lee</LASTNAME><BUSINESSADDRESS1>1 Main St</BUSINESSADDRESS1><BUSINESSCITY>Akron</BUSINESSCITY><BUSINESSFAX>555-0199</BUSINESSFAX>"
         Send("CREATECONTACT", xml)

@@ -101,7 +101,7 @@ Public Class OutlookPusher
             If Len(str_subject) > 0 Then
                 appitem.Subject = str_subject & str_alarmview
             End If
-            If Len(str_recurtype) <= 0 Then
+            If Len(str_recurtype) > 0 Then
                 If Len(str_recurtype) > 0 Then
                     rec_pattern = appitem.getrecurrencepattern()
                     If str_recurtype = "D" Then
