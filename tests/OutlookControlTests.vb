@@ -327,5 +327,12 @@ Public Class OutlookControlTests
 
         Send("DELETECONTACT", "<CUSTOMERID>k-" & tag & "</CUSTOMERID>")
         Assert.Null(Folder(10).Items.Find("[PCRID] = 'k-" & tag & "'"))
+
+        ' A contact fetched from a rollup carries its customer id and no PCRID.
+        Dim fetched As Object = CreateObject("Outlook.Application").CreateItem(2)
+        fetched.CustomerID = "f-" & tag
+        fetched.Save()
+        Send("DELETECONTACT", "<CUSTOMERID>f-" & tag & "</CUSTOMERID>")
+        Assert.Null(Folder(10).Items.Find("[CustomerId] = 'f-" & tag & "'"))
     End Sub
 End Class

@@ -248,7 +248,7 @@ Public Class OutlookPusher
             items = CreateOutlookObject().GetNamespace("MAPI").GetDefaultFolder(10)
             results = items.Items.Find("[CustomerId] = '" & str_custid & "'")
             Try
-                results = items.Items.Find("[PCRID] = '" & str_custid & "'")
+                If results Is Nothing Then results = items.Items.Find("[PCRID] = '" & str_custid & "'")
             Catch
             End Try
             Try
