@@ -201,16 +201,19 @@ Public Class OutlookControlTests
         Return Nothing
     End Function
 
-    <Fact>
-    Public Sub ContactsFolderImportsIntoTheRollupWithTheResumeThroughWord()
+    ' A .doc resume goes through Word; a .txt one is its own text.
+    <Theory>
+    <InlineData("resume.doc")>
+    <InlineData("resume.txt")>
+    Public Sub ContactsFolderImportsIntoTheRollupWithTheResume(ByVal file As String)
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "oexp-" & tag)
         IO.Directory.CreateDirectory(dir)
-        IO.File.WriteAllText(IO.Path.Combine(dir, "resume.doc"), "Jane Smith" & vbCrLf & "Engineer")
+        IO.File.WriteAllText(IO.Path.Combine(dir, file), "Jane Smith" & vbCrLf & "Engineer")
         IO.File.WriteAllText(IO.Path.Combine(dir, "notes.txt"), "met at the fair")
         Dim c As Object = CreateObject("Outlook.Application").CreateItem(2)
         c.FirstName = "Jane" & tag
         c.LastName = "Smith"
-        c.Attachments.Add(IO.Path.Combine(dir, "resume.doc"))
+        c.Attachments.Add(IO.Path.Combine(dir, file))
         c.Attachments.Add(IO.Path.Combine(dir, "notes.txt"))
         c.Save()
         Send("USERNAME", "ZOUTLOOKZ$$Hot Leads")

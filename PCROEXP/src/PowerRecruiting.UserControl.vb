@@ -267,6 +267,7 @@ Partial Public Class OUTLOOK
                 FileOpen(RetFileStatus, strFilePath & strFileName, OpenMode.Binary, OpenAccess.Default, OpenShare.Shared)
                 fileContents = InputString(RetFileStatus, LOF(RetFileStatus))
                 FileClose(RetFileStatus)
+                strText = fileContents
                 Me.RichTextBox1.Text = fileContents
                 ' The RichTextBox turns plain text into RTF here.
                 strRTF = Me.RichTextBox1.Rtf
