@@ -25,8 +25,9 @@ Partial Public Class FileManagerTests
         End Using
     End Function
 
-    <Fact>
-    Public Sub EditDownloadsAndOpensTheAttachmentAndUploadsItOnceChanged()
+    ' Also with FILEM's temp folder cleaned up (its public CleanUpFiles) while the user edits.
+    <Theory, InlineData(False), InlineData(True)>
+    Public Sub EditDownloadsAndOpensTheAttachmentAndUploadsItOnceChanged(ByVal cleanUp As Boolean)
         Using server As New ServerStandIn
             Host()
             Dim log As String = Opened()
@@ -45,6 +46,7 @@ Partial Public Class FileManagerTests
             File.AppendAllText(saved, " revised")
             File.ReadAllText(saved)
             Assert.True(WaitFor(Function() Manager.CMDupload.Visible, 15))
+            If cleanUp Then Manager.CleanUpFiles()
             Click(Manager.CMDupload)
             Assert.Equal({"Upload Attachment: OK"}, boxes)
             Assert.Equal({"report.txt|Quarterly figures revised"}, Scripts(server))

@@ -197,6 +197,7 @@ Partial Public Class FILEM
         On Error Resume Next
         Dim basepath As String
         Dim filedate As Date
+        Dim fname As String
         basepath = GetTempDir() & "\~pcrtemp"
         fname = Dir(basepath & "\*.*")
         Do While Len(fname) > 0
