@@ -104,6 +104,21 @@ Public Class AlarmTests
         Assert.Equal("Changes Were Saved.", pop.Confirm2txt.Text)
     End Sub
 
+    ' Next with unsaved edits, Yes to saving them while the server cannot be reached: the next
+    ' task shows and the failure stays in view below it.
+    <Fact>
+    Public Sub SaveOnNextThatFailsStaysInView()
+        server.AddTask("USER=bob&DB=7&DUE=" & Now.AddMinutes(-1).ToString("s") & "&T2=11:45+PM&DUR=15&SUB=Second&BODY=&CD=N&JMP=9")
+        Dim pop As PCRALM.Almpop1 = Shown()
+        pop.tbSubject.Text = "Call Ann back"
+        Send("SETBASEURL", "http://127.0.0.1:1/pcrbin")
+        pop.cmdNext.PerformClick()
+        pop.cmdYes.PerformClick()
+        Assert.Equal("Second", pop.tbSubject.Text)
+        Assert.Contains("Could not contact database.", pop.Confirm2txt.Text)
+        Assert.True(pop.Confirm2.Visible AndAlso pop.Confirm2.Bottom <= pop.ClientSize.Height, pop.Confirm2.Bottom & " > " & pop.ClientSize.Height)
+    End Sub
+
     <Fact>
     Public Sub RemoveDropsTheTaskOnTheServer()
         Dim pop As PCRALM.Almpop1 = Shown()

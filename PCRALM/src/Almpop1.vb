@@ -765,7 +765,8 @@ Partial Friend Class Almpop1
                     Do_Exit()
             End Select
             Confirm1.Visible = False
-            Me.Height = VB6.TwipsToPixelsY(4905)
+            ' A result panel the save just showed keeps the taller height until its OK closes it.
+            If Not Confirm2.Visible Then Me.Height = VB6.TwipsToPixelsY(4905)
             Exit Sub
         Catch
             Error_Log("Error Next_Action(): " & Err.Description)
