@@ -362,10 +362,9 @@ namespace TALVINORGoogle
                     var result = webClient.UploadValues(apiUrl, "POST", parameters);
                     var response = Encoding.Default.GetString(result);
                 }
-
-                return true;
             }
-            else if(TALVINORUpdateEvents.Count > 0)
+
+            if(TALVINORUpdateEvents.Count > 0)
             {
                 // Update updated events            
                 foreach (TALVINOREvent talvinorEvent in TALVINORUpdateEvents)

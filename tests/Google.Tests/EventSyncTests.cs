@@ -119,5 +119,19 @@ namespace TALVINORGoogle.Tests
                 Assert.DoesNotContain("E2", xml);
             }
         }
+
+        [Fact]
+        public void NewAndChangedServerEventsBothReachGoogleInOnePass()
+        {
+            EventEntry e2 = GoogleEvent("e2", "Old title", DateTime.ParseExact("2024-05-01T10:00:00", "s", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal), "E2");
+            GoogleAccount account = Account(out string token, e2);
+            using (var gsync = new Gsync())
+            {
+                Sync(gsync, token, ServerEvent("E1", "", "Interview", "2024-05-01T10:00:00"),
+                    ServerEvent("E2", e2.Id.AbsoluteUri, "Server title", "2024-05-01T11:00:00")).SyncEvents("cal1", Start.AddDays(-1), "UTC", "", "");
+
+                Assert.Equal(new[] { "Server title", "Interview" }, account.Events["cal1"].Select(e => e.Title.Text));
+            }
+        }
     }
 }
