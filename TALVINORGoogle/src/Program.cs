@@ -493,6 +493,7 @@ namespace TALVINORGoogle
                         }
 
                         // Remove all attendees from the list which will be replaced
+                        string googleAttendees = string.Join("\n", entry.Participants.Select(w => w.ValueString + "|" + w.Email + "|" + w.Attendee_Status?.Value));
                         entry.Participants.Clear();
 
                         // talvinorEvent.Attendees will be null if there are no att attendees                    
@@ -511,6 +512,10 @@ namespace TALVINORGoogle
                                 entry.Participants.Add(eventAttendee);
                             }
                         }
+
+                        // The replaced list is a change only when it differs from Google's
+                        if (string.Join("\n", entry.Participants.Select(w => w.ValueString + "|" + w.Email + "|" + w.Attendee_Status?.Value)) != googleAttendees)
+                            changed = true;
 
                         if (changed)
                         {

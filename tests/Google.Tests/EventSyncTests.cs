@@ -133,5 +133,21 @@ namespace TALVINORGoogle.Tests
                 Assert.Equal(new[] { "Server title", "Interview" }, account.Events["cal1"].Select(e => e.Title.Text));
             }
         }
+
+        [Fact]
+        public void AnAttendeeAddedOnTheServerAloneReachesGoogle()
+        {
+            EventEntry e4 = GoogleEvent("e4", "Interview", DateTime.ParseExact("2024-05-01T10:00:00", "s", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal), "E4");
+            e4.Summary.Text = "";
+            GoogleAccount account = Account(out string token, e4);
+            TALVINOREvent interview = ServerEvent("E4", e4.Id.AbsoluteUri, "Interview", "2024-05-01T11:00:00");
+            interview.attendees = new[] { new Attendee { name = "Bob", email = "bob@example.com", status = "invited" } };
+            using (var gsync = new Gsync())
+            {
+                Sync(gsync, token, interview).SyncEvents("cal1", Start.AddDays(-1), "UTC", "", "");
+
+                Assert.Equal("bob@example.com", account.Events["cal1"].Single().Participants.Single().Email);
+            }
+        }
     }
 }
