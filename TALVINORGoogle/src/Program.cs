@@ -203,14 +203,16 @@ namespace TALVINORGoogle
                 }
 
                 // Sync events to Google and TALVINOR
+                bool pushed = true;
                 try { SyncEventsToGoogle(); }
-                catch { }
+                catch { pushed = false; }
 
                 try { SyncEventsToTALVINOR(); }
-                catch { }
+                catch { pushed = false; }
 
-                // The last-sync mark is set even when either push failed.
-                try { UpdateLastEventSync(); }
+                // The last-sync mark is not set when a push threw, so the next pass sends its
+                // changes again.
+                try { if (pushed) UpdateLastEventSync(); }
                 catch { }
             }
             catch {}

@@ -149,5 +149,19 @@ namespace TALVINORGoogle.Tests
                 Assert.Equal("bob@example.com", account.Events["cal1"].Single().Participants.Single().Email);
             }
         }
+
+        [Fact]
+        public void AFailedPushToGoogleLeavesTheLastSyncMark()
+        {
+            GoogleAccount account = Account(out string token);
+            using (var gsync = new Gsync())
+            {
+                // Its Google copy is gone, so updating it there throws.
+                Sync(gsync, token, ServerEvent("E5", Feed + "/gone", "Interview", "2024-05-01T11:00:00")).SyncEvents("cal1", Start.AddDays(-1), "UTC", "", "");
+
+                Assert.True(gsync.Received("dosyncfromgoogle"));
+                Assert.False(gsync.Received("setlastsync"));
+            }
+        }
     }
 }
