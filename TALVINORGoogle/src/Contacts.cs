@@ -420,8 +420,6 @@ namespace TALVINORGoogle
             settings.AutoPaging = true;
             ContactsRequest cr = new ContactsRequest(settings);
 
-            // After new contacts are inserted, the method returns early. TALVINORUpdateContacts is then
-            // left unprocessed in this call.
             if (TALVINORNewContacts.Count > 0)
             {
                 // insert the new contacts. 
@@ -462,8 +460,6 @@ namespace TALVINORGoogle
                     byte[] responseArray = client.UploadValues(appPath, "POST", nvc);
                     string response = Encoding.Default.GetString(responseArray);
                 }
-
-                return true;
             }
 
             // update the contacts.

@@ -119,6 +119,22 @@ namespace TALVINORGoogle.Tests
         }
 
         [Fact]
+        public void NewAndChangedServerContactsBothReachGoogleInOnePass()
+        {
+            GoogleAccount account = Account(out string token);
+            account.Contacts.Add(LinkedAnn(Utc("2024-05-01T10:00:00")));
+            using (var gsync = new Gsync())
+            {
+                gsync.ContactsJson = ServerContact("C7", "", "2024-05-01T10:00:00", "222", "", "Bob").TrimEnd(']') + "," +
+                    ServerContact("C1", account.Contacts[0].Id, "2024-05-01T10:01:05", "333", "ann@example.com", "Ann").TrimStart('[');
+                Sync(gsync, token).SyncContacts(PcrGroup, null, "R1", "R1");
+
+                Assert.Equal("333", account.Contacts.Single(c => c.Name.GivenName == "Ann").Phonenumbers.Single().Value);
+                Assert.Equal("222", account.Contacts.Single(c => c.Name.GivenName == "Bob").Phonenumbers.Single().Value);
+            }
+        }
+
+        [Fact]
         public void UnchangedContactIsNotWrittenAgainMinutesLater()
         {
             GoogleAccount account = Account(out string token);
