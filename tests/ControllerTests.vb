@@ -118,6 +118,21 @@ Public Class ControllerTests
     End Sub
 
     <Fact>
+    Public Sub HelperThatEndsWithoutReplyingLeavesThePageRunning()
+        ' A copy of the page host's build output whose PCRCTLSVR_64.exe ends at once, as a crashed helper does.
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "pagehost-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        For Each f As String In IO.Directory.GetFiles(AppContext.BaseDirectory.Replace(IO.Path.Combine("tests", "bin"), IO.Path.Combine("examples", "PageHost", "bin")))
+            IO.File.Copy(f, IO.Path.Combine(dir, IO.Path.GetFileName(f)))
+        Next
+        IO.File.WriteAllText(IO.Path.Combine(dir, "PCRCTLSVR_64.exe"), "#!/bin/sh" & vbLf & "exit 1" & vbLf)
+        Process.Start("chmod", "+x """ & IO.Path.Combine(dir, "PCRCTLSVR_64.exe") & """").WaitForExit()
+        ' The page's next call is answered (the host is killed after 30 seconds if it hangs).
+        Assert.Equal({"RTF"}, RunHostIn(dir, "RTF", "Controlname"))
+        IO.Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub InProcessControlsAreCreatedByName()
         Using page As New Form
             page.Show()

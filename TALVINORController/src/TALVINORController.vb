@@ -165,10 +165,11 @@ Public Class TALVINORController
                 'We need to make sure we get our target handle befor proceeding
                 ipc.Debug_Log("WAIT FOR SHELL")
 
-                ' This loop has no upper bound. It ends only once the helper's first WM_COPYDATA
+                ' This loop has no upper bound. It ends once the helper's first WM_COPYDATA
                 ' has reached WndProc and set ipc.lastresponse, so ipc.DoEvents must keep pumping
-                ' messages here or the handshake can never complete.
-                While ipc.lastresponse Is Nothing
+                ' messages here or the handshake can never complete. It also ends when the helper
+                ' has exited without replying; lastresponse is then Nothing and the Catch logs it.
+                While ipc.lastresponse Is Nothing AndAlso Not proc.HasExited
                     System.Threading.Thread.Sleep(1)
                     ipc.DoEvents(True, 0UI)
                 End While
@@ -242,8 +243,10 @@ Public Class TALVINORController
 
             psi.Verb = "RUN"
             ' Only the process id is returned, and the helper is not waited on here. Readiness is
-            ' detected later by the wait loop in InitializeControl or InitilaizeOutlook.
-            LaunchWrapper = Process.Start(psi).Id
+            ' detected later by the wait loop in InitializeControl or InitilaizeOutlook, which
+            ' watches proc to stop waiting if the helper exits first.
+            proc = Process.Start(psi)
+            LaunchWrapper = proc.Id
 
         Catch
             Error_Log("Error LaunchWrapper(): " & Err.Description)
@@ -704,8 +707,9 @@ Public Class TALVINORController
         'We need to make sure we get our target handle befor proceeding
         ipc.Debug_Log("WAIT FOR SHELL")
         ' The loop is skipped when a response is already stored. In that case the handle from that
-        ' earlier response is reused as the target.
-        While ipc.lastresponse Is Nothing
+        ' earlier response is reused as the target. If the helper exits without replying, the loop
+        ' ends and reading the empty response below throws to the caller.
+        While ipc.lastresponse Is Nothing AndAlso Not proc.HasExited
             System.Threading.Thread.Sleep(1)
             ipc.DoEvents(True, 0UI)
         End While
