@@ -77,6 +77,25 @@ Public Class SocketTests
     End Sub
 
     <Fact>
+    Public Sub ServerClosingTheConnectionClosesTheSocket()
+        Dim port As Integer
+        Dim server = ServeOnce(Sub(peer) peer.Write(Text.Encoding.ASCII.GetBytes("bye"), 0, 3), port)
+        Using sock As New briveRen.talvinorSOCK
+            sock.Connect("127.0.0.1", CStr(port))
+            server.Wait()
+            ' What came before the close is read; the read after it meets the close.
+            Dim got As String = ""
+            Dim until As Date = Now.AddSeconds(10)
+            While (got <> "bye" OrElse sock.state <> 0) AndAlso Now < until
+                got &= sock.getData()
+                Threading.Thread.Sleep(20)
+            End While
+            Assert.Equal("bye", got)
+            Assert.Equal(0, sock.state)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RefusedConnectionSetsErrorState()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)
         listener.Start()

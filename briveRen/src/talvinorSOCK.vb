@@ -67,13 +67,16 @@ Public Class talvinorSOCK
 
 	''' <summary>
 	''' Runs on a pool thread. It stores the byte count for getData and clears the pending read. Any
-	''' failure leaves 0 bytes and state 9.
+	''' failure leaves 0 bytes and state 9. Zero bytes means the server closed the connection, which
+	''' is then closed here too (state 0).
 	''' </summary>
 	Private Sub ReadCallback(ByVal iar As IAsyncResult)
 		Try
-			Me.readbuf_counter = Me.TCPStream.EndRead(iar)
+			Dim count As Integer = Me.TCPStream.EndRead(iar)
+			Me.readbuf_counter = count
 			iar.AsyncWaitHandle.Close()
 			Me.ar = Nothing
+			If count = 0 Then Me.closeConnection()
 		Catch ex As Exception
 			Me.lastError = ex
 			Me.readbuf_counter = 0
