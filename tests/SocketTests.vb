@@ -95,6 +95,42 @@ Public Class SocketTests
         End Using
     End Sub
 
+    ' StartTLS on a plain connection, while the read Connect started is pending.
+    <Fact>
+    Public Sub StartTLSWaitsForThePendingReadToEndItself()
+        Dim port As Integer, hello As Integer = -1
+        Dim server = ServeOnce(Sub(peer)
+                                   peer.Read(New Byte(255) {}, 0, 256)
+                                   ' The go-ahead comes while the client is already in StartTLS; then its handshake.
+                                   Threading.Thread.Sleep(500)
+                                   peer.Write(Text.Encoding.ASCII.GetBytes("220 Ready" & vbCrLf), 0, 11)
+                                   hello = peer.ReadByte()
+                               End Sub, port)
+        Using sock As New briveRen.talvinorSOCK
+            sock.Connect("127.0.0.1", CStr(port))
+            sock.sendData("STARTTLS" & vbCrLf)
+            ' This server has no TLS: it ends once it has the first byte of the client's hello.
+            Assert.ThrowsAny(Of Exception)(Function() sock.StartTLS())
+            Assert.Equal(7, sock.state)
+        End Using
+        server.Wait()
+        Assert.Equal(&H16, hello)
+    End Sub
+
+    <Fact>
+    Public Sub StartTLSGivesUpWhenNothingComesWithinTheTimeout()
+        Dim port As Integer
+        Dim server = ServeOnce(Sub(peer) peer.ReadByte(), port)
+        Using sock As New briveRen.talvinorSOCK
+            sock.Timeout = 1
+            sock.Connect("127.0.0.1", CStr(port))
+            Dim tls As Task(Of Boolean) = Task.Run(Function() sock.StartTLS())
+            Assert.True(tls.Wait(30000))
+            Assert.False(tls.Result)
+        End Using
+        server.Wait()
+    End Sub
+
     <Fact>
     Public Sub RefusedConnectionSetsErrorState()
         Dim listener As New TcpListener(IPAddress.Loopback, 0)

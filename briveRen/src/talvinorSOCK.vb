@@ -73,11 +73,13 @@ Public Class talvinorSOCK
 	Private Sub ReadCallback(ByVal iar As IAsyncResult)
 		Try
 			Dim count As Integer = Me.TCPStream.EndRead(iar)
-			Me.readbuf_counter = count
 			iar.AsyncWaitHandle.Close()
 			Me.ar = Nothing
+			' Set once ar is cleared: getData may start the next read as soon as this is above 0.
+			Me.readbuf_counter = count
 			If count = 0 Then Me.closeConnection()
 		Catch ex As Exception
+			Me.ar = Nothing
 			Me.lastError = ex
 			Me.readbuf_counter = 0
 			Me.m_state = 9
@@ -144,11 +146,15 @@ Public Class talvinorSOCK
 	Public Function StartTLS() As Boolean
 		If Me.isTLS Then Return True
 
-		' A pending plain read must finish before SslStream takes over the same stream.
-		If Me.ar IsNot Nothing Then
-			Me.TCPStream.EndRead(Me.ar)
-			Me.ar = Nothing
-		End If
+		' A pending plain read must finish before SslStream takes over the same stream. ReadCallback
+		' ends it and clears ar; it is waited for up to Timeout, and TLS does not start while it is
+		' still pending. What it read is dropped, as startRead below replaces the buffer.
+		Dim waitUntil As Date = Now.AddSeconds(Me.timeout_seconds)
+		While Me.ar IsNot Nothing AndAlso Now < waitUntil
+			Thread.Sleep(10)
+		End While
+		If Me.ar IsNot Nothing Then Return False
+		Me.readbuf_counter = 0
 
 		Me.sslStream = New SslStream(Me.TCPStream, False, AddressOf Me.ValidateServerCertificate)
 
