@@ -3,8 +3,13 @@ Imports System.ServiceModel.Channels
 Imports Xunit
 
 ' 011's helpers: address splitting, the XML scanner, phone numbers, the disk queue and the gzip
-' encoding of the SOAP binding, translation.
+' encoding of the SOAP binding, translation, the cross-thread dispatcher.
 Public Class AddinTests
+
+    ' As the add-in without its DEBUG setting: an error logged here would show a message box.
+    Public Sub New()
+        SollaNix.Globals.LOGGING_ENABLED = False
+    End Sub
 
     <Fact>
     Public Sub SeperateEmailKeepsAddressesOrNames()
@@ -77,5 +82,23 @@ Public Class AddinTests
         SollaNix.XLation.Set_Language("fr-ca")
         Assert.Equal("Bonjour Ann", SollaNix.XLation.XLate("Bonjour ~~Ann~~"))
         SollaNix.XLation.Set_Language("en-us")
+    End Sub
+
+    Private Shared Function Twice(ByVal n As Integer) As Integer
+        Return 2 * n
+    End Function
+
+    ' A dispatched call whose arguments do not fit the method reports an error to the waiting
+    ' Invoke instead of leaving it waiting.
+    <Fact>
+    Public Sub DispatchedCallWithUnfitArgumentsReportsAnError()
+        Dim dispatch As New SollaNix.CrossThreadingDispatch()
+        Dim failed As Boolean = False
+        Dim waiting As Task = Task.Run(Sub() dispatch.Invoke(failed, Nothing, New Func(Of Integer, Integer)(AddressOf Twice), "two"))
+        Do Until dispatch.ProcessInvoke()
+            Threading.Thread.Sleep(10)
+        Loop
+        Assert.True(waiting.Wait(30000), "Invoke still waits")
+        Assert.True(failed)
     End Sub
 End Class

@@ -86,14 +86,16 @@ Friend Class CrossThreadingDispatch
 				Try
 					If req.dele IsNot Nothing Then
 						' Reflection wraps exceptions from the called method in
-						' TargetInvocationException, which the Catch below turns into errOccurred.
+						' TargetInvocationException, and throws its own when the arguments or
+						' target do not fit the method; the Catch below turns either into
+						' errOccurred, so a waiting Invoke is still released.
 						Volatile.Write(req.returnvalue, req.dele.Method.Invoke(req.target, req.args))
 					ElseIf req.func IsNot Nothing Then
 						Volatile.Write(req.returnvalue, req.func.Invoke())
 					End If
-				Catch ex As Reflection.TargetInvocationException
+				Catch ex As Exception
 					Volatile.Write(req.errOccurred, True)
-					Log_Error(req.dele.Method.Name)
+					Log_Error(req.dele?.Method.Name)
 				End Try
 
 				' The callback runs even after a failed call and gets callback_arg, not the return
