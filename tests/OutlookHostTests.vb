@@ -102,6 +102,15 @@ Public Class OutlookHostTests
         Assert.Equal(Soap("Logon").Length - 1, Soap("Logoff").Length)
     End Sub
 
+    ' OK in the database picker on a page without its database, user and password fields (the
+    ' stand-in browser runs no script, so it finds none) leaves the connection as it was.
+    <Fact>
+    Public Sub DatabasePickerWithoutItsFieldsKeepsTheConnection()
+        Dim r = Host({"TESTDB tester secret"}, "Toolbar_Config", "answer frmConfiguration btnLookupDB", "wait 2", "answer frmTALVINOR_DB_Selector btnOK",
+                     "answer frmConfiguration btnClose", "wait 3")
+        Assert.EndsWith("Portal""], Logout button, database TESTDB", r("wait 3"))
+    End Sub
+
     ' A connection whose user is changed in the options logs the old user's sessions off first.
     <Fact>
     Public Sub ChangingTheConnectionsUserLogsTheOldSessionsOff()

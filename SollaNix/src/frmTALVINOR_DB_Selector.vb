@@ -37,8 +37,9 @@ Friend Class frmTALVINOR_DB_Selector
         If e.KeyChar = Chr(13) Then btnGO_Click(sender, e)
     End Sub
     Private Function unescapeJSON(str As String) As String
-        ' ExecuteScriptAsync returns JSON, so strings arrive quoted and escaped; any other result
-        ' is returned unchanged.
+        ' ExecuteScriptAsync returns JSON, so strings arrive quoted and escaped; null (a missing
+        ' element's value) becomes empty, and any other result is returned unchanged.
+        If str = "null" Then Return ""
         If Len(str) >= 2 AndAlso str(0) = ControlChars.Quote AndAlso str(str.Length - 1) = ControlChars.Quote Then
             ' Remove the quotes
             str = Regex.Unescape(Mid(str, 2, Len(str) - 2))
