@@ -218,6 +218,8 @@ Public Class OutlookHostTests
         Assert.EndsWith("frmDropdown ""PCRecruiter Notices""], Logout button, database TESTDB", r("AdxRibbonButton_Notices"))
         Assert.Equal(r("AdxRibbonButton_Notices"), r("AdxRibbonButton_Help"))
         Assert.DoesNotContain("frmPCRecruiter", r("Quit"))
+        ' Their pages are on their own sites, none on the server.
+        Assert.DoesNotContain(server.Requests(), Function(q) q.Contains("vendor.example"))
     End Sub
 
     ' The pane opens on the start page; Logout shows the header image and logs off, and a module

@@ -493,7 +493,7 @@ Class TALVINOR_Dropdown_Handler
                     ParentForm.Width = 640
                     ParentForm.Height = 280
                     ParentForm.Text = "New Features"
-                    TALVINOR_Navigate(LINK_NEWFEATURES, Record_Id, extra_args)
+                    web.Navigate(LINK_NEWFEATURES)
                     processed = True
                 Case eDROPDOWN_TYPE.RESUME_HEADERFOOTER
                     Select Case dropdown_action
