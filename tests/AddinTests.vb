@@ -3,7 +3,7 @@ Imports System.ServiceModel.Channels
 Imports Xunit
 
 ' 011's helpers: address splitting, the XML scanner, phone numbers, the disk queue and the gzip
-' encoding of the SOAP binding, translation, the cross-thread dispatcher.
+' encoding of the SOAP binding, translation, the cross-thread dispatcher, the pickers' requests.
 Public Class AddinTests
 
     ' As the add-in without its DEBUG setting: an error logged here would show a message box.
@@ -100,5 +100,44 @@ Public Class AddinTests
         Loop
         Assert.True(waiting.Wait(30000), "Invoke still waits")
         Assert.True(failed)
+    End Sub
+
+    ' A picker form as the add-in's are; its browser is left out, so a navigation only logs.
+    Private Class PickerForm
+        Inherits Form
+        Implements SollaNix.Extensions.WebBrowser_Events
+        Public Event OnDocumentCompleted() Implements SollaNix.Extensions.WebBrowser_Events.OnDocumentCompleted
+        Public Event OnDocumentTitleChanged() Implements SollaNix.Extensions.WebBrowser_Events.OnDocumentTitleChanged
+        Public Event OnNavigated() Implements SollaNix.Extensions.WebBrowser_Events.OnNavigated
+        Public Event OnDragEnter() Implements SollaNix.Extensions.WebBrowser_Events.OnDragEnter
+    End Class
+
+    ' Runs a test with one connection logged on (its session id set) as the current one.
+    Private Shared Sub LoggedOn(ByVal test As Action)
+        Dim session As New SollaNix.PCRAPI.Credentials With {.SessionId = "S1"}
+        SollaNix.Globals.connection_config = {New SollaNix.Structures.TALVINOR_Connection_Config With {.URL = "http://127.0.0.1:1", .cred_api = session, .cred_web = session}}
+        SollaNix.Globals.current_connection_offset = 0
+        Try
+            test()
+        Finally
+            SollaNix.Globals.connection_config = Nothing
+            SollaNix.Globals.current_connection_offset = -1
+        End Try
+    End Sub
+
+    ' A picker that stays open for the next request (LeaveOpen) shows that request once closed.
+    <Fact>
+    Public Sub PickerLeftOpenTakesTheNextRequestAfterItsClose()
+        LoggedOn(Sub()
+                     Using form As New PickerForm
+                         Dim picker As New SollaNix.TALVINOR_Dropdown_Handler(form, Nothing, True)
+                         picker.QueueDropdown(SollaNix.TALVINOR_Dropdown_Handler.eDROPDOWN_TYPE.RECORD, SollaNix.TALVINOR_Dropdown_Handler.eDROPDOWN_ACTION.VIEWEDIT, SollaNix.Structures.TALVINOR_Record_Type.RECORD_TYPE_CANDIDATES, "7")
+                         form.Show()
+                         form.Close()
+                         Assert.False(form.Visible)
+                         picker.QueueDropdown(SollaNix.TALVINOR_Dropdown_Handler.eDROPDOWN_TYPE.RECORD, SollaNix.TALVINOR_Dropdown_Handler.eDROPDOWN_ACTION.VIEWEDIT, SollaNix.Structures.TALVINOR_Record_Type.RECORD_TYPE_COMPANIES, "8")
+                         Assert.Equal("Company Record", form.Text)
+                     End Using
+                 End Sub)
     End Sub
 End Class

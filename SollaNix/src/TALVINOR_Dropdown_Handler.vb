@@ -190,11 +190,12 @@ Class TALVINOR_Dropdown_Handler
     Public Sub QueueDropdown(ByVal dropdown_type As eDROPDOWN_TYPE, ByVal dropdown_action As eDROPDOWN_ACTION, Optional ByVal Record_Type As TALVINOR_Record_Type = TALVINOR_Record_Type.RECORD_TYPE_NONE, Optional ByVal Record_Id As String = "", Optional ByVal Cross_Reference As TALVINOR_Record_Type = TALVINOR_Record_Type.RECORD_TYPE_NONE, Optional ByVal extra_args() As String = Nothing, Optional ByVal OnClosing As System.Action = Nothing)
         Try
             ' Static local, so the flag persists across calls on this instance. Only the first
-            ' call runs at once. Every later call from outside is just appended to the queue and
-            ' runs when the form closes, one per close, in FIFO order. Calls from
+            ' call runs at once. A later call from outside while the form is shown is just
+            ' appended to the queue and runs when the form closes, one per close, in FIFO order;
+            ' once the form is closed or hidden, a call runs at once again. Calls from
             ' Dropdown_FormClosing set initiating_from_internal to get past this gate.
             Static DropdownLogon As Boolean = True
-            If Not DropdownLogon And Not initiating_from_internal Then
+            If Not DropdownLogon And Not initiating_from_internal And ParentForm.Visible Then
                 Dim item As DROPDOWN_QUEUE
                 item.dropdown_type = dropdown_type
                 item.dropdown_action = dropdown_action
