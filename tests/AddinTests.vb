@@ -140,4 +140,19 @@ Public Class AddinTests
                      End Using
                  End Sub)
     End Sub
+
+    ' A request too long for a link goes as a form: a value with "&" and quotes arrives whole.
+    <Fact>
+    Public Sub LongPickerRequestPostsValuesWithAmpersandsWhole()
+        Const sql As String = "NOTE = ""Ann & Bob"""
+        LoggedOn(Sub()
+                     Using form As New PickerForm
+                         Dim picker As New SollaNix.TALVINOR_Dropdown_Handler(form, Nothing, True)
+                         picker.QueueDropdown(SollaNix.TALVINOR_Dropdown_Handler.eDROPDOWN_TYPE.RESUMEROUTING_ATTACHLIST, SollaNix.TALVINOR_Dropdown_Handler.eDROPDOWN_ACTION.PICKER, SollaNix.Structures.TALVINOR_Record_Type.RECORD_TYPE_CANDIDATES, "",
+                                              SollaNix.Structures.TALVINOR_Record_Type.RECORD_TYPE_NONE, {"SENDALL", sql, New String("G"c, 2000)})
+                         Dim posted As String = CStr(GetType(SollaNix.TALVINOR_Dropdown_Handler).GetField("postdata", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(picker))
+                         Assert.Contains("<input type=""hidden"" name=""sql"" value=""" & Web.HttpUtility.HtmlEncode(sql) & """>", posted)
+                     End Using
+                 End Sub)
+    End Sub
 End Class

@@ -679,7 +679,9 @@ Class TALVINOR_Dropdown_Handler
                     Dim i As Int32 = InStr(1, link_template, "?")
                     If i = 0 Then Err.Raise(1, , "Malformed URL: " & link_template)
                     Dim s As String = Left(link_template, i - 1)
-                    Dim sa() As String = Split(Mid(link_template, i + 1), "&")
+                    ' Split at each "&" that does not start an entity of an HTML-encoded value,
+                    ' such as "&amp;" or "&quot;".
+                    Dim sa() As String = Regex.Split(Mid(link_template, i + 1), "&(?!#?\w+;)")
                     Dim sp() As String
                     ' The filled query string becomes hidden inputs on a form that submits itself
                     ' once the blank page has loaded. Pairs without "=" are dropped, and splitting
