@@ -495,7 +495,8 @@ namespace TALVINORGoogle
                         }
 
                         // Remove all attendees from the list which will be replaced
-                        string googleAttendees = string.Join("\n", entry.Participants.Select(w => w.ValueString + "|" + w.Email + "|" + w.Attendee_Status?.Value));
+                        Func<string> attendeeList = () => string.Join("\n", entry.Participants.Select(w => w.ValueString + "|" + w.Email + "|" + w.Attendee_Status?.Value));
+                        string googleAttendees = attendeeList();
                         entry.Participants.Clear();
 
                         // talvinorEvent.Attendees will be null if there are no att attendees                    
@@ -516,7 +517,7 @@ namespace TALVINORGoogle
                         }
 
                         // The replaced list is a change only when it differs from Google's
-                        if (string.Join("\n", entry.Participants.Select(w => w.ValueString + "|" + w.Email + "|" + w.Attendee_Status?.Value)) != googleAttendees)
+                        if (attendeeList() != googleAttendees)
                             changed = true;
 
                         if (changed)
