@@ -148,9 +148,8 @@ namespace TALVINORGoogle
                 }
                 else
                 {
-                    // Dictionary.Add throws ArgumentException if two Google contacts carry the
-                    // same "talvinor" value, and that aborts the whole sync.
-                    GoogleUpdateContacts.Add(talvinorID, con);
+                    // Of two Google contacts with the same "talvinor" value, the later one is kept.
+                    GoogleUpdateContacts[talvinorID] = con;
                 }
             }
 
@@ -803,7 +802,7 @@ namespace TALVINORGoogle
 
             WebClient client = new WebClient();
             var data = client.DownloadData(url);
-            string s = Encoding.ASCII.GetString(data);
+            string s = Encoding.UTF8.GetString(data);
 
             // Line breaks are stripped before parsing. The response must be a JSON array of flat
             // string-to-string objects.

@@ -160,10 +160,11 @@ namespace TALVINORGoogle
                         }                    
                     }
 
+                    // Of two Google events with the same pcrid, the later one is kept.
                     if (addToUpdate)
                         GoogleNewEvents.Add(gevent);
                     else
-                        GoogleUpdateEvents.Add(talvinorId, gevent);
+                        GoogleUpdateEvents[talvinorId] = gevent;
                 }
 
                 // Retrieve TALVINOR Events
@@ -299,9 +300,9 @@ namespace TALVINORGoogle
         {
             CalendarService service = GetCalendarService();
             EventQuery quickCalendarEventQuery = new EventQuery(GetCalendarUrl());
-            // Used as the event start-time lower bound, so only events starting at or after the
+            // Used as the lower bound of the update time, so only events changed at or after the
             // date are fetched.
-            quickCalendarEventQuery.StartTime = minimumChangeDate;
+            quickCalendarEventQuery.StartDate = minimumChangeDate;
             EventFeed response = service.Query(quickCalendarEventQuery);
             return response;
         }
@@ -316,9 +317,8 @@ namespace TALVINORGoogle
             
             WebClient webClient = new WebClient();
             byte[] reqHTML = webClient.DownloadData(url);
-            // Bytes are read as ASCII, so non-ASCII characters come through as '?'; line breaks
-            // are stripped before parsing JSON.
-            string resHTML = Encoding.ASCII.GetString(reqHTML).Replace("\r\n", "");
+            // Bytes are read as UTF-8; line breaks are stripped before parsing JSON.
+            string resHTML = Encoding.UTF8.GetString(reqHTML).Replace("\r\n", "");
             return JsonConvert.DeserializeObject<TALVINOREvents>(resHTML);
         }
 
@@ -405,12 +405,12 @@ namespace TALVINORGoogle
                             }
                         }
 
-                        if (entry.Times.Count > 0)
+                        if (entry.Times.Count > 0 && talvinorEntry.Times.Count > 0)
                         {
                             // Set start time
                             ExtensionCollection<When> times = entry.Times;
                             // Only the first When is compared; talvinorEntry has one only when both
-                            // dates were present, otherwise indexing throws.
+                            // dates were present.
                             if (!times[0].StartTime.Equals(talvinorEntry.Times[0].StartTime))
                             {
                                 times[0].StartTime = talvinorEntry.Times[0].StartTime;
@@ -601,8 +601,7 @@ namespace TALVINORGoogle
         /// <returns></returns>
         string GenerateEventXml(EventEntry evnt)
         {
-            // Any failure yields the partial XML built so far, which may leave unclosed tags in
-            // the request.
+            // Any failure yields no XML for the event, so the request keeps its tags closed.
             StringBuilder xmlString = new StringBuilder();
             try
             {
@@ -631,7 +630,7 @@ namespace TALVINORGoogle
                 xmlString.Append("<event>");
                 xmlString.Append("<talvinor_id>" + SecurityElement.Escape(talvinorId) + "</talvinor_id>");
                 xmlString.Append("<google_id>" + SecurityElement.Escape(evnt.Id.AbsoluteUri) + "</google_id>");
-                // Assumes at least one When; an event without times throws and is caught below.
+                // Assumes at least one When; an event without times throws and is left out below.
                 xmlString.Append("<start_date>" + c.ConvertToGoogleDate(evnt.Times[0].StartTime) + "</start_date><end_date>" + c.ConvertToGoogleDate(evnt.Times[0].EndTime) + "</end_date><title>" + SecurityElement.Escape(evnt.Title.Text) + "</title><location>" + SecurityElement.Escape(location) + "</location><description>" + SecurityElement.Escape(evnt.Summary.Text) + "</description><last_modified>" + c.ConvertToGoogleDate(evnt.Updated) + "</last_modified><event_status>" + SecurityElement.Escape(evnt.Status.ToString()) + "</event_status>");
 
                 // Add Alarm
@@ -660,6 +659,7 @@ namespace TALVINORGoogle
             }
             catch
             {
+                xmlString.Clear();
             }
             return xmlString.ToString();
         }

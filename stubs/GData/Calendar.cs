@@ -55,8 +55,8 @@ namespace Google.GData.Calendar
             FeedUri = feedUri;
         }
 
-        /// <summary>Only events starting at or after this time are returned.</summary>
-        public DateTime StartTime { get; set; }
+        /// <summary>Only events updated at or after this time are returned.</summary>
+        public DateTime StartDate { get; set; }
     }
 
     public class CalendarService : Service
@@ -67,7 +67,7 @@ namespace Google.GData.Calendar
 
         public EventFeed Query(EventQuery query)
         {
-            var found = Account.EventsOf(query.FeedUri).Where(e => e.Times.Count > 0 && e.Times[0].StartTime >= query.StartTime);
+            var found = Account.EventsOf(query.FeedUri).Where(e => e.Updated >= query.StartDate);
             return new EventFeed(found.Select(GoogleAccount.Copy).ToList());
         }
 

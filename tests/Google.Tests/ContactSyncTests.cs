@@ -69,10 +69,10 @@ namespace TALVINORGoogle.Tests
             account.Contacts.Add(kim);
             using (var gsync = new Gsync())
             {
-                gsync.ContactsJson = ServerContact("C7", "", "2024-05-01T10:00:00", "222", "bob@example.com", "Bob");
+                gsync.ContactsJson = ServerContact("C7", "", "2024-05-01T10:00:00", "222", "bob@example.com", "Björn");
                 Assert.True(Sync(gsync, token).SyncContacts(PcrGroup, null, "R1", "R1sel"));
 
-                Contact bob = account.Contacts.Single(c => c.Name.GivenName == "Bob");
+                Contact bob = account.Contacts.Single(c => c.Name.GivenName == "Björn");
                 Assert.Equal(new[] { PcrGroup, MyContacts }, bob.GroupMembership.Select(g => g.HRef));
                 Assert.Equal("C7", bob.ExtendedProperties.Single(p => p.Name == "talvinor").Value);
                 Assert.Equal("222", bob.Phonenumbers.Single().Value);
@@ -130,6 +130,23 @@ namespace TALVINORGoogle.Tests
                 Sync(gsync, token).SyncContacts(PcrGroup, null, "R1", "R1");
 
                 Assert.Equal("333", account.Contacts.Single(c => c.Name.GivenName == "Ann").Phonenumbers.Single().Value);
+                Assert.Equal("222", account.Contacts.Single(c => c.Name.GivenName == "Bob").Phonenumbers.Single().Value);
+            }
+        }
+
+        [Fact]
+        public void TwoGoogleCopiesOfOneContactLeaveTheSyncGoing()
+        {
+            GoogleAccount account = Account(out string token);
+            account.Contacts.Add(LinkedAnn(Utc("2024-05-01T10:00:00")));
+            Contact copy = LinkedAnn(Utc("2024-05-01T10:00:00"));
+            copy.Id += "-copy";
+            account.Contacts.Add(copy);
+            using (var gsync = new Gsync())
+            {
+                gsync.ContactsJson = ServerContact("C7", "", "2024-05-01T10:00:00", "222", "", "Bob");
+                Sync(gsync, token).SyncContacts(PcrGroup, null, "R1", "R1");
+
                 Assert.Equal("222", account.Contacts.Single(c => c.Name.GivenName == "Bob").Phonenumbers.Single().Value);
             }
         }

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
+using System.Xml.Linq;
 using Google.GData.Calendar;
 using Google.GData.Client;
 using Google.GData.Extensions;
@@ -15,6 +16,8 @@ namespace TALVINORGoogle.Tests
     {
         const string Feed = "http://www.google.com/calendar/feeds/cal1/private/full";
         static readonly DateTime Start = new DateTime(2030, 1, 2, 9, 0, 0);
+        // The minimum change date each sync is given: events changed on Google since then are read.
+        static readonly DateTime Since = new DateTime(2024, 1, 1);
 
         static GoogleAccount Account(out string token, params EventEntry[] events)
         {
@@ -62,14 +65,16 @@ namespace TALVINORGoogle.Tests
             lunch.Participants.Add(ann);
             GoogleAccount account = Account(out string token, lunch);
             TALVINOREvent interview = ServerEvent("E1", "", "Interview", "2024-05-01T10:00:00");
+            interview.description = "Café with Zoë";
             interview.alarm = new Alarm { hours = 1, alarmType = "Email" };
             interview.attendees = new[] { new Attendee { name = "Bob", email = "bob@example.com", status = "invited" } };
             using (var gsync = new Gsync())
             {
-                Assert.True(Sync(gsync, token, interview).SyncEvents("cal1", Start.AddDays(-1), "UTC", "", ""));
+                Assert.True(Sync(gsync, token, interview).SyncEvents("cal1", Since, "UTC", "", ""));
 
                 EventEntry added = account.Events["cal1"].Single(e => e.Title.Text == "Interview");
                 Assert.Equal("E1", Pcrid(added));
+                Assert.Equal("Café with Zoë", added.Summary.Text);
                 Assert.Equal("invited", added.Participants.Single().Attendee_Status.Value);
                 Assert.Equal(Reminder.ReminderMethod.email, added.Reminders.Single().Method);
                 Assert.Equal("<root><event><pcrid>E1</pcrid><googleid>" + added.Id.AbsoluteUri + "</googleid></event></root>", gsync.Call("savegoogleid")["xml"]);
@@ -82,13 +87,50 @@ namespace TALVINORGoogle.Tests
         }
 
         [Fact]
+        public void AnEventEditedOnGoogleIsReadWhateverDayItStarts()
+        {
+            EventEntry review = GoogleEvent("e6", "Review", DateTime.Now, "E6");
+            review.Times[0] = new When(Since.AddDays(-30), Since.AddDays(-30).AddHours(1));
+            GoogleAccount account = Account(out string token, review);
+            using (var gsync = new Gsync())
+            {
+                Sync(gsync, token).SyncEvents("cal1", Since, "UTC", "", "");
+
+                Assert.Contains("<update_events><event><talvinor_id>E6</talvinor_id>", gsync.Call("dosyncfromgoogle")["xml"]);
+            }
+        }
+
+        [Fact]
+        public void OneOddEventLeavesTheRestOfThePassGoing()
+        {
+            // Google holds an event without times and two copies of one linked event; the server
+            // changed an event and left the dates of another empty.
+            EventEntry recurring = GoogleEvent("rec", "Standup", DateTime.Now, null);
+            recurring.Times.Clear();
+            DateTime ten = DateTime.ParseExact("2024-05-01T10:00:00", "s", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal);
+            EventEntry undated = GoogleEvent("e7", "Call", ten, "E7"), e8 = GoogleEvent("e8", "Old title", ten, "E8");
+            GoogleAccount account = Account(out string token, recurring, GoogleEvent("c1", "Copy", DateTime.Now, "E9"), GoogleEvent("c2", "Copy", DateTime.Now, "E9"), undated, e8);
+            TALVINOREvent noDates = ServerEvent("E7", undated.Id.AbsoluteUri, "Call", "2024-05-01T11:00:00");
+            noDates.startDate = noDates.endDate = "";
+            using (var gsync = new Gsync())
+            {
+                Sync(gsync, token, noDates, ServerEvent("E8", e8.Id.AbsoluteUri, "Server title", "2024-05-01T11:00:00")).SyncEvents("cal1", Since, "UTC", "", "");
+
+                Assert.Equal("Server title", account.Events["cal1"].Single(e => e.Id.AbsoluteUri == e8.Id.AbsoluteUri).Title.Text);
+                XElement request = XElement.Parse(gsync.Call("dosyncfromgoogle")["xml"]);
+                Assert.Equal(new[] { "E9" }, request.Element("update_events").Elements("event").Select(e => (string)e.Element("talvinor_id")));
+                Assert.Empty(request.Element("new_events").Elements());
+            }
+        }
+
+        [Fact]
         public void FirstEventSyncCreatesTheCalendarAndSavesItsId()
         {
             GoogleAccount account = Account(out string token);
             using (var gsync = new Gsync())
             {
                 Sync(gsync, token, ServerEvent("E1", "", "Interview", "2024-05-01T10:00:00"))
-                    .SyncEvents("", Start.AddDays(-1), "America/New_York", "Office", "Interviews");
+                    .SyncEvents("", Since, "America/New_York", "Office", "Interviews");
 
                 CalendarEntry calendar = account.Calendars.Single();
                 Assert.Equal("PCRecruiter sales", calendar.Title.Text);
@@ -111,7 +153,7 @@ namespace TALVINORGoogle.Tests
             using (var gsync = new Gsync())
             {
                 Sync(gsync, token, ServerEvent("E2", e2.Id.AbsoluteUri, "Server title", "2024-05-01T11:00:00"),
-                    ServerEvent("E3", e3.Id.AbsoluteUri, "Server title", "2024-05-01T10:00:00")).SyncEvents("cal1", Start.AddDays(-1), "UTC", "", "");
+                    ServerEvent("E3", e3.Id.AbsoluteUri, "Server title", "2024-05-01T10:00:00")).SyncEvents("cal1", Since, "UTC", "", "");
 
                 Assert.Equal(new[] { "Server title", "Google title" }, account.Events["cal1"].Select(e => e.Title.Text));
                 string xml = gsync.Call("dosyncfromgoogle")["xml"];
@@ -128,7 +170,7 @@ namespace TALVINORGoogle.Tests
             using (var gsync = new Gsync())
             {
                 Sync(gsync, token, ServerEvent("E1", "", "Interview", "2024-05-01T10:00:00"),
-                    ServerEvent("E2", e2.Id.AbsoluteUri, "Server title", "2024-05-01T11:00:00")).SyncEvents("cal1", Start.AddDays(-1), "UTC", "", "");
+                    ServerEvent("E2", e2.Id.AbsoluteUri, "Server title", "2024-05-01T11:00:00")).SyncEvents("cal1", Since, "UTC", "", "");
 
                 Assert.Equal(new[] { "Server title", "Interview" }, account.Events["cal1"].Select(e => e.Title.Text));
             }
@@ -144,7 +186,7 @@ namespace TALVINORGoogle.Tests
             interview.attendees = new[] { new Attendee { name = "Bob", email = "bob@example.com", status = "invited" } };
             using (var gsync = new Gsync())
             {
-                Sync(gsync, token, interview).SyncEvents("cal1", Start.AddDays(-1), "UTC", "", "");
+                Sync(gsync, token, interview).SyncEvents("cal1", Since, "UTC", "", "");
 
                 Assert.Equal("bob@example.com", account.Events["cal1"].Single().Participants.Single().Email);
             }
@@ -157,7 +199,7 @@ namespace TALVINORGoogle.Tests
             using (var gsync = new Gsync())
             {
                 // Its Google copy is gone, so updating it there throws.
-                Sync(gsync, token, ServerEvent("E5", Feed + "/gone", "Interview", "2024-05-01T11:00:00")).SyncEvents("cal1", Start.AddDays(-1), "UTC", "", "");
+                Sync(gsync, token, ServerEvent("E5", Feed + "/gone", "Interview", "2024-05-01T11:00:00")).SyncEvents("cal1", Since, "UTC", "", "");
 
                 Assert.True(gsync.Received("dosyncfromgoogle"));
                 Assert.False(gsync.Received("setlastsync"));
