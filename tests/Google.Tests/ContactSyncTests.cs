@@ -25,7 +25,7 @@ namespace TALVINORGoogle.Tests
             return account;
         }
 
-        static DateTime Utc(string time)
+        internal static DateTime Utc(string time)
         {
             return DateTime.ParseExact(time, "s", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal);
         }

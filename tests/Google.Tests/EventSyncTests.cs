@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Globalization;
 using System.Linq;
 using System.Xml.Linq;
 using Google.GData.Calendar;
@@ -18,6 +17,8 @@ namespace TALVINORGoogle.Tests
         static readonly DateTime Start = new DateTime(2030, 1, 2, 9, 0, 0);
         // The minimum change date each sync is given: events changed on Google since then are read.
         static readonly DateTime Since = new DateTime(2024, 1, 1);
+        // When the Google copies of linked events were last changed (UTC).
+        static readonly DateTime Ten = ContactSyncTests.Utc("2024-05-01T10:00:00");
 
         static GoogleAccount Account(out string token, params EventEntry[] events)
         {
@@ -107,8 +108,7 @@ namespace TALVINORGoogle.Tests
             // changed an event and left the dates of another empty.
             EventEntry recurring = GoogleEvent("rec", "Standup", DateTime.Now, null);
             recurring.Times.Clear();
-            DateTime ten = DateTime.ParseExact("2024-05-01T10:00:00", "s", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal);
-            EventEntry undated = GoogleEvent("e7", "Call", ten, "E7"), e8 = GoogleEvent("e8", "Old title", ten, "E8");
+            EventEntry undated = GoogleEvent("e7", "Call", Ten, "E7"), e8 = GoogleEvent("e8", "Old title", Ten, "E8");
             GoogleAccount account = Account(out string token, recurring, GoogleEvent("c1", "Copy", DateTime.Now, "E9"), GoogleEvent("c2", "Copy", DateTime.Now, "E9"), undated, e8);
             TALVINOREvent noDates = ServerEvent("E7", undated.Id.AbsoluteUri, "Call", "2024-05-01T11:00:00");
             noDates.startDate = noDates.endDate = "";
@@ -146,9 +146,8 @@ namespace TALVINORGoogle.Tests
         [Fact]
         public void NewerSideWinsForLinkedEvents()
         {
-            DateTime ten = DateTime.ParseExact("2024-05-01T10:00:00", "s", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal);
-            EventEntry e2 = GoogleEvent("e2", "Old title", ten, "E2");
-            EventEntry e3 = GoogleEvent("e3", "Google title", ten.AddHours(1), "E3");
+            EventEntry e2 = GoogleEvent("e2", "Old title", Ten, "E2");
+            EventEntry e3 = GoogleEvent("e3", "Google title", Ten.AddHours(1), "E3");
             GoogleAccount account = Account(out string token, e2, e3);
             using (var gsync = new Gsync())
             {
@@ -165,7 +164,7 @@ namespace TALVINORGoogle.Tests
         [Fact]
         public void NewAndChangedServerEventsBothReachGoogleInOnePass()
         {
-            EventEntry e2 = GoogleEvent("e2", "Old title", DateTime.ParseExact("2024-05-01T10:00:00", "s", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal), "E2");
+            EventEntry e2 = GoogleEvent("e2", "Old title", Ten, "E2");
             GoogleAccount account = Account(out string token, e2);
             using (var gsync = new Gsync())
             {
@@ -179,7 +178,7 @@ namespace TALVINORGoogle.Tests
         [Fact]
         public void AnAttendeeAddedOnTheServerAloneReachesGoogle()
         {
-            EventEntry e4 = GoogleEvent("e4", "Interview", DateTime.ParseExact("2024-05-01T10:00:00", "s", CultureInfo.InvariantCulture, DateTimeStyles.AssumeUniversal), "E4");
+            EventEntry e4 = GoogleEvent("e4", "Interview", Ten, "E4");
             e4.Summary.Text = "";
             GoogleAccount account = Account(out string token, e4);
             TALVINOREvent interview = ServerEvent("E4", e4.Id.AbsoluteUri, "Interview", "2024-05-01T11:00:00");
